@@ -1,0 +1,594 @@
+Option Compare Text
+
+Namespace OBSAFEN
+Partial Public Class FrmView_MIDI_Events
+
+    ''' <summary>
+    ''' Suppresses the track combo handler while the form is loading.
+    ''' </summary>
+    Private TriggerInit As Boolean = True
+    Private ReadOnly interligne As Integer
+    Private MIDIdatas() As Byte
+    Private Compteur As Integer
+    Private ReadOnly AgrandissementFenetre As Single = 0.0F
+    Private MouseDirection As Byte
+    ''' <summary>
+    ''' Row 0 holds sharp names and row 1 flat names, each indexed by note Mod 12.
+    ''' </summary>
+    Private ReadOnly NomsDesNotes(1, 11) As String
+    ''' <summary>
+    ''' Row 0 holds major keys and row 1 the minor key sharing the same signature.
+    ''' </summary>
+    Private ReadOnly Tonalites(1, 15) As String
+
+    ' Nouvelle structure pour suivre les endroits intéressants du fichier MIDI pour une navigation plus facile
+    Private MarqueursDeNavigation As New Generic.List(Of DecalageNavigation)
+    Private beg As DecalageNavigation ' Marqueur de navigation en cours de construction
+    ''' <summary>
+    ''' End-of-SysEx byte that closes an F0 block.
+    ''' </summary>
+    Private Const MIDIDUMPDATA As Byte = &HF7
+
+    Public Sub New()
+        InitializeComponent()
+
+        With DgvMIDI
+            .Parent = Me
+            .Left = 4
+            .Columns("AdresseHexa").Width = 60
+            .Columns("AdresseHexa").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns("DtTimeHexa").Width = 60
+            .Columns("DtTimeHexa").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns("DtTimeValue").Width = 60
+            .Columns("DtTimeValue").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns("EventHexa").Width = 300
+            .Columns("Ch").Width = 30
+            .Columns("Ch").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            .Columns("Description").Width = 220
+            .Columns("Value").Width = 350
+            ' Dock is None, so the Anchor set in the designer keeps the width in step with the
+            ' form, and Form1_Resize sets the height.
+            .Width = ClientSize.Width
+            .RowHeadersVisible = False
+            .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            .MultiSelect = False
+            .Dock = DockStyle.None
+            .CellBorderStyle = DataGridViewCellBorderStyle.Single
+            With .RowTemplate
+                .Height = 20
+                .Resizable = DataGridViewTriState.False
+                .ReadOnly = True
+            End With
+            .Visible = True
+        End With
+
+        MouseDirection = 0
+
+        NomsDesNotes(0, 0) = "C"
+        NomsDesNotes(0, 1) = "C#"
+        NomsDesNotes(0, 2) = "D"
+        NomsDesNotes(0, 3) = "D#"
+        NomsDesNotes(0, 4) = "E"
+        NomsDesNotes(0, 5) = "F"
+        NomsDesNotes(0, 6) = "F#"
+        NomsDesNotes(0, 7) = "G"
+        NomsDesNotes(0, 8) = "G#"
+        NomsDesNotes(0, 9) = "A"
+        NomsDesNotes(0, 10) = "A#"
+        NomsDesNotes(0, 11) = "B"
+        NomsDesNotes(1, 0) = "C"
+        NomsDesNotes(1, 1) = "Db"
+        NomsDesNotes(1, 2) = "D"
+        NomsDesNotes(1, 3) = "Eb"
+        NomsDesNotes(1, 4) = "E"
+        NomsDesNotes(1, 5) = "F"
+        NomsDesNotes(1, 6) = "Gb"
+        NomsDesNotes(1, 7) = "G"
+        NomsDesNotes(1, 8) = "Ab"
+        NomsDesNotes(1, 9) = "A"
+        NomsDesNotes(1, 10) = "Bb"
+        NomsDesNotes(1, 11) = "B"
+
+        Tonalites(0, 0) = "C"
+        Tonalites(0, 1) = "G"
+        Tonalites(0, 2) = "D"
+        Tonalites(0, 3) = "A"
+        Tonalites(0, 4) = "E"
+        Tonalites(0, 5) = "B"
+        Tonalites(0, 6) = "F#"
+        Tonalites(0, 7) = "C#"
+        Tonalites(0, 8) = ""
+        Tonalites(0, 9) = "F"
+        Tonalites(0, 10) = "Bb"
+        Tonalites(0, 11) = "Eb"
+        Tonalites(0, 12) = "Ab"
+        Tonalites(0, 13) = "Db"
+        Tonalites(0, 14) = "Gb"
+        Tonalites(0, 15) = "Cb"
+        Tonalites(1, 0) = "Am"
+        Tonalites(1, 1) = "Em"
+        Tonalites(1, 2) = "Bm"
+        Tonalites(1, 3) = "F#m"
+        Tonalites(1, 4) = "C#m"
+        Tonalites(1, 5) = "G#m"
+        Tonalites(1, 6) = "D#m"
+        Tonalites(1, 7) = "A#m"
+        Tonalites(1, 8) = ""
+        Tonalites(1, 9) = "Dm"
+        Tonalites(1, 10) = "Gm"
+        Tonalites(1, 11) = "Cm"
+        Tonalites(1, 12) = "Fm"
+        Tonalites(1, 13) = "Bbm"
+        Tonalites(1, 14) = "Ebm"
+        Tonalites(1, 15) = "Abm"
+
+        Text = "Evénements MIDI"
+        Me.Icon = Ressources.IconeApplication()
+    End Sub
+
+    Private Sub FrmView_MIDI_Events_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+        Dim fi As IO.FileInfo
+
+        TriggerInit = True
+
+        InitControles()
+
+        Text = "Evénements MIDI - " & StatusText
+
+        ' StatusText is used as the path of the file to read.
+        fi = My.Computer.FileSystem.GetFileInfo(StatusText)
+
+        ReDim MIDIdatas(CInt(fi.Length + 1000))
+        MIDIdatas = My.Computer.FileSystem.ReadAllBytes(StatusText)
+
+        Compteur = 0
+        DgvMIDI.Rows.Clear()
+
+        ' Processes pending window messages so the cleared grid is drawn before decoding begins.
+        Application.DoEvents()
+
+        Dim PresentationMIDI As New MidiFileInfos
+        Dim LectureValide As Boolean = Lecture_Infos_MIDI(PresentationMIDI, MIDIdatas, Compteur)
+        ' On a failed read the method leaves with an empty grid and no markers, and TriggerInit
+        ' stays True. A name of "format incorrect" skips the error report here.
+        If LectureValide = False Then
+            If Not PresentationMIDI.GetNomFichier.ToLower = "format incorrect" Then
+                Erreur_Lecture_Entete_MIDI("Erreur de lecture de l'en-tête MIDI", False)
+                FileName_Enqueteur.Instance.GetFileName(False)
+            End If
+            Exit Sub
+        End If
+        With PresentationMIDI
+            AjoutDgv(.GetAdresseEntete, "", "", .GetHexaEntete, "", "En-tête du fichier", .GetNomFichier)
+            AjoutDgv(.GetKey, "", "", .GetHexaLongueur, "", "Longueur", .GetLongueurEntete & " octets")
+            AjoutDgv(.GetAdresseFormat, "", "", .GetHexaFormat, "", "Format MIDI", .GetMidiFormat & "")
+            AjoutDgv(.GetAdresseNbTracks, "", "", .GetHexaNbTracks, "", "Nombre de pistes", .GetNumberOfTrack & "")
+            AjoutDgv(.GetAdresseDivision, "", "", .GetHexaDivision, "", "Division", .GetDivision & "")
+        End With
+
+        ' Marker 0 spans rows 0 to 4, the five header rows added above. Because its Debut is 0,
+        ' the search in Item_Click always finds at least this marker.
+        beg = New DecalageNavigation
+        beg.SetDebut(0)
+        beg.SetFin(4)
+        beg.SetLabel("En-tête du fichier")
+        ' The list is replaced rather than appended to, so the file header is always entry 0.
+        MarqueursDeNavigation = New Generic.List(Of DecalageNavigation) From {beg}
+
+        For intNtrk = 0 To PresentationMIDI.GetNumberOfTrack - 1 ' pour tous les tracks !!
+            ' Each track is preceded by an empty separator row.
+            AjoutDgv("", "", "", "", "", "", "")
+            DecodageDuTrack(intNtrk)
+        Next
+
+        With MENU_CbTracksNames
+            .Items.Clear()
+            For f = 0 To MarqueursDeNavigation.Count - 1
+                .Items.Add(MarqueursDeNavigation(f).GetLabel)
+            Next
+            ' Items(0) is always the file header label, because marker 0 is added before any
+            ' track.
+            .Text = CStr(.Items(0))
+        End With
+        ResumeLayout()
+        ' Cleared only after the combo is filled, so setting its Text above does not trigger a
+        ' jump.
+        TriggerInit = False
+
+    End Sub
+
+    Private Sub Form1_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
+        ' The height follows the form, leaving 8 pixels of margin.
+        DgvMIDI.Height = Me.ClientSize.Height - 8
+    End Sub
+
+    Private Sub AjoutDgv(sAdresse As String, sHexaTime As String, sTime As String, sEvent As String,
+                         sCh As String, sDescr As String, sValue As String)
+        DgvMIDI.Rows.Add(sAdresse, sHexaTime, sTime, sEvent, sCh, sDescr, sValue)
+    End Sub
+
+    Private Sub InitControles()
+
+        What_Form_Style.Instance.InitControles(Me, components?.Components)
+        What_Form_Style.Instance.InitControles(Me, True, "MIDI_Events")
+
+        Dim myForeColor As Color, myBackColor As Color
+        With DgvMIDI
+            myForeColor = What_Form_Style.Instance.Style_Du_Programme.Texte
+            myBackColor = What_Form_Style.Instance.Style_Du_Programme.Fond
+
+            With .ColumnHeadersDefaultCellStyle
+                .Font = New Font("Microsoft Sans Serif", 9, FontStyle.Bold)
+                .ForeColor = myForeColor
+                .BackColor = myBackColor
+                .SelectionBackColor = myForeColor
+                .SelectionForeColor = myBackColor
+            End With
+
+            With .DefaultCellStyle
+                .Font = New Font("Microsoft Sans Serif", 9, FontStyle.Bold)
+                .ForeColor = myForeColor
+                .BackColor = myBackColor
+                .SelectionBackColor = myForeColor
+                .SelectionForeColor = myBackColor
+            End With
+        End With
+    End Sub
+
+    Public Sub Item_Click(sender As Object, e As EventArgs) Handles MENU_Goto_BegTrack.Click, MENU_Goto_EndTrack.Click, MENU_Goto_NextTrack.Click, MENU_Goto_BegFile.Click, MENU_Goto_NextSysEx.Click
+        ' A count of 1 is only the new-row placeholder, so nothing is loaded.
+        If DgvMIDI.Rows.Count = 1 Then
+            Exit Sub
+        End If
+        Dim k As Integer
+        ' Finds the last marker whose start row is at or above the first visible row, which is the
+        ' section at the top of the view.
+        For k = MarqueursDeNavigation.Count - 1 To 0 Step -1
+            If DgvMIDI.FirstDisplayedScrollingRowIndex >= MarqueursDeNavigation(k).GetDebut Then
+                Exit For
+            End If
+        Next
+        Select Case CType(CType(sender, ToolStripMenuItem).Tag, String)
+            Case CType(MENU_Goto_BegFile.Tag, String)
+                DgvMIDI.FirstDisplayedScrollingRowIndex = 0
+                DgvMIDI.Rows(0).Selected = True
+
+            Case CType(MENU_Goto_BegTrack.Tag, String)
+                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetDebut
+                ' Marker 0 is the file header, whose first row is row 0. Tracks select Debut + 2,
+                ' their first event row.
+                If k = 0 Then
+                    DgvMIDI.Rows(0).Selected = True
+                Else
+                    DgvMIDI.Rows(MarqueursDeNavigation(k).GetDebut + 2).Selected = True
+                End If
+
+            Case CType(MENU_Goto_EndTrack.Tag, String)
+                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetFin
+                DgvMIDI.Rows(MarqueursDeNavigation(k).GetFin).Selected = True
+
+            Case CType(MENU_Goto_NextTrack.Tag, String)
+
+                ' On the last track nothing happens.
+                If k < MarqueursDeNavigation.Count - 1 Then
+
+                    k += 1
+                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetDebut
+                    DgvMIDI.Rows(MarqueursDeNavigation(k).GetDebut + 2).Selected = True
+                Else
+                    Exit Sub
+                End If
+            Case CType(MENU_Goto_NextSysEx.Tag, String)
+                For m = DgvMIDI.FirstDisplayedScrollingRowIndex To DgvMIDI.Rows.Count - 1
+                    If CType(DgvMIDI.Rows(m).Cells(5).Value, String) = "SysEx" Then
+                        DgvMIDI.FirstDisplayedScrollingRowIndex = m
+                    End If
+                Next
+
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Jumps by matching the label. Option Compare Text makes this comparison case-insensitive. It
+    ''' is ignored while TriggerInit is set.
+    ''' </summary>
+    Private Sub MENU_CbTracksNames_SelectedIndexChanged(sender As Object, e As EventArgs) Handles MENU_CbTracksNames.SelectedIndexChanged
+        If TriggerInit = False Then
+            For k = 0 To MarqueursDeNavigation.Count - 1
+                If MarqueursDeNavigation(k).GetLabel = CType(sender, ToolStripComboBox).Text Then
+                    MENU_Goto.HideDropDown()
+                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetDebut
+                    If k = 0 Then
+                        DgvMIDI.Rows(0).Selected = True
+                    Else
+                        DgvMIDI.Rows(MarqueursDeNavigation(k).GetDebut + 2).Selected = True
+                    End If
+                    Exit For
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Adds the track header rows and a navigation marker, then decodes events until
+    ''' Decodage_des_Meta_Evenements returns True. That is the only way out of the loop.
+    ''' </summary>
+    Private Sub DecodageDuTrack(intNtrk As Integer)
+        Dim m_GetDeltaTime As EnteteTrack = NewTrackName()
+        Dim m_GetStandardMIDIevent As New StandardMIDIevent
+        Dim _x1 As Byte = 0
+
+        With m_GetDeltaTime
+            AjoutDgv(.GetAdresse, "", "", .GetHexa, "", "En-tête de piste", .GetTexte)
+            beg = New DecalageNavigation
+            ' AllowUserToAddRows keeps its default, so the last grid row is the new-row
+            ' placeholder and Count - 2 is the header row just added. Navigation selects Debut +
+            ' 2, which skips this row and the length row.
+            beg.SetDebut(DgvMIDI.Rows.Count - 2)
+            beg.SetLabel("Piste " & intNtrk)
+            MarqueursDeNavigation.Add(beg)
+            AjoutDgv(.GetAdresseLongueur, "", "", .GetCode, "", "Longueur", .GetLongueur & " octets")
+        End With
+
+        While True 'pour chacun des Events Midi !
+
+            m_GetStandardMIDIevent = Decodage_du_deltatime()
+
+            _x1 = MIDIdatas(Compteur)
+
+            ' 128 to 239 is a channel status byte and is stepped over here. 255 starts a meta
+            ' event. 240 to 247 starts a SysEx. Any other byte is kept in place as running-status
+            ' data.
+            Select Case _x1
+                Case 128 To 239
+                    Compteur += 1
+                    DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, _x1, False)
+                Case 255
+                    If Decodage_des_Meta_Evenements(m_GetStandardMIDIevent) Then
+                        ' The track's end marker is the last row added, using the same Count - 2
+                        ' rule as its start.
+                        beg.SetFin(DgvMIDI.Rows.Count - 2)
+                        Exit Sub
+                    End If
+                Case 240 To 247
+                    Decodage_des_SysEx(m_GetStandardMIDIevent)
+                Case Else
+                    DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, _x1, True)
+            End Select
+
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Reads the 8-byte chunk header: four tag bytes, then a four-byte length. Compteur must be on
+    ''' the chunk start, and it is left on the first delta time.
+    ''' </summary>
+    Private Function NewTrackName() As EnteteTrack
+        Dim Entete As New EnteteTrack
+        With Entete
+            ' X2 gives at least two hex digits, and the padding to six keeps offsets
+            ' right-aligned.
+            .SetAdresse(Compteur.ToString("X2").PadLeft(6))
+            For i = 0 To 3
+                .SetHexa(.GetHexa & MIDIdatas(Compteur).ToString("X2") & " ")
+                .SetTexte(.GetTexte & Chr(MIDIdatas(Compteur)))
+                Compteur += 1
+            Next
+            .SetAdresseLongueur(Compteur.ToString("X2").PadLeft(6))
+            For j = 0 To 3
+                .SetCode(.GetCode & MIDIdatas(Compteur).ToString("X2") & " ")
+                .GetOctetsLongueur()(j) = MIDIdatas(Compteur)
+                ' The track length is big-endian. Byte j is weighted by 256 ^ (3 - j), so 00 00 01
+                ' 2C gives 300.
+                .SetLongueur(.GetLongueur + CInt(256 ^ (3 - j) * MIDIdatas(Compteur)))
+                Compteur += 1
+            Next
+        End With
+        Return Entete
+    End Function
+
+    ''' <summary>
+    ''' Reads a variable-length delta time. Each byte gives 7 bits and a set high bit means another
+    ''' byte follows, so 81 48 gives 1 * 128 + 72 = 200. The loop stops only at a byte whose high
+    ''' bit is clear. Compteur is left on the status byte.
+    ''' </summary>
+    Private Function Decodage_du_deltatime() As StandardMIDIevent
+        Dim DeltaTime As New StandardMIDIevent
+        With DeltaTime
+            .SetPosition(CUInt(Compteur))
+            Dim _x5 As Byte
+            Do
+                _x5 = MIDIdatas(Compteur)
+                .SetValeur(CUInt(.GetValeur * 128 + (_x5 And 127)))
+                .GetOctets()(.GetNbOctets) = _x5
+                .SetHexa(.GetHexa & _x5.ToString("X2") & " ")
+                Compteur += 1
+                .SetNbOctets(CByte(.GetNbOctets + 1))
+            Loop While (_x5 And 128) <> 0
+        End With
+        Return DeltaTime
+    End Function
+
+    ''' <summary>
+    ''' Compteur is past any status byte on entry, so sAdresse is the offset of the first data byte.
+    ''' </summary>
+    Private Sub DecodageDesEvenementsMIDI(ByVal CInfo As StandardMIDIevent, ByVal Statut As Byte, ByVal RunningStatus As Boolean)
+        Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
+        Dim sTime, sEvent, sCh As String
+        sTime = CInfo.GetValeur().ToString()
+        ' A leading "*" marks an event decoded under running status.
+        sEvent = If(RunningStatus, "*", " ") & Statut.ToString("X2") & " "
+        ' The low nibble is shown as channel 1 to 16, so 93 gives 4.
+        sCh = ((Statut And 15) + 1) & ""
+
+        Select Case Statut
+            Case 128 To 143 ' Note Off
+                Dim note As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & note.ToString("X2") & " "
+                Compteur += 1
+                Dim velocite As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & velocite.ToString("X2") & " "
+                Compteur += 1
+                ' note Mod 12 picks the name and Int(note / 12) the octave, so 60 gives "C5".
+                Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(MouseDirection, note Mod 12) & Int(note / 12) & ")").PadRight(5)
+                sValue = sValue & " Vélocité " & velocite
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Note Off", sValue)
+
+            Case 144 To 159 ' Note On
+                Dim note As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & note.ToString("X2") & " "
+                Compteur += 1
+                Dim velocite As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & velocite.ToString("X2") & " "
+                Compteur += 1
+                Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(MouseDirection, note Mod 12) & Int(note / 12) & ")").PadRight(5)
+                ' A Note On with velocity 0 acts as a Note Off and is labelled that way.
+                sValue = sValue & " Vélocité " & velocite.ToString().PadRight(4) & If(velocite = 0, "(Note Off)", "")
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Note On", sValue)
+
+            Case 160 To 175 ' Aftertouch polyphonique
+                Dim note As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & note.ToString("X2") & " "
+                Compteur += 1
+                Dim pression As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & pression.ToString("X2") & " "
+                Compteur += 1
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Aftertouch polyphonique", NomsDesNotes(MouseDirection, note Mod 12) & " " & Int(note / 12) & " : " & pression)
+
+            Case 176 To 191 ' Control Change
+                Dim controleur As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & controleur.ToString("X2") & " "
+                Compteur += 1
+                Dim valeur As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & valeur.ToString("X2") & " "
+                Compteur += 1
+                Dim sValue As String = controleur & " - " & TablesMIDI.ControllerNames(controleur) & " = " & valeur
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Control Change", sValue)
+
+            Case 192 To 207 ' Program Change
+                Dim programme As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & programme.ToString("X2") & " "
+                Compteur += 1
+                Dim sValue As String = programme & " - " & TablesMIDI.Instruments(programme)
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Program Change", sValue)
+
+            Case 208 To 223 ' Channel Pressure
+                Dim pression As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & pression.ToString("X2") & " "
+                Compteur += 1
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Channel Pressure", CStr(pression))
+
+            Case 224 To 239 ' Pitch Bend
+                Dim lsb As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & lsb.ToString("X2") & " "
+                Compteur += 1
+                Dim msb As Byte = MIDIdatas(Compteur)
+                sEvent = sEvent & msb.ToString("X2") & " "
+                Compteur += 1
+                ' The two 7-bit bytes are shown raw. Combined as msb * 128 + lsb, 00 40 is 8192,
+                ' the centre.
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Pitch Bend", lsb & " " & msb)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Compteur is on the status byte. Each case steps past the status byte and its data bytes.
+    ''' </summary>
+    Private Sub Decodage_des_SysEx(ByVal CInfo As StandardMIDIevent)
+        Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
+        Dim sTime As String = CInfo.GetValeur & ""
+        Dim _x4 As Byte = MIDIdatas(Compteur)
+        Dim sEvent As String = _x4.ToString("X2") & " "
+        Compteur += 1
+        Dim sDescr As String = ""
+
+        Select Case _x4
+            Case &HF0 ' SYSEX n'importe lequel
+                sDescr = "SysEx"
+                ' Copies bytes up to and including the first F7. Input without an F7 reads past
+                ' the end of the array and throws.
+                Do
+                    sEvent = sEvent & MIDIdatas(Compteur).ToString("X2") & " "
+                    Compteur += 1
+                Loop While MIDIdatas(Compteur - 1) <> MIDIDUMPDATA
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HF1
+                sDescr = "MTC Quarter Frame"
+                Dim sOctet As String = MIDIdatas(Compteur).ToString("X2") & " "
+                sEvent &= sOctet
+                Compteur += 1
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, sOctet)
+
+            Case &HF2 ' 2 octets
+                sDescr = "Song Position Pointer"
+                Dim sLSB As String = MIDIdatas(Compteur).ToString("X2") & " "
+                sEvent &= sLSB
+                Compteur += 1
+                Dim sMSB As String = MIDIdatas(Compteur).ToString("X2") & " "
+                sEvent &= sMSB
+                Compteur += 1
+                ' The value column shows MSB first, the reverse of byte order.
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, sMSB & " / " & sLSB)
+
+            Case &HF3 ' 1 octet
+                sDescr = "Song Select"
+                Dim sOctet As String = MIDIdatas(Compteur).ToString("X2") & " "
+                sEvent &= sOctet
+                Compteur += 1
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, sOctet)
+
+            Case &HF4
+                sDescr = "Non défini"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HF5
+                sDescr = "Non défini"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HF6
+                sDescr = "Tune Request"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            ' The byte is consumed but no row is added.
+            Case &HF7
+                sDescr = "Fin de SysEx"
+
+            Case &HF8
+                sDescr = "Timing Clock"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HF9
+                sDescr = "Non défini"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HFA
+                sDescr = "Start"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HFB
+                sDescr = "Continue"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HFC
+                sDescr = "Stop"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HFD
+                sDescr = "Non défini"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HFE
+                sDescr = "Active Sensing"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+            Case &HFF
+                sDescr = "Reset"
+                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+
+        End Select
+    End Sub
+
+End Class
+End Namespace

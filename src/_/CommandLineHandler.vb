@@ -1,0 +1,31 @@
+Option Compare Text
+
+Namespace 짗
+Module CommandLineHandler
+    Public Sub HandleArguments()
+
+        '  Voir s'il y a un argument 
+        Dim args As String() = System.Environment.GetCommandLineArgs
+
+        '  Ne prend en compte que les arguments et non pas le path
+        If System.Environment.GetCommandLineArgs.Length = 2 Then
+
+            ' 2e paramètre seulement
+            If Not System.String.IsNullOrEmpty(args(1).Trim) Then
+                ' Option Compare Text makes this comparison case-insensitive. Exactly one argument
+                ' is accepted, counting the executable path as the first.
+                If args(1).Trim.ToLower = Localization.StringTable.짙짻() Then
+                    쨓.짗(Localization.StringTable.짓(), True)
+                    쨓.짗(Localization.StringTable.쨻(), True)
+
+                    쨓.SettingsStore.짗(짳.짗.쨈)
+
+                    ' Blocks until the dialog closes.
+                    Call 째.쨯.쨯().ShowDialog()
+                End If
+            End If
+
+        End If
+    End Sub
+End Module
+End Namespace
