@@ -21,7 +21,7 @@ Public Class FrmSliceConfig
 
         For i As Integer = 0 To 15
             ' Every eighth entry names a category: 16 categories of 8 cover entries 0 to 127.
-            Me.CbCategory.Items.Add(MidiNames.NoteNames.Item(i * 8))
+            Me.CbCategory.Items.Add(EvvoBex.MidiPorts.NoteNames.Item(i * 8))
         Next
 
         Me.listedControls = New List(Of Integer)
@@ -29,11 +29,11 @@ Public Class FrmSliceConfig
         list.BeginUpdate()
         Me.LstControls.Items.Clear()
 
-        For i As Integer = 0 To MidiNames.ControllerNames.Count - 1
+        For i As Integer = 0 To EvvoBex.MidiPorts.ControllerNames.Count - 1
             If Me.excludedControls.IndexOf(CByte(i)) = -1 Then
                 ' The number is padded to three characters because OK reads the controller number
                 ' back from the first three characters of the item.
-                Me.LstControls.Items.Add(i.ToString().PadLeft(3) + If(Not MidiNames.ControllerNames(i).Contains(StringTable.쨯짦), StringTable.쨈쨴 + MidiNames.ControllerNames(i), String.Empty))
+                Me.LstControls.Items.Add(i.ToString().PadLeft(3) + If(Not EvvoBex.MidiPorts.ControllerNames(i).Contains(StringTable.쨯짦), StringTable.쨈쨴 + EvvoBex.MidiPorts.ControllerNames(i), String.Empty))
                 Me.listedControls.Add(i)
             End If
         Next
@@ -43,17 +43,17 @@ Public Class FrmSliceConfig
     Private Sub FrmSliceConfig_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.ApplyLanguage()
         Me.ApplyTheme()
-        Dim config As SliceConfig_Class = SliceState.SliceConfig
-        Me.CbCategory.Text = MidiNames.NoteNames.Item(config.Patch)
+        Dim config As SliceConfig_Class = 짗.짠.SliceConfig
+        Me.CbCategory.Text = EvvoBex.MidiPorts.NoteNames.Item(config.Patch)
         Me.CbInstrument.Items.Clear()
 
         For i As Integer = 0 To 7
             ' A category's position in NoteNames is also its first instrument, so the category at
             ' 24 lists instruments 24 to 31.
-            Me.CbInstrument.Items.Add(MidiNames.Instruments.Item(MidiNames.NoteNames.IndexOf(Me.CbCategory.Text) + i))
+            Me.CbInstrument.Items.Add(EvvoBex.MidiPorts.Instruments.Item(EvvoBex.MidiPorts.NoteNames.IndexOf(Me.CbCategory.Text) + i))
         Next
 
-        Me.CbInstrument.Text = MidiNames.Instruments.Item(config.Patch)
+        Me.CbInstrument.Text = EvvoBex.MidiPorts.Instruments.Item(config.Patch)
         ' The boxes mean "filter", the inverse of the stored enabled flags.
         Me.ChkPitchBendFilter.Checked = Not config.PitchWheelEnabled
         Me.ChkPolyAfterTouch.Checked = Not config.PolyAfterTouchEnabled
@@ -72,15 +72,15 @@ Public Class FrmSliceConfig
 
     Private Sub ApplyLanguage()
         ' Channel is stored 0-based and shown 1-based.
-        Me.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짟, StringTable.쨋짩) + CStr(SliceState.SliceConfig.Channel + 1)
-        Me.LblCategory.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짰, StringTable.쨋짫)
-        Me.GbFiltres.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짡, StringTable.쨋쨊)
-        Me.GbCommands.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짷, StringTable.쨋쨽)
-        Me.GbControls.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짔, StringTable.쨋짽)
-        Me.BtnAll.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짢, StringTable.쨋쨿)
-        Me.BtnNone.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨚, StringTable.쨋짛)
-        Me.BtnOK.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨙, StringTable.쨮)
-        Me.BtnCancel.Text = If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨢쨣, StringTable.쨢쨂)
+        Me.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짟, StringTable.쨋짩) + CStr(짗.짠.SliceConfig.Channel + 1)
+        Me.LblCategory.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짰, StringTable.쨋짫)
+        Me.GbFiltres.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짡, StringTable.쨋쨊)
+        Me.GbCommands.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짷, StringTable.쨋쨽)
+        Me.GbControls.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짔, StringTable.쨋짽)
+        Me.BtnAll.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짢, StringTable.쨋쨿)
+        Me.BtnNone.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨚, StringTable.쨋짛)
+        Me.BtnOK.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨙, StringTable.쨮)
+        Me.BtnCancel.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨢쨣, StringTable.쨢쨂)
     End Sub
 
     Private Sub ApplyTheme()
@@ -92,7 +92,7 @@ Public Class FrmSliceConfig
         Me.CbInstrument.Items.Clear()
 
         For i As Integer = 0 To 7
-            Me.CbInstrument.Items.Add(MidiNames.Instruments.Item(MidiNames.NoteNames.IndexOf(Me.CbCategory.Text) + i))
+            Me.CbInstrument.Items.Add(EvvoBex.MidiPorts.Instruments.Item(EvvoBex.MidiPorts.NoteNames.IndexOf(Me.CbCategory.Text) + i))
         Next
 
         Me.CbInstrument.Text = CStr(Me.CbInstrument.Items(0))
@@ -108,8 +108,8 @@ Public Class FrmSliceConfig
     Private Sub BtnOKCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnCancel.Click, BtnOK.Click
         ' Cancel leaves the stored config untouched.
         If DirectCast(sender, Button).Name = Me.BtnOK.Name Then
-            Dim config As SliceConfig_Class = SliceState.SliceConfig
-            config.Patch = MidiNames.Instruments.IndexOf(Me.CbInstrument.Text)
+            Dim config As SliceConfig_Class = 짗.짠.SliceConfig
+            config.Patch = EvvoBex.MidiPorts.Instruments.IndexOf(Me.CbInstrument.Text)
             config.PitchWheelEnabled = Not Me.ChkPitchBendFilter.Checked
             config.PolyAfterTouchEnabled = Not Me.ChkPolyAfterTouch.Checked
             config.AfterTouchEnabled = Not Me.ChkAfterTouch.Checked
@@ -122,7 +122,7 @@ Public Class FrmSliceConfig
 
             If Me.LstControls.SelectedIndices.Count > 0 Then
                 For Each index As Integer In Me.LstControls.SelectedIndices
-                    Dim controlNumber As Integer = CInt(Globals.LeftOf(Me.LstControls.Items(index).ToString, 3))
+                    Dim controlNumber As Integer = CInt(짗.Globals.LeftPart(Me.LstControls.Items(index).ToString, 3))
                     config.EnabledControl(controlNumber) = False
                 Next
             End If

@@ -22,8 +22,8 @@ Partial Public Class FrmView_MIDI_Events
     Private ReadOnly Tonalites(1, 15) As String
 
     ' Nouvelle structure pour suivre les endroits intéressants du fichier MIDI pour une navigation plus facile
-    Private MarqueursDeNavigation As New Generic.List(Of DecalageNavigation)
-    Private beg As DecalageNavigation ' Marqueur de navigation en cours de construction
+    Private MarqueursDeNavigation As New Generic.List(Of 짗.짠.NoteEntry)
+    Private beg As 짗.짠.NoteEntry ' Marqueur de navigation en cours de construction
     ''' <summary>
     ''' End-of-SysEx byte that closes an F0 block.
     ''' </summary>
@@ -123,7 +123,7 @@ Partial Public Class FrmView_MIDI_Events
         Tonalites(1, 15) = "Abm"
 
         Text = "Evénements MIDI"
-        Me.Icon = Ressources.IconeApplication()
+        Me.Icon = My.Resources.Icon
     End Sub
 
     Private Sub FrmView_MIDI_Events_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -134,13 +134,13 @@ Partial Public Class FrmView_MIDI_Events
 
         InitControles()
 
-        Text = "Evénements MIDI - " & StatusText
+        Text = "Evénements MIDI - " & 짗.짠.StatusText
 
         ' StatusText is used as the path of the file to read.
-        fi = My.Computer.FileSystem.GetFileInfo(StatusText)
+        fi = My.Computer.FileSystem.GetFileInfo(짗.짠.StatusText)
 
         ReDim MIDIdatas(CInt(fi.Length + 1000))
-        MIDIdatas = My.Computer.FileSystem.ReadAllBytes(StatusText)
+        MIDIdatas = My.Computer.FileSystem.ReadAllBytes(짗.짠.StatusText)
 
         Compteur = 0
         DgvMIDI.Rows.Clear()
@@ -148,35 +148,35 @@ Partial Public Class FrmView_MIDI_Events
         ' Processes pending window messages so the cleared grid is drawn before decoding begins.
         Application.DoEvents()
 
-        Dim PresentationMIDI As New MidiFileInfos
-        Dim LectureValide As Boolean = Lecture_Infos_MIDI(PresentationMIDI, MIDIdatas, Compteur)
+        Dim PresentationMIDI As New 짗.짠.HeaderChunk
+        Dim LectureValide As Boolean = 짗.짠.ReadHeaderChunk(PresentationMIDI, MIDIdatas, Compteur)
         ' On a failed read the method leaves with an empty grid and no markers, and TriggerInit
         ' stays True. A name of "format incorrect" skips the error report here.
         If LectureValide = False Then
-            If Not PresentationMIDI.GetNomFichier.ToLower = "format incorrect" Then
+            If Not PresentationMIDI.IdText.ToLower = "format incorrect" Then
                 Erreur_Lecture_Entete_MIDI("Erreur de lecture de l'en-tête MIDI", False)
                 FileName_Enqueteur.Instance.GetFileName(False)
             End If
             Exit Sub
         End If
         With PresentationMIDI
-            AjoutDgv(.GetAdresseEntete, "", "", .GetHexaEntete, "", "En-tête du fichier", .GetNomFichier)
-            AjoutDgv(.GetKey, "", "", .GetHexaLongueur, "", "Longueur", .GetLongueurEntete & " octets")
-            AjoutDgv(.GetAdresseFormat, "", "", .GetHexaFormat, "", "Format MIDI", .GetMidiFormat & "")
-            AjoutDgv(.GetAdresseNbTracks, "", "", .GetHexaNbTracks, "", "Nombre de pistes", .GetNumberOfTrack & "")
-            AjoutDgv(.GetAdresseDivision, "", "", .GetHexaDivision, "", "Division", .GetDivision & "")
+            AjoutDgv(.Title, "", "", .IdHex, "", "En-tête du fichier", .IdText)
+            AjoutDgv(.Key, "", "", .LengthHex, "", "Longueur", .Length & " octets")
+            AjoutDgv(.FormatOffset, "", "", .FormatHex, "", "Format MIDI", .Format & "")
+            AjoutDgv(.TrackCountOffset, "", "", .TrackCountHex, "", "Nombre de pistes", .TrackCount & "")
+            AjoutDgv(.DivisionOffset, "", "", .DivisionHex, "", "Division", .Division & "")
         End With
 
         ' Marker 0 spans rows 0 to 4, the five header rows added above. Because its Debut is 0,
         ' the search in Item_Click always finds at least this marker.
-        beg = New DecalageNavigation
-        beg.SetDebut(0)
-        beg.SetFin(4)
-        beg.SetLabel("En-tête du fichier")
+        beg = New 짗.짠.NoteEntry
+        beg.Note = 0
+        beg.Velocity = 4
+        beg.Label = "En-tête du fichier"
         ' The list is replaced rather than appended to, so the file header is always entry 0.
-        MarqueursDeNavigation = New Generic.List(Of DecalageNavigation) From {beg}
+        MarqueursDeNavigation = New Generic.List(Of 짗.짠.NoteEntry) From {beg}
 
-        For intNtrk = 0 To PresentationMIDI.GetNumberOfTrack - 1 ' pour tous les tracks !!
+        For intNtrk = 0 To PresentationMIDI.TrackCount - 1 ' pour tous les tracks !!
             ' Each track is preceded by an empty separator row.
             AjoutDgv("", "", "", "", "", "", "")
             DecodageDuTrack(intNtrk)
@@ -185,7 +185,7 @@ Partial Public Class FrmView_MIDI_Events
         With MENU_CbTracksNames
             .Items.Clear()
             For f = 0 To MarqueursDeNavigation.Count - 1
-                .Items.Add(MarqueursDeNavigation(f).GetLabel)
+                .Items.Add(MarqueursDeNavigation(f).Label)
             Next
             ' Items(0) is always the file header label, because marker 0 is added before any
             ' track.
@@ -210,13 +210,13 @@ Partial Public Class FrmView_MIDI_Events
 
     Private Sub InitControles()
 
-        What_Form_Style.Instance.InitControles(Me, components?.Components)
-        What_Form_Style.Instance.InitControles(Me, True, "MIDI_Events")
+        Styles.Instance.Apply(Me, components?.Components)
+        Styles.Instance.Apply(Me, True, "MIDI_Events")
 
         Dim myForeColor As Color, myBackColor As Color
         With DgvMIDI
-            myForeColor = What_Form_Style.Instance.Style_Du_Programme.Texte
-            myBackColor = What_Form_Style.Instance.Style_Du_Programme.Fond
+            myForeColor = Styles.Instance.Style_Du_Programme.Texte
+            myBackColor = Styles.Instance.Style_Du_Programme.Fond
 
             With .ColumnHeadersDefaultCellStyle
                 .Font = New Font("Microsoft Sans Serif", 9, FontStyle.Bold)
@@ -245,7 +245,7 @@ Partial Public Class FrmView_MIDI_Events
         ' Finds the last marker whose start row is at or above the first visible row, which is the
         ' section at the top of the view.
         For k = MarqueursDeNavigation.Count - 1 To 0 Step -1
-            If DgvMIDI.FirstDisplayedScrollingRowIndex >= MarqueursDeNavigation(k).GetDebut Then
+            If DgvMIDI.FirstDisplayedScrollingRowIndex >= MarqueursDeNavigation(k).Note Then
                 Exit For
             End If
         Next
@@ -255,18 +255,18 @@ Partial Public Class FrmView_MIDI_Events
                 DgvMIDI.Rows(0).Selected = True
 
             Case CType(MENU_Goto_BegTrack.Tag, String)
-                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetDebut
+                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Note
                 ' Marker 0 is the file header, whose first row is row 0. Tracks select Debut + 2,
                 ' their first event row.
                 If k = 0 Then
                     DgvMIDI.Rows(0).Selected = True
                 Else
-                    DgvMIDI.Rows(MarqueursDeNavigation(k).GetDebut + 2).Selected = True
+                    DgvMIDI.Rows(MarqueursDeNavigation(k).Note + 2).Selected = True
                 End If
 
             Case CType(MENU_Goto_EndTrack.Tag, String)
-                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetFin
-                DgvMIDI.Rows(MarqueursDeNavigation(k).GetFin).Selected = True
+                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Velocity
+                DgvMIDI.Rows(MarqueursDeNavigation(k).Velocity).Selected = True
 
             Case CType(MENU_Goto_NextTrack.Tag, String)
 
@@ -274,8 +274,8 @@ Partial Public Class FrmView_MIDI_Events
                 If k < MarqueursDeNavigation.Count - 1 Then
 
                     k += 1
-                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetDebut
-                    DgvMIDI.Rows(MarqueursDeNavigation(k).GetDebut + 2).Selected = True
+                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Note
+                    DgvMIDI.Rows(MarqueursDeNavigation(k).Note + 2).Selected = True
                 Else
                     Exit Sub
                 End If
@@ -296,13 +296,13 @@ Partial Public Class FrmView_MIDI_Events
     Private Sub MENU_CbTracksNames_SelectedIndexChanged(sender As Object, e As EventArgs) Handles MENU_CbTracksNames.SelectedIndexChanged
         If TriggerInit = False Then
             For k = 0 To MarqueursDeNavigation.Count - 1
-                If MarqueursDeNavigation(k).GetLabel = CType(sender, ToolStripComboBox).Text Then
+                If MarqueursDeNavigation(k).Label = CType(sender, ToolStripComboBox).Text Then
                     MENU_Goto.HideDropDown()
-                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).GetDebut
+                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Note
                     If k = 0 Then
                         DgvMIDI.Rows(0).Selected = True
                     Else
-                        DgvMIDI.Rows(MarqueursDeNavigation(k).GetDebut + 2).Selected = True
+                        DgvMIDI.Rows(MarqueursDeNavigation(k).Note + 2).Selected = True
                     End If
                     Exit For
                 End If
@@ -315,20 +315,21 @@ Partial Public Class FrmView_MIDI_Events
     ''' Decodage_des_Meta_Evenements returns True. That is the only way out of the loop.
     ''' </summary>
     Private Sub DecodageDuTrack(intNtrk As Integer)
-        Dim m_GetDeltaTime As EnteteTrack = NewTrackName()
-        Dim m_GetStandardMIDIevent As New StandardMIDIevent
+        Dim m_GetDeltaTime As 짗.짠.TrackChunk = NewTrackName()
+        Dim m_GetStandardMIDIevent As New 짗.짠.MidiEventEntry
         Dim _x1 As Byte = 0
+        Dim statutCourant As Byte = 0
 
         With m_GetDeltaTime
-            AjoutDgv(.GetAdresse, "", "", .GetHexa, "", "En-tête de piste", .GetTexte)
-            beg = New DecalageNavigation
+            AjoutDgv(.Title, "", "", .IdHex, "", "En-tête de piste", .IdText)
+            beg = New 짗.짠.NoteEntry
             ' AllowUserToAddRows keeps its default, so the last grid row is the new-row
             ' placeholder and Count - 2 is the header row just added. Navigation selects Debut +
             ' 2, which skips this row and the length row.
-            beg.SetDebut(DgvMIDI.Rows.Count - 2)
-            beg.SetLabel("Piste " & intNtrk)
+            beg.Note = DgvMIDI.Rows.Count - 2
+            beg.Label = "Piste " & intNtrk
             MarqueursDeNavigation.Add(beg)
-            AjoutDgv(.GetAdresseLongueur, "", "", .GetCode, "", "Longueur", .GetLongueur & " octets")
+            AjoutDgv(.Offset, "", "", .Code, "", "Longueur", .Length & " octets")
         End With
 
         While True 'pour chacun des Events Midi !
@@ -343,18 +344,19 @@ Partial Public Class FrmView_MIDI_Events
             Select Case _x1
                 Case 128 To 239
                     Compteur += 1
+                    statutCourant = _x1
                     DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, _x1, False)
                 Case 255
                     If Decodage_des_Meta_Evenements(m_GetStandardMIDIevent) Then
                         ' The track's end marker is the last row added, using the same Count - 2
                         ' rule as its start.
-                        beg.SetFin(DgvMIDI.Rows.Count - 2)
+                        beg.Velocity = DgvMIDI.Rows.Count - 2
                         Exit Sub
                     End If
                 Case 240 To 247
                     Decodage_des_SysEx(m_GetStandardMIDIevent)
                 Case Else
-                    DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, _x1, True)
+                    DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, statutCourant, True)
             End Select
 
         End While
@@ -364,24 +366,24 @@ Partial Public Class FrmView_MIDI_Events
     ''' Reads the 8-byte chunk header: four tag bytes, then a four-byte length. Compteur must be on
     ''' the chunk start, and it is left on the first delta time.
     ''' </summary>
-    Private Function NewTrackName() As EnteteTrack
-        Dim Entete As New EnteteTrack
+    Private Function NewTrackName() As 짗.짠.TrackChunk
+        Dim Entete As New 짗.짠.TrackChunk
         With Entete
             ' X2 gives at least two hex digits, and the padding to six keeps offsets
             ' right-aligned.
-            .SetAdresse(Compteur.ToString("X2").PadLeft(6))
+            .Title = Compteur.ToString("X2").PadLeft(6)
             For i = 0 To 3
-                .SetHexa(.GetHexa & MIDIdatas(Compteur).ToString("X2") & " ")
-                .SetTexte(.GetTexte & Chr(MIDIdatas(Compteur)))
+                .IdHex = .IdHex & MIDIdatas(Compteur).ToString("X2") & " "
+                .IdText = .IdText & Chr(MIDIdatas(Compteur))
                 Compteur += 1
             Next
-            .SetAdresseLongueur(Compteur.ToString("X2").PadLeft(6))
+            .Offset = Compteur.ToString("X2").PadLeft(6)
             For j = 0 To 3
-                .SetCode(.GetCode & MIDIdatas(Compteur).ToString("X2") & " ")
-                .GetOctetsLongueur()(j) = MIDIdatas(Compteur)
+                .Code = .Code & MIDIdatas(Compteur).ToString("X2") & " "
+                .LengthBytes(j) = MIDIdatas(Compteur)
                 ' The track length is big-endian. Byte j is weighted by 256 ^ (3 - j), so 00 00 01
                 ' 2C gives 300.
-                .SetLongueur(.GetLongueur + CInt(256 ^ (3 - j) * MIDIdatas(Compteur)))
+                .Length = .Length + CInt(256 ^ (3 - j) * MIDIdatas(Compteur))
                 Compteur += 1
             Next
         End With
@@ -393,18 +395,18 @@ Partial Public Class FrmView_MIDI_Events
     ''' byte follows, so 81 48 gives 1 * 128 + 72 = 200. The loop stops only at a byte whose high
     ''' bit is clear. Compteur is left on the status byte.
     ''' </summary>
-    Private Function Decodage_du_deltatime() As StandardMIDIevent
-        Dim DeltaTime As New StandardMIDIevent
+    Private Function Decodage_du_deltatime() As 짗.짠.MidiEventEntry
+        Dim DeltaTime As New 짗.짠.MidiEventEntry
         With DeltaTime
-            .SetPosition(CUInt(Compteur))
+            .Position = CUInt(Compteur)
             Dim _x5 As Byte
             Do
                 _x5 = MIDIdatas(Compteur)
-                .SetValeur(CUInt(.GetValeur * 128 + (_x5 And 127)))
-                .GetOctets()(.GetNbOctets) = _x5
-                .SetHexa(.GetHexa & _x5.ToString("X2") & " ")
+                .DeltaTime = CUInt(.DeltaTime * 128 + (_x5 And 127))
+                .Data(.Status) = _x5
+                .Text = .Text & _x5.ToString("X2") & " "
                 Compteur += 1
-                .SetNbOctets(CByte(.GetNbOctets + 1))
+                .Status = CByte(.Status + 1)
             Loop While (_x5 And 128) <> 0
         End With
         Return DeltaTime
@@ -413,10 +415,10 @@ Partial Public Class FrmView_MIDI_Events
     ''' <summary>
     ''' Compteur is past any status byte on entry, so sAdresse is the offset of the first data byte.
     ''' </summary>
-    Private Sub DecodageDesEvenementsMIDI(ByVal CInfo As StandardMIDIevent, ByVal Statut As Byte, ByVal RunningStatus As Boolean)
+    Private Sub DecodageDesEvenementsMIDI(ByVal CInfo As 짗.짠.MidiEventEntry, ByVal Statut As Byte, ByVal RunningStatus As Boolean)
         Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
         Dim sTime, sEvent, sCh As String
-        sTime = CInfo.GetValeur().ToString()
+        sTime = CInfo.DeltaTime.ToString()
         ' A leading "*" marks an event decoded under running status.
         sEvent = If(RunningStatus, "*", " ") & Statut.ToString("X2") & " "
         ' The low nibble is shown as channel 1 to 16, so 93 gives 4.
@@ -433,7 +435,7 @@ Partial Public Class FrmView_MIDI_Events
                 ' note Mod 12 picks the name and Int(note / 12) the octave, so 60 gives "C5".
                 Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(MouseDirection, note Mod 12) & Int(note / 12) & ")").PadRight(5)
                 sValue = sValue & " Vélocité " & velocite
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Note Off", sValue)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Note Off", sValue)
 
             Case 144 To 159 ' Note On
                 Dim note As Byte = MIDIdatas(Compteur)
@@ -445,7 +447,7 @@ Partial Public Class FrmView_MIDI_Events
                 Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(MouseDirection, note Mod 12) & Int(note / 12) & ")").PadRight(5)
                 ' A Note On with velocity 0 acts as a Note Off and is labelled that way.
                 sValue = sValue & " Vélocité " & velocite.ToString().PadRight(4) & If(velocite = 0, "(Note Off)", "")
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Note On", sValue)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Note On", sValue)
 
             Case 160 To 175 ' Aftertouch polyphonique
                 Dim note As Byte = MIDIdatas(Compteur)
@@ -454,7 +456,7 @@ Partial Public Class FrmView_MIDI_Events
                 Dim pression As Byte = MIDIdatas(Compteur)
                 sEvent = sEvent & pression.ToString("X2") & " "
                 Compteur += 1
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Aftertouch polyphonique", NomsDesNotes(MouseDirection, note Mod 12) & " " & Int(note / 12) & " : " & pression)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Aftertouch polyphonique", NomsDesNotes(MouseDirection, note Mod 12) & " " & Int(note / 12) & " : " & pression)
 
             Case 176 To 191 ' Control Change
                 Dim controleur As Byte = MIDIdatas(Compteur)
@@ -463,21 +465,21 @@ Partial Public Class FrmView_MIDI_Events
                 Dim valeur As Byte = MIDIdatas(Compteur)
                 sEvent = sEvent & valeur.ToString("X2") & " "
                 Compteur += 1
-                Dim sValue As String = controleur & " - " & TablesMIDI.ControllerNames(controleur) & " = " & valeur
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Control Change", sValue)
+                Dim sValue As String = controleur & " - " & EvvoBex.MidiPorts.ControllerNames(controleur) & " = " & valeur
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Control Change", sValue)
 
             Case 192 To 207 ' Program Change
                 Dim programme As Byte = MIDIdatas(Compteur)
                 sEvent = sEvent & programme.ToString("X2") & " "
                 Compteur += 1
-                Dim sValue As String = programme & " - " & TablesMIDI.Instruments(programme)
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Program Change", sValue)
+                Dim sValue As String = programme & " - " & EvvoBex.MidiPorts.Instruments(programme)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Program Change", sValue)
 
             Case 208 To 223 ' Channel Pressure
                 Dim pression As Byte = MIDIdatas(Compteur)
                 sEvent = sEvent & pression.ToString("X2") & " "
                 Compteur += 1
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Channel Pressure", CStr(pression))
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Channel Pressure", CStr(pression))
 
             Case 224 To 239 ' Pitch Bend
                 Dim lsb As Byte = MIDIdatas(Compteur)
@@ -488,16 +490,16 @@ Partial Public Class FrmView_MIDI_Events
                 Compteur += 1
                 ' The two 7-bit bytes are shown raw. Combined as msb * 128 + lsb, 00 40 is 8192,
                 ' the centre.
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, sCh, "Pitch Bend", lsb & " " & msb)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Pitch Bend", lsb & " " & msb)
         End Select
     End Sub
 
     ''' <summary>
     ''' Compteur is on the status byte. Each case steps past the status byte and its data bytes.
     ''' </summary>
-    Private Sub Decodage_des_SysEx(ByVal CInfo As StandardMIDIevent)
+    Private Sub Decodage_des_SysEx(ByVal CInfo As 짗.짠.MidiEventEntry)
         Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
-        Dim sTime As String = CInfo.GetValeur & ""
+        Dim sTime As String = CInfo.DeltaTime & ""
         Dim _x4 As Byte = MIDIdatas(Compteur)
         Dim sEvent As String = _x4.ToString("X2") & " "
         Compteur += 1
@@ -512,14 +514,14 @@ Partial Public Class FrmView_MIDI_Events
                     sEvent = sEvent & MIDIdatas(Compteur).ToString("X2") & " "
                     Compteur += 1
                 Loop While MIDIdatas(Compteur - 1) <> MIDIDUMPDATA
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HF1
                 sDescr = "MTC Quarter Frame"
                 Dim sOctet As String = MIDIdatas(Compteur).ToString("X2") & " "
                 sEvent &= sOctet
                 Compteur += 1
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, sOctet)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, sOctet)
 
             Case &HF2 ' 2 octets
                 sDescr = "Song Position Pointer"
@@ -530,26 +532,26 @@ Partial Public Class FrmView_MIDI_Events
                 sEvent &= sMSB
                 Compteur += 1
                 ' The value column shows MSB first, the reverse of byte order.
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, sMSB & " / " & sLSB)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, sMSB & " / " & sLSB)
 
             Case &HF3 ' 1 octet
                 sDescr = "Song Select"
                 Dim sOctet As String = MIDIdatas(Compteur).ToString("X2") & " "
                 sEvent &= sOctet
                 Compteur += 1
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, sOctet)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, sOctet)
 
             Case &HF4
                 sDescr = "Non défini"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HF5
                 sDescr = "Non défini"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HF6
                 sDescr = "Tune Request"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             ' The byte is consumed but no row is added.
             Case &HF7
@@ -557,38 +559,130 @@ Partial Public Class FrmView_MIDI_Events
 
             Case &HF8
                 sDescr = "Timing Clock"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HF9
                 sDescr = "Non défini"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HFA
                 sDescr = "Start"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HFB
                 sDescr = "Continue"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HFC
                 sDescr = "Stop"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HFD
                 sDescr = "Non défini"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HFE
                 sDescr = "Active Sensing"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HFF
                 sDescr = "Reset"
-                AjoutDgv(sAdresse, CInfo.GetHexa, sTime, sEvent, "", sDescr, "")
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
         End Select
     End Sub
 
+    ''' <summary>
+    ''' Compteur est sur l'octet FF. Consomme FF, le type, la longueur (quantité variable, comme le
+    ''' delta time) et les données, ajoute une ligne, et renvoie True seulement pour la fin de piste.
+    ''' </summary>
+    Private Function Decodage_des_Meta_Evenements(ByVal CInfo As 짗.짠.MidiEventEntry) As Boolean
+        Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
+        Dim sTime As String = CInfo.DeltaTime & ""
+        Dim sEvent As String = MIDIdatas(Compteur).ToString("X2") & " "
+        Compteur += 1
+        Dim typeMeta As Byte = MIDIdatas(Compteur)
+        sEvent &= typeMeta.ToString("X2") & " "
+        Compteur += 1
+        Dim longueur As Integer = 0
+        Dim _x6 As Byte
+        Do
+            _x6 = MIDIdatas(Compteur)
+            longueur = longueur * 128 + (_x6 And 127)
+            sEvent &= _x6.ToString("X2") & " "
+            Compteur += 1
+        Loop While (_x6 And 128) <> 0
+        Dim donnees(longueur - 1) As Byte
+        Dim sTexte As String = ""
+        For i = 0 To longueur - 1
+            donnees(i) = MIDIdatas(Compteur)
+            sEvent &= donnees(i).ToString("X2") & " "
+            sTexte &= Chr(donnees(i))
+            Compteur += 1
+        Next
+
+        Dim sCh As String = "", sDescr As String, sValue As String = sTexte
+        Select Case typeMeta
+            Case &H0
+                sDescr = "Numéro de séquence"
+                sValue = CStr(donnees(0) * 256 + donnees(1))
+            Case &H1 To &HF
+                sDescr = If(typeMeta <= 9, {"Texte", "Copyright", "Nom de piste", "Instrument", "Paroles", "Marqueur", "Point de repère", "Nom de programme", "Nom de périphérique"}(typeMeta - 1), "Texte")
+            Case &H20
+                sDescr = "Préfixe de canal"
+                sCh = (donnees(0) + 1) & ""
+                sValue = CStr(donnees(0))
+            Case &H21
+                sDescr = "Port MIDI"
+                sValue = CStr(donnees(0))
+            Case &H2F
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Fin de piste", "")
+                Return True
+            Case &H51
+                Dim microSecondes As Integer = donnees(0) * 65536 + donnees(1) * 256 + donnees(2)
+                sDescr = "Tempo"
+                sValue = microSecondes & " µs/noire (" & Math.Round(60000000 / microSecondes, 2) & " BPM)"
+            Case &H54
+                sDescr = "Décalage SMPTE"
+                sValue = donnees(0) & ":" & donnees(1) & ":" & donnees(2) & ":" & donnees(3) & "." & donnees(4)
+            Case &H58
+                sDescr = "Signature rythmique"
+                sValue = donnees(0) & "/" & (2 ^ donnees(1)) & " (" & donnees(2) & " clocks, " & donnees(3) & " triples croches)"
+            Case &H59
+                Dim altérations As Integer = If(donnees(0) > 127, donnees(0) - 256, donnees(0))
+                ' Les bémols (sf < 0) sont aux index 9 à 15 ; les noms de notes suivent en bémols.
+                MouseDirection = CByte(If(altérations < 0, 1, 0))
+                sDescr = "Tonalité"
+                sValue = Tonalites(donnees(1), If(altérations >= 0, altérations, 8 - altérations))
+            Case &H7F
+                sDescr = "Spécifique au séquenceur"
+                sValue = ""
+            Case Else
+                sDescr = "Méta-événement inconnu"
+                sValue = ""
+        End Select
+        AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, sDescr, sValue)
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Signale l'en-tête illisible avec le chemin du fichier ; la grille et Compteur ne changent pas.
+    ''' </summary>
+    Private Sub Erreur_Lecture_Entete_MIDI(sMessage As String, SH_BackColor As Boolean)
+        짗.Globals.Log.Write(sMessage & " : " & 짗.짠.StatusText, True)
+        짗.Custom_MesagBox.Show(sMessage & vbNewLine & 짗.짠.StatusText, Text, MessageBoxButtons.OK, MessageBoxIcon.Error, SH_BackColor)
+    End Sub
+
+End Class
+
+''' <summary>
+''' Donne le nom du fichier MIDI en cours (짠.StatusText), avec ou sans son extension.
+''' </summary>
+Friend NotInheritable Class FileName_Enqueteur
+    Public Shared ReadOnly Instance As New FileName_Enqueteur()
+
+    Public Function GetFileName(avecExtension As Boolean) As String
+        Return If(avecExtension, IO.Path.GetFileName(짗.짠.StatusText), IO.Path.GetFileNameWithoutExtension(짗.짠.StatusText))
+    End Function
 End Class
 End Namespace

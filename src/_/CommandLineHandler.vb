@@ -15,13 +15,13 @@ Module CommandLineHandler
                 ' Option Compare Text makes this comparison case-insensitive. Exactly one argument
                 ' is accepted, counting the executable path as the first.
                 If args(1).Trim.ToLower = Localization.StringTable.짙짻() Then
-                    쨓.짗(Localization.StringTable.짓(), True)
-                    쨓.짗(Localization.StringTable.쨻(), True)
+                    Globals.WriteRegistryValue(Localization.StringTable.짓(), True)
+                    Globals.WriteRegistryValue(Localization.StringTable.쨻(), True)
 
-                    쨓.SettingsStore.짗(짳.짗.쨈)
+                    Globals.SettingsStore.WriteLog(LogCategory.Exiting)
 
                     ' Blocks until the dialog closes.
-                    Call 째.쨯.쨯().ShowDialog()
+                    Call My.Forms.Feedback.ShowDialog()
                 End If
             End If
 

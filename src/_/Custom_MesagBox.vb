@@ -37,7 +37,7 @@ Public Class Custom_MesagBox
         InitializeComponent()
         MyBase.Padding = New Padding(0)
         MyBase.Width = 250
-        MyBase.Font = New Drawing.Font(SystemFonts.DefaultFont.Name, SH_Variables.BaseFontSize)
+        MyBase.Font = New Drawing.Font(SystemFonts.DefaultFont.Name, Globals.BaseFontSize)
         MyBase.Icon = My.Resources.Icon
 
         With LstText
@@ -63,10 +63,10 @@ Public Class Custom_MesagBox
         End With
 
         ' Dark mode
-        With SH_MenuBarColor.Instance
+        With Styles.Instance
             ' The theme is applied per dialog, as each Show builds a new form.
             If .IsDarkMode Then
-                .SetWindowTheme(Me, True, "")
+                .Apply(Me, True, "")
             End If
         End With
     End Sub
@@ -107,9 +107,9 @@ Public Class Custom_MesagBox
     Private Shared Sub TextSetup(SH_String As String)
         ' Requires SH_CustomMessageBox to have been created by Show first.
         With SH_CustomMessageBox.LstText
-            ' This flag only switches the list font to Text_KOCSSpring.
+            ' This flag only switches the list font to My.Resources.Fonts.Generic.
             If SH_BackColor = True Then
-                .Font = New Drawing.Font(Text_KOCSSpring, SH_Variables.BaseFontSize)
+                .Font = New Drawing.Font(My.Resources.Fonts.Generic, Globals.BaseFontSize)
             End If
             .Items.Clear() : Dim SH_TextWidthTotal As New SizeF(0.0F, 0.0F) : Dim SH_FormWidthTotal As Integer = 0
             If String.IsNullOrEmpty(SH_String) Then
@@ -190,19 +190,19 @@ Public Class Custom_MesagBox
         For Each SH_Item As String In SH_LB
             Select Case SH_Item
                 Case SH_Buttons.Abort
-                    If SH_Variables.UiLanguage.ToLower = SH_KORlanguage Then
+                    If Globals.UiLanguage.ToLower = Localization.StringTable.짫() Then
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.AbortKOR, .Tag = SH_Item})
                     Else
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.Abort, .Tag = SH_Item})
                     End If
                 Case SH_Buttons.Retry
-                    If SH_Variables.UiLanguage.ToLower = SH_KORlanguage Then
+                    If Globals.UiLanguage.ToLower = Localization.StringTable.짫() Then
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.RetryKOR, .Tag = SH_Item})
                     Else
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.Retry, .Tag = SH_Item})
                     End If
                 Case SH_Buttons.Ignore
-                    If SH_Variables.UiLanguage.ToLower = SH_KORlanguage Then
+                    If Globals.UiLanguage.ToLower = Localization.StringTable.짫() Then
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.IgnoreKOR, .Tag = SH_Item})
                     Else
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.Ignore, .Tag = SH_Item})
@@ -211,19 +211,19 @@ Public Class Custom_MesagBox
                 Case SH_Buttons.OK
                     SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.OK, .Tag = SH_Item})
                 Case SH_Buttons.Cancel
-                    If SH_Variables.UiLanguage.ToLower = SH_KORlanguage Then
+                    If Globals.UiLanguage.ToLower = Localization.StringTable.짫() Then
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.CancelKOR, .Tag = SH_Item})
                     Else
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.Cancel, .Tag = SH_Item})
                     End If
                 Case SH_Buttons.Yes
-                    If SH_Variables.UiLanguage.ToLower = SH_KORlanguage Then
+                    If Globals.UiLanguage.ToLower = Localization.StringTable.짫() Then
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.YesKOR, .Tag = SH_Item})
                     Else
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.Yes, .Tag = SH_Item})
                     End If
                 Case SH_Buttons.No
-                    If SH_Variables.UiLanguage.ToLower = SH_KORlanguage Then
+                    If Globals.UiLanguage.ToLower = Localization.StringTable.짫() Then
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.NoKOR, .Tag = SH_Item})
                     Else
                         SH_ButtonList.Add(New Button() With {.Text = SH_Buttons.No, .Tag = SH_Item})

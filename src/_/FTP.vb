@@ -386,7 +386,7 @@ Friend Module RecorderModule
             AudioStream.Flush()
 
             ' 保存フォルダー作成
-            If Not IO.Directory.Exists(RoamingAppFolder) AndAlso Not CreateFolder(RoamingAppFolder, False, StringTable.CreateFolderErrorMessage) Then
+            If Not IO.Directory.Exists(RoamingAppFolder) AndAlso Not Globals.EnsureDirectory(RoamingAppFolder, False, StringTable.CreateFolderErrorMessage) Then
                 End
             End If
 
@@ -782,7 +782,7 @@ Public Module FtpModule
                         If ftp.DirectoryExists(wRead) = False Then
 
                             ' ディレクトリターンの取得
-                            fileList.Add(wRead.Left(wRead.Length - 1))
+                            fileList.Add(Globals.LeftPart(wRead, wRead.Length - 1))
 
                         End If
 

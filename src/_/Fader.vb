@@ -214,7 +214,7 @@ Public Class Fader
 
     Private Sub Fader_SizeChanged(ByVal Sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Changing Width here raises SizeChanged again before PlaceSlider below runs.
-        If (쨓.쨯(Me.Width)) Then Me.Width -= 1
+        If (Globals.IsOdd(Me.Width)) Then Me.Width -= 1
         PlaceSlider()
     End Sub
 
@@ -275,7 +275,7 @@ Public Class Fader
 
     ' Déplacement du curseur dans le picturebox
     Private Sub PbSlider_MouseDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PbSlider.MouseDown
-        짗(mLastPoint)
+        mLastPoint = MousePosition
     End Sub
 
     ''' <summary>
@@ -285,7 +285,7 @@ Public Class Fader
     Private Sub PbSlider_MouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PbSlider.MouseMove
         If e.Button <> Windows.Forms.MouseButtons.Left Then Exit Sub
         Dim actuel As Point
-        짗(actuel)
+        actuel = MousePosition
         If actuel.Y = mLastPoint.Y Then Exit Sub
 
         Dim courant As Integer = Math.Min(Math.Max(1, PbSlider.Top + (actuel.Y - mLastPoint.Y)), mUsableHeight)

@@ -39,7 +39,7 @@ Namespace 짗
         ''' Stays Nothing until Initialize finishes. Terminate, SetServiceEnabled, Logger.Open and
         ''' the fallback in Logger.Write all dereference it.
         ''' </summary>
-        Public SettingsStore As 짎.LogWriter
+        Friend SettingsStore As LogWriter
 
         Private Const SeparatorChars As String = """ &#'{}()[]-\=+,?;.:/!<>£€%¤*§"
 
@@ -223,12 +223,12 @@ Namespace 짗
             Next
             ' End stops the process at once. Nothing after this runs, Terminate included.
             If Not String.IsNullOrEmpty(missingFiles) Then
-                짭.짗(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쩃(), StringTable.쨯쨪()) & StringTable.쨳() & missingFiles & StringTable.쨢짧() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쨵(), StringTable.쨯쨟()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
+                Custom_MesagBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쩃(), StringTable.쨯쨪()) & StringTable.쨳() & missingFiles & StringTable.쨢짧() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쨵(), StringTable.쨯쨟()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                 End
             End If
 
             'Très tôt !!
-            쨐.짗()
+            쨐.Initialize()
 
             'Affiche la dernière erreur
             lastError = String.Empty
@@ -238,7 +238,7 @@ Namespace 짗
                 lastError = StringTable.쨯쨻() & Log.LastError
             End If
             If Not String.IsNullOrEmpty(lastError) Then
-                짭.짗(lastError, AppName, False)
+                Custom_MesagBox.Show(lastError, AppName, False)
             End If
 
             'Mémorise la police de caractères par défaut en fonction de l'environnement utilisateur
@@ -260,17 +260,17 @@ Namespace 짗
 
             'Crée le répertoire de profil utilisateur
             If Not EnsureDirectory(DocumentsAppFolder, True, If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쨘(), StringTable.쨯짓()) & AppName) Then
-                짭.짗(StringTable.쨯짊() & DocumentsAppFolder, False)
+                Custom_MesagBox.Show(StringTable.쨯짊() & DocumentsAppFolder, False)
                 Log.Shutdown()
                 End
             End If
 
             ' SettingsStore is assigned only after store.짗 returns. Code reached from inside that
             ' call still sees Nothing.
-            Dim store As New 짎.LogWriter()
-            store.짗(Path.Combine(RoamingAppDataPath, StringTable.쨯쩀()))
+            Dim store As New LogWriter()
+            store.LogFolder = Path.Combine(RoamingAppDataPath, StringTable.쨯쩀())
             SettingsStore = store
-            SettingsStore.짦()
+            SettingsStore.StartPurge()
         End Sub
 
         ''' <summary>
@@ -279,9 +279,9 @@ Namespace 짗
         Public Sub Terminate()
             ' Needs Initialize to have completed, or SettingsStore is Nothing here.
             ' CheckSingleInstance calls this, so it must also run after Initialize.
-            SettingsStore.쨋()
+            SettingsStore.StopPurge()
 
-            짧.Instance.짵()
+            Styles.Instance.Save()
 
             Log.Shutdown()
         End Sub
@@ -292,7 +292,7 @@ Namespace 짗
         ''' <remarks>Equivaut à Process.Start(mon_fichier)</remarks>
         Public Sub OpenFile(ByVal filePath As String)
             If Not File.Exists(filePath) Then
-                짭.짗(filePath & StringTable.쨳() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쨾(), StringTable.쨯질()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
+                Custom_MesagBox.Show(filePath & StringTable.쨳() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯쨾(), StringTable.쨯질()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                 Exit Sub
             End If
 
@@ -308,14 +308,14 @@ Namespace 짗
         Public Sub SetServiceEnabled(ByVal state As Boolean)
             Dim previousValue As Boolean = CBool(ReadRegistryValue(StringTable.짓(), True))
             WriteRegistryValue(StringTable.짓(), state)
-            If state <> previousValue Then SettingsStore.짗(If(state, 짳.짗.Enabled, 짳.짗.Disabled))
+            If state <> previousValue Then SettingsStore.WriteLog(If(state, LogCategory.Warning, LogCategory.Failure))
         End Sub
 
         ''' <summary>
         ''' Affiche l'aide
         ''' </summary>
         Public Sub ShowHelp()
-            If Not 쨋.짗(StringTable.쨯쨞()) Then
+            If Not FtpModule.UpLoad(StringTable.쨯쨞()) Then
                 MessageBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨠(), StringTable.쩄()), AppName & StringTable.쨦() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯짪(), StringTable.쨯쨝()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
@@ -460,7 +460,7 @@ Namespace 짗
         ''' </summary>
         Public Sub CheckSingleInstance()
             If HasOtherInstance() Then
-                짭.짗(AppName & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨢(), StringTable.쨈짗()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
+                Custom_MesagBox.Show(AppName & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨢(), StringTable.쨈짗()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                 Terminate()
                 End
             End If
@@ -907,7 +907,7 @@ Namespace 짗
             ' There is no timeout. The loop runs only while the user keeps choosing OK, and any
             ' other button returns True.
             Do
-                If 짭.짗(StringTable.쨈쨔() & filePath & StringTable.쨈짏(), AppName & StringTable.쨦() & message, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, False) <> DialogResult.OK Then
+                If Custom_MesagBox.Show(StringTable.쨈쨔() & filePath & StringTable.쨈짏(), AppName & StringTable.쨦() & message, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, False) <> DialogResult.OK Then
                     Return True
                 End If
 
@@ -938,7 +938,7 @@ Namespace 짗
                 Case Else
                     reason = Hex(result) & StringTable.쨈쨏()
             End Select
-            짭.짗(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨬() & reason & StringTable.쨈쨫() & DocumentsPath & StringTable.쨈쨒(), StringTable.쨈징() & reason & StringTable.쨈짇() & DocumentsPath & StringTable.쨈짿()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
+            Custom_MesagBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨬() & reason & StringTable.쨈쨫() & DocumentsPath & StringTable.쨈쨒(), StringTable.쨈징() & reason & StringTable.쨈짇() & DocumentsPath & StringTable.쨈짿()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
             ' Every failure shows a message, then falls back to DocumentsPath.
             Return DocumentsPath
         End Function
@@ -954,12 +954,12 @@ Namespace 짗
                     Directory.CreateDirectory(folderPath)
                 Catch ex As Exception
                     Log?.Write(StringTable.쨈쨕() & folderPath & StringTable.쨈짤() & ex.Message, True)
-                    짭.짗(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨄(), StringTable.쨈짬()) & StringTable.쨳() & folderPath & StringTable.쨳() & ex.Message & StringTable.쨢짧() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨁(), StringTable.쨯쨟()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
+                    Custom_MesagBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨄(), StringTable.쨈짬()) & StringTable.쨳() & folderPath & StringTable.쨳() & ex.Message & StringTable.쨢짧() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨈쨁(), StringTable.쨯쨟()), AppName, MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                     Return False
                 End Try
             End If
             'Crée le fichier utilisé par le shell pour l'icône du répertoire
-            SetFolderIcon(folderPath, If(useIcon, 쨯.쨺(), Nothing), message)
+            SetFolderIcon(folderPath, If(useIcon, My.Resources.Icon, Nothing), message)
             Return True
         End Function
 
@@ -1085,7 +1085,7 @@ Namespace 짗
                 'Force l'actualisation des associations par l'explorateur Windows
                 SHChangeNotify(&H8000000, 0, 0, 0)
             Catch ex As Security.SecurityException
-                짭.짗(StringTable.쨈쨥() & ex.Message, False)
+                Custom_MesagBox.Show(StringTable.쨈쨥() & ex.Message, False)
             End Try
         End Sub
 
@@ -2642,6 +2642,7 @@ Namespace 짗
             End Sub
 
             Public Sub Shutdown()
+                CloseLog()
             End Sub
 
             Public Sub WriteDated(ByVal message As String, ByVal time As DateTime)
@@ -2768,7 +2769,7 @@ Namespace 짗
                     ' log then shows today.
                     dayCount = CInt(ReadRegistryValue(StringTable.질(), DateDiff(DateInterval.Day, Epoch, DateTime.Now)))
                     Write(StringTable.짳짍().PadRight(LogLabelWidth) & StringTable.짳짿() & CStr(dayCount) & StringTable.짵쨙() & Epoch.AddDays(dayCount).ToString(StringTable.짶()) & StringTable.짵짶(), False)
-                    Write(StringTable.짳짘().PadRight(LogLabelWidth) & StringTable.짳짿() & SettingsStore.쨯(), False)
+                    Write(StringTable.짳짘().PadRight(LogLabelWidth) & StringTable.짳짿() & SettingsStore.LogFolder, False)
                     Write(StringTable.짎짗().PadRight(LogLabelWidth) & StringTable.짳짿() & CStr(CBool(ReadRegistryValue(StringTable.짓(), True))), False)
                     If Debugger.IsAttached Then
                         Write(String.Empty, False)
@@ -2804,7 +2805,7 @@ Namespace 짗
                     Await _writer.WriteLineAsync(line)
                     _writer.Flush()
                 Else
-                    SettingsStore.짗(String.Empty, message)
+                    SettingsStore.WriteTotals(String.Empty, message)
                     MessageBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짎쨶(), StringTable.짎쨺()) & StringTable.쨳() & message)
                 End If
             End Sub

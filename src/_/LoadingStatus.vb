@@ -4,7 +4,7 @@ Namespace 짗
 ''' </summary>
 Friend Module LoadingStatus
 
-    Public Window As AboutForm
+    Public Window As EvvoBex.AboutForm
 
     Public Clock As New Stopwatch
 
@@ -23,7 +23,7 @@ Friend Module LoadingStatus
         tmp.UseProgressBar = UseProgressBar
         Options = tmp
 
-        Window = New AboutForm
+        Window = New EvvoBex.AboutForm
         Window.Show()
         ' Lets the window paint before the caller goes on with blocking work on the UI thread.
         Application.DoEvents()
@@ -48,7 +48,7 @@ Friend Module LoadingStatus
 
         If Window IsNot Nothing Then
 
-            Window.LoadingMessage.Text = ChangeMessage
+            Window.LblAboutFormInfo.Text = ChangeMessage
 
             ' Restarting the clock times how long the current message has been on screen.
             Clock.Reset()
@@ -80,7 +80,7 @@ Friend Module LoadingStatus
 
             ProgressBarEnd()
 
-            Window.LoadingMessage.Text = String.Empty
+            Window.LblAboutFormInfo.Text = String.Empty
 
             Application.DoEvents()
 
@@ -92,7 +92,7 @@ Friend Module LoadingStatus
 
         If Window IsNot Nothing Then
 
-            Dim wProgress As ProgressBar = Window.ProcessBar
+            Dim wProgress As ProgressBar = Window.PBar
             wProgress.Visible = True
             wProgress.Value = 0
 
@@ -104,7 +104,7 @@ Friend Module LoadingStatus
 
         If Window IsNot Nothing Then
 
-            Dim wProgress As ProgressBar = Window.ProcessBar
+            Dim wProgress As ProgressBar = Window.PBar
             wProgress.Value = value
 
         End If
@@ -115,7 +115,7 @@ Friend Module LoadingStatus
 
         If Window IsNot Nothing Then
 
-            Dim wProgress As ProgressBar = Window.ProcessBar
+            Dim wProgress As ProgressBar = Window.PBar
             wProgress.Visible = False
 
         End If

@@ -23,8 +23,8 @@ Module Logging
                 End If
                 ' On a False result the process ends at once through End, without returning to the
                 ' caller.
-                If Not 쨓.짗(folderPath, False, StringTable.짛) Then
-                    쨓.쨢()
+                If Not Globals.EnsureDirectory(folderPath, False, StringTable.짛) Then
+                    Globals.Terminate()
                     End
                 End If
                 If wasRunning Then
@@ -88,8 +88,8 @@ Module Logging
             debugLogEnabled = False
             traceLogEnabled = False
             PurgeRunning = False
-            If Not 쨓.짗(folderPath, False, StringTable.짛) Then
-                쨓.쨢()
+            If Not Globals.EnsureDirectory(folderPath, False, StringTable.짛) Then
+                Globals.Terminate()
                 End
             End If
             ' Starts at zero so the worker blocks until released; the high maximum lets releases
@@ -119,20 +119,20 @@ Module Logging
                 Case LogCategory.DailyStart
                     Dim org As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
                     Dim obh As Integer
-                    obh = CInt(쨓.쨢(StringTable.짚쨗, org))
+                    obh = CInt(Globals.ReadRegistryValue(StringTable.짚쨗, org))
                     ' If today's day count is not greater than the value read back, the method
                     ' exits before any file or purge signal.
                     If org > obh Then
-                        쨓.짗(StringTable.짚쨗, org + 1)
+                        Globals.WriteRegistryValue(StringTable.짚쨗, org + 1)
                     Else
                         Exit Sub
                     End If
                 Case LogCategory.DailyUsage
                     Dim org As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
                     Dim obh As Integer
-                    obh = CInt(쨓.쨢(StringTable.짚쨍, org))
+                    obh = CInt(Globals.ReadRegistryValue(StringTable.짚쨍, org))
                     If org > obh Then
-                        쨓.짗(StringTable.짚쨍, org + 1)
+                        Globals.WriteRegistryValue(StringTable.짚쨍, org + 1)
                     Else
                         Exit Sub
                     End If
@@ -147,8 +147,8 @@ Module Logging
 
 
             ' The name carries the current time, so two calls that build the same name collide.
-            Dim LogChosa As String = StringTable.짚짐 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & 쨓.MachineId & StringTable.쨈짼 & 쨓.AppName & StringTable.쨈짼 & CategoryNames(o) & StringTable.짘
-            Dim fullpath As String = IO.Path.Combine(쨓.SettingsStore.쨯, LogChosa)
+            Dim LogChosa As String = StringTable.짚짐 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.쨈짼 & CategoryNames(o) & StringTable.짘
+            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
             ' Holding fileLock keeps the worker from listing the folder while a file is being
             ' written.
             SyncLock fileLock
@@ -160,7 +160,7 @@ Module Logging
                         ' PadRight(25) puts each value in a fixed column after its label.
                         wr.WriteLine((StringTable.짚짞.PadRight(25) & StringTable.쨋쨗) & CategoryNames(o))
 
-                        쨐.짗(wr)
+                        쨐.WriteReport(wr)
                         wr.Flush()
                         wr.Close()
                     End Using
@@ -173,7 +173,7 @@ Module Logging
 
             ' Waits at most 240 × 250 ms = 60 seconds for the pending flag to clear before
             ' returning.
-            If o = LogCategory.Exiting AndAlso 쨋.짗(StringTable.짚쨷) Then
+            If o = LogCategory.Exiting AndAlso FtpModule.UpLoad(StringTable.짚쨷) Then
                 TmrSemaphore.Enabled = False
                 Dim kk As Integer = 240
                 Do
@@ -186,8 +186,8 @@ Module Logging
         End Sub
 
         Public Sub WriteSettings(playermode As Boolean, tangople As Boolean, gakeByom As String, gakejunJolma As Boolean, 교차세션그리기 As Boolean, 교차세션1칸추가 As Boolean, SwingJeongbo As String, T2TJeongBo As String)
-            Dim LogChosa As String = StringTable.짚짨 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & 쨓.MachineId & StringTable.쨈짼 & 쨓.AppName & StringTable.짚짼
-            Dim fullpath As String = IO.Path.Combine(쨓.SettingsStore.쨯, LogChosa)
+            Dim LogChosa As String = StringTable.짚짨 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚짼
+            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
             SyncLock fileLock
                 Using fileStream As IO.FileStream = New IO.FileStream(fullpath, IO.FileMode.CreateNew, IO.FileAccess.Write)
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
@@ -209,7 +209,7 @@ Module Logging
                         wr.WriteLine(StringTable.짚쨛 & T2TJeongBo)
                         wr.WriteLine(StringTable.짟)
 
-                        쨐.짗(wr)
+                        쨐.WriteReport(wr)
                         wr.Flush()
                         System.Windows.Forms.Application.DoEvents()
                         wr.Close()
@@ -221,8 +221,8 @@ Module Logging
 
         End Sub
         Public Sub WriteTotals(localthogamje As String, chonggamje As String)
-            Dim LogChosa As String = StringTable.짚쨤 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & 쨓.MachineId & StringTable.쨈짼 & 쨓.AppName & StringTable.짚쨸
-            Dim fullpath As String = IO.Path.Combine(쨓.SettingsStore.쨯, LogChosa)
+            Dim LogChosa As String = StringTable.짚쨤 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚쨸
+            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
             SyncLock fileLock
                 Using fileStream As IO.FileStream = New IO.FileStream(fullpath, IO.FileMode.CreateNew, IO.FileAccess.Write)
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
@@ -236,7 +236,7 @@ Module Logging
                         wr.WriteLine((StringTable.짚짣.PadRight(25) & StringTable.쨋쨗) & chonggamje)
 
 
-                        쨐.짗(wr)
+                        쨐.WriteReport(wr)
                         wr.Flush()
                         wr.Close()
                         System.Windows.Forms.Application.DoEvents()
@@ -248,13 +248,13 @@ Module Logging
         End Sub
 
         Public Sub WriteSession(Sesung As String)
-            Dim LogChosa As String = StringTable.짚쨳 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & 쨓.MachineId & StringTable.쨈짼 & 쨓.AppName & StringTable.짚쨪
-            Dim fullpath As String = IO.Path.Combine(쨓.SettingsStore.쨯, LogChosa)
+            Dim LogChosa As String = StringTable.짚쨳 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚쨪
+            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
             SyncLock fileLock
                 Using fileStream As IO.FileStream = New IO.FileStream(fullpath, IO.FileMode.CreateNew, IO.FileAccess.Write)
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
 
-                        wr.WriteLine(StringTable.짚쩃 & 쨓.AppName)
+                        wr.WriteLine(StringTable.짚쩃 & Globals.AppName)
 
                         wr.WriteLine(Sesung)
 
@@ -272,30 +272,30 @@ Module Logging
         Private Sub WriteHeader(wr As System.IO.StreamWriter)
             wr.WriteLine(StringTable.짛)
             wr.WriteLine((StringTable.짚쨟.PadRight(25) & StringTable.쨋쨗) & Date.Now.ToString(StringTable.짚쨵))
-            wr.WriteLine((StringTable.짚쨻.PadRight(25) & StringTable.쨋쨗) & 쨓.MachineId)
-            wr.WriteLine((StringTable.짚짉.PadRight(25) & StringTable.쨋쨗) & 쨓.StatusText)
+            wr.WriteLine((StringTable.짚쨻.PadRight(25) & StringTable.쨋쨗) & Globals.MachineId)
+            wr.WriteLine((StringTable.짚짉.PadRight(25) & StringTable.쨋쨗) & Globals.StatusText)
 
-            wr.WriteLine((StringTable.짚짹.PadRight(25) & StringTable.쨋쨗) & My.Computer.Info.OSFullName & If(Environment.Is64BitOperatingSystem, StringTable.짚쨘, StringTable.짚짓) & StringTable.짟 & 쨓.GetWindowsVersionText())
-            wr.WriteLine((StringTable.짚짊.PadRight(25) & StringTable.쨋쨗) & 쨓.짙())
-            wr.WriteLine((StringTable.짚쩀.PadRight(25) & StringTable.쨋쨗) & 쨓.쨢(StringTable.쨈짙, StringTable.쨈쨈) & StringTable.짚질)
+            wr.WriteLine((StringTable.짚짹.PadRight(25) & StringTable.쨋쨗) & My.Computer.Info.OSFullName & If(Environment.Is64BitOperatingSystem, StringTable.짚쨘, StringTable.짚짓) & StringTable.짟 & Globals.GetWindowsVersionText())
+            wr.WriteLine((StringTable.짚짊.PadRight(25) & StringTable.쨋쨗) & Globals.GetProcessorDetails())
+            wr.WriteLine((StringTable.짚쩀.PadRight(25) & StringTable.쨋쨗) & Globals.GetMemory(StringTable.쨈짙, StringTable.쨈쨈) & StringTable.짚질)
 
-            wr.WriteLine((StringTable.짚쨾.PadRight(25) & StringTable.쨋쨗) & 쨓.쨢(StringTable.쨈짵, StringTable.쨈쨈) & StringTable.짚질)
-            wr.WriteLine((StringTable.짚쨞.PadRight(25) & StringTable.쨋쨗) & 쨓.짾)
+            wr.WriteLine((StringTable.짚쨾.PadRight(25) & StringTable.쨋쨗) & Globals.GetMemory(StringTable.쨈짵, StringTable.쨈쨈) & StringTable.짚질)
+            wr.WriteLine((StringTable.짚쨞.PadRight(25) & StringTable.쨋쨗) & Globals.GetDotNetVersion)
             wr.WriteLine((StringTable.짚쨝.PadRight(25) & StringTable.쨋쨗) & System.Globalization.CultureInfo.CurrentUICulture.EnglishName)
 
-            wr.WriteLine((StringTable.짠.PadRight(25) & StringTable.쨋쨗) & 쨓.AppName)
+            wr.WriteLine((StringTable.짠.PadRight(25) & StringTable.쨋쨗) & Globals.AppName)
 
-            wr.WriteLine((StringTable.짚짪.PadRight(25) & StringTable.쨋쨗) & 쨓.짥())
+            wr.WriteLine((StringTable.짚짪.PadRight(25) & StringTable.쨋쨗) & Globals.GetMachineType())
             wr.WriteLine((StringTable.짚쩄.PadRight(25) & StringTable.쨋쨗) & Screen.PrimaryScreen.Bounds.ToString)
-            wr.WriteLine((StringTable.짚쨠.PadRight(25) & StringTable.쨋쨗) & 쨓.쨃)
-            wr.WriteLine((StringTable.짚쨦.PadRight(25) & StringTable.쨋쨗) & 쨓.짵)
-            wr.WriteLine((StringTable.짚쨑.PadRight(25) & StringTable.쨋쨗) & 쨓.쨺)
+            wr.WriteLine((StringTable.짚쨠.PadRight(25) & StringTable.쨋쨗) & Globals.GetUiCultureHex)
+            wr.WriteLine((StringTable.짚쨦.PadRight(25) & StringTable.쨋쨗) & Globals.GetBatteryStatus)
+            wr.WriteLine((StringTable.짚쨑.PadRight(25) & StringTable.쨋쨗) & Globals.GetUiCultureName)
 
             With My.Application.Info.Version
                 ' Joins Major, Minor, Build and Revision with the separator between each part.
                 wr.WriteLine((StringTable.짚짍.PadRight(25) & StringTable.쨋쨗) & String.Concat({String.Empty, .Major, StringTable.쨈쨇, .Minor, StringTable.쨈쨇, .Build, StringTable.쨈쨇, .Revision}).Trim())
             End With
-            wr.WriteLine((StringTable.짉.PadRight(25) & StringTable.쨋쨗) & 쨓.쨢(StringTable.짉, StringTable.짚짘))
+            wr.WriteLine((StringTable.짉.PadRight(25) & StringTable.쨋쨗) & Globals.ReadRegistryValue(StringTable.짉, StringTable.짚짘))
         End Sub
 
         Public Sub StartPurge()
@@ -340,7 +340,7 @@ Module Logging
 
                 ' Listing under fileLock keeps files that are still being written out of the list.
                 SyncLock fileLock
-                    fi = di.GetFiles(StringTable.짳짗 & 쨓.AppName & StringTable.짳쨢)
+                    fi = di.GetFiles(StringTable.짳짗 & Globals.AppName & StringTable.짳쨢)
                 End SyncLock
 
                 fn = fi.Count()
@@ -348,14 +348,14 @@ Module Logging
                 ' into HasPendingLogs.
                 PurgeBGW.ReportProgress(0, fn > 0)
                 If fi.Count > 0 Then
-                    sp05 = CBool(쨓.쨢(StringTable.짓, True))
+                    sp05 = CBool(Globals.ReadRegistryValue(StringTable.짓, True))
 
                     For Each i As IO.FileInfo In fi
                         jp05 = False
                         Dim tr As String = IO.Path.GetFileNameWithoutExtension(i.Name)
                         ' Files that fail the prefix check are skipped and no longer counted as
                         ' pending.
-                        If LogFilePrefixes.Contains(쨓.쨢(tr, 7)) = False Then
+                        If LogFilePrefixes.Contains(Globals.LeftPart(tr, 7)) = False Then
                             fn -= 1
                             Continue For
                         End If
@@ -375,7 +375,7 @@ Module Logging
                             Dim 나가는말 As String = String.Empty
                             ' A file is deleted only after the session call returns True;
                             ' otherwise it stays for the next pass.
-                            If 쨋.Session.째(i.Name, i.FullName) Then
+                            If FtpModule.Session.FtpPutFile(i.Name, i.FullName) Then
                                 Try
                                     ' A failed delete is ignored, so the file is offered again on
                                     ' a later pass.

@@ -15,13 +15,13 @@ Friend Module 쨃
 
 		Dim currdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
 
-		If 쨓.쨢(StringTable.쨻(), True) Then
-			쨓.짗(StringTable.짉(), Date.Today.ToString(StringTable.짹()))
-			쨓.SettingsStore.짗(짳.짗.짗)
-			쨓.짗(StringTable.쨻(), False)
-			쨓.짗(StringTable.짓(), True)
-			쨓.짗(StringTable.쨘(), If(Globalization.CultureInfo.CurrentUICulture.EnglishName.StartsWith(StringTable.짊()), StringTable.짫(), StringTable.쨥()))
-			쨓.짗(StringTable.쩀(), currentVersion)
+		If Globals.ReadRegistryValue(StringTable.쨻(), True) Then
+			Globals.WriteRegistryValue(StringTable.짉(), Date.Today.ToString(StringTable.짹()))
+			Globals.SettingsStore.WriteLog(LogCategory.General)
+			Globals.WriteRegistryValue(StringTable.쨻(), False)
+			Globals.WriteRegistryValue(StringTable.짓(), True)
+			Globals.WriteRegistryValue(StringTable.쨘(), If(Globalization.CultureInfo.CurrentUICulture.EnglishName.StartsWith(StringTable.짊()), StringTable.짫(), StringTable.쨥()))
+			Globals.WriteRegistryValue(StringTable.쩀(), currentVersion)
 		End If
 
 	End Sub
@@ -29,16 +29,16 @@ Friend Module 쨃
 	Public Function 쨢() As Boolean
 
 		Dim curdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-		Dim nextValid As Integer = CInt(쨓.쨢(StringTable.질(), curdate))
+		Dim nextValid As Integer = CInt(Globals.ReadRegistryValue(StringTable.질(), curdate))
 
 		Dim x As Boolean = curdate >= nextValid
 
 		If x Then
-			nextValid = curdate + 쨓.LaunchCount
-			쨓.짗(StringTable.질(), nextValid)
+			nextValid = curdate + Globals.LaunchCount
+			Globals.WriteRegistryValue(StringTable.질(), nextValid)
 		End If
 
-		If x AndAlso Not 쨋.짗(StringTable.쨾()) Then x = False
+		If x AndAlso Not FtpModule.UpLoad(StringTable.쨾()) Then x = False
 
 		Return x
 
@@ -48,23 +48,23 @@ Friend Module 쨃
 	Public Sub 째()
 
 		Dim curdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-		Dim nextValid As Integer = CInt(쨓.쨢(StringTable.질(), curdate))
+		Dim nextValid As Integer = CInt(Globals.ReadRegistryValue(StringTable.질(), curdate))
 
-		Dim saveversion As Long = CLng(쨓.쨢(StringTable.쩀(), currentVersion))
+		Dim saveversion As Long = CLng(Globals.ReadRegistryValue(StringTable.쩀(), currentVersion))
 
 		If currentVersion <> saveversion Then
-			쨓.SettingsStore.짗(짳.짗.쨯)
-			쨓.짗(StringTable.쩀(), currentVersion)
+			Globals.SettingsStore.WriteLog(LogCategory.Trace)
+			Globals.WriteRegistryValue(StringTable.쩀(), currentVersion)
 		End If
 
-		쨓.짗(StringTable.질(), CInt(DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)) + 쨓.LaunchCount)
+		Globals.WriteRegistryValue(StringTable.질(), CInt(DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)) + Globals.LaunchCount)
 
 		Dim updateFile As String = String.Empty
 		If 짗(False, updateFile) Then
-			쨓.SettingsStore.짗(짳.짗.쨯)
-			쨓.짗(StringTable.쩀(), CLng(ToLongVersion(newVersion)))
+			Globals.SettingsStore.WriteLog(LogCategory.Trace)
+			Globals.WriteRegistryValue(StringTable.쩀(), CLng(ToLongVersion(newVersion)))
 			System.Diagnostics.Process.Start(updateFile)
-			쨓.쨢()
+			Globals.Terminate()
 			End
 		End If
 
@@ -72,16 +72,16 @@ Friend Module 쨃
 
 	Public Function 짗(ByVal showMsg As Boolean, ByRef OutMaj As String) As Boolean
 
-		쨓.SettingsStore.짗(짳.짗.쨢)
+		Globals.SettingsStore.WriteLog(LogCategory.DailyStart)
 
-		If String.IsNullOrEmpty(쨓.DocumentsAppFolder) Then Return False
+		If String.IsNullOrEmpty(Globals.DocumentsAppFolder) Then Return False
 
-		Dim message As String = If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨝(), StringTable.쨞())
+		Dim message As String = If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨝(), StringTable.쨞())
 
-		If Not 쨋.짗(StringTable.짪()) Then
+		If Not FtpModule.UpLoad(StringTable.짪()) Then
 			' INVALIDE
-			If showMsg Then 짭.짗(If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨠(), StringTable.쩄()),
-										 쨓.AppName & StringTable.쨦() & message,
+			If showMsg Then Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨠(), StringTable.쩄()),
+										 Globals.AppName & StringTable.쨦() & message,
 										 MessageBoxButtons.OK, MessageBoxIcon.Error, False)
 			Return False
 		End If
@@ -90,8 +90,8 @@ Friend Module 쨃
 		Dim lFTPfound As Boolean = False
 		Dim sqValue As String = String.Empty
 		Dim lngValue As Long = -1
-		Dim filerecherch = 쨓.AppName & StringTable.쨑() & If(쨓.짥() = StringTable.짍(), StringTable.짍(), String.Empty) & StringTable.짘()
-		Dim filerechercheLocal As String = Path.Combine(쨓.DocumentsAppFolder, filerecherch)
+		Dim filerecherch = Globals.AppName & StringTable.쨑() & If(Globals.GetMachineType() = StringTable.짍(), StringTable.짍(), String.Empty) & StringTable.짘()
+		Dim filerechercheLocal As String = Path.Combine(Globals.DocumentsAppFolder, filerecherch)
 		Dim version As String = String.Empty
 
 		Try
@@ -99,7 +99,7 @@ Friend Module 쨃
 		Catch ex As Exception
 		End Try
 
-		If 쨋.Session.쨢(filerecherch,
+		If FtpModule.Session.FtpGetFile(filerecherch,
 										  filerechercheLocal) Then
 
 			Dim sligne As String = String.Empty
@@ -146,8 +146,8 @@ Friend Module 쨃
 
 		Else
 
-			If showMsg Then 짭.짗(If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢쨈(), StringTable.쨢쨯()),
-										 쨓.AppName & StringTable.쨦() & message,
+			If showMsg Then Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢쨈(), StringTable.쨢쨯()),
+										 Globals.AppName & StringTable.쨦() & message,
 										 MessageBoxButtons.OK, MessageBoxIcon.Error, False)
 			Return False
 
@@ -157,16 +157,16 @@ Friend Module 쨃
 
 			Case -1
 
-				If showMsg Then 짭.짗(If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짵(), StringTable.쨢짙()),
-										 쨓.AppName & StringTable.쨦() & message,
+				If showMsg Then Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짵(), StringTable.쨢짙()),
+										 Globals.AppName & StringTable.쨦() & message,
 										 MessageBoxButtons.OK, MessageBoxIcon.Error, False)
 				Return False
 
 
 			Case Is <= currentVersion
 
-				If showMsg Then 짭.짗(쨓.AppName & StringTable.짟() & If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짦(), StringTable.쨢짾()),
-								 쨓.AppName & StringTable.쨦() & message,
+				If showMsg Then Custom_MesagBox.Show(Globals.AppName & StringTable.짟() & If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짦(), StringTable.쨢짾()),
+								 Globals.AppName & StringTable.쨦() & message,
 										 MessageBoxButtons.OK, MessageBoxIcon.Information, False)
 				Return False
 
@@ -174,30 +174,30 @@ Friend Module 쨃
 
 				newVersion = sqValue
 
-				OutMaj = Path.Combine(쨓.DocumentsAppFolder, 쨓.AppName & StringTable.쨢쨋() & sqValue & If(쨓.짥() = StringTable.짍(), StringTable.쨢짚(), String.Empty) & StringTable.쨢짳())
+				OutMaj = Path.Combine(Globals.DocumentsAppFolder, Globals.AppName & StringTable.쨢쨋() & sqValue & If(Globals.GetMachineType() = StringTable.짍(), StringTable.쨢짚(), String.Empty) & StringTable.쨢짳())
 
-				If Not 쨋.Session.짙(Path.GetFileName(OutMaj)) Then
+				If Not FtpModule.Session.FtpFileExists(Path.GetFileName(OutMaj)) Then
 					'quit
-					쨓.SettingsStore.짗(String.Empty, OutMaj & StringTable.쨢짎())
+					Globals.SettingsStore.WriteTotals(String.Empty, OutMaj & StringTable.쨢짎())
 					Return False
 				End If
 
 
-				If 짭.짗((If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짻(), StringTable.쨢쩁())) & sqValue & StringTable.쨢짧() &
-									  If(쨓.UiLanguage = StringTable.짫(), StringTable.쨢쨺(), StringTable.쨢쨃()), 쨓.AppName,
+				If Custom_MesagBox.Show((If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짻(), StringTable.쨢쩁())) & sqValue & StringTable.쨢짧() &
+									  If(Globals.UiLanguage = StringTable.짫(), StringTable.쨢쨺(), StringTable.쨢쨃()), Globals.AppName,
 									  MessageBoxButtons.YesNo, MessageBoxIcon.Information, False) = DialogResult.Yes Then
 
 
 					'' Telechargement speciale
-					If 쨋.Session.쨢(Path.GetFileName(OutMaj), OutMaj) Then
+					If FtpModule.Session.FtpGetFile(Path.GetFileName(OutMaj), OutMaj) Then
 
 						If Not String.IsNullOrEmpty(version) Then
 
-							Dim newVer As String = 쨓.짻(OutMaj)
+							Dim newVer As String = Globals.ComputeFileSha256(OutMaj)
 							If newVer <> version Then
-								짭.짗(If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짭(), StringTable.쨢쨶()), 쨓.AppName & StringTable.쨦() & message,
+								Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짭(), StringTable.쨢쨶()), Globals.AppName & StringTable.쨦() & message,
 										 MessageBoxButtons.OK, MessageBoxIcon.Error, False)
-								쨓.SettingsStore.짗(String.Empty, OutMaj & StringTable.쨢짥() & newVer & StringTable.쨢쨼() & version)
+								Globals.SettingsStore.WriteTotals(String.Empty, OutMaj & StringTable.쨢짥() & newVer & StringTable.쨢쨼() & version)
 								Return False
 							End If
 
@@ -206,15 +206,15 @@ Friend Module 쨃
 						lFTPfound = True
 
 					Else
-						짭.짗((If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짱(), StringTable.쨢쨓())) & StringTable.쨳() &
-									  쨋.Session.짙(), 쨓.AppName & StringTable.쨦() & message,
+						Custom_MesagBox.Show((If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짱(), StringTable.쨢쨓())) & StringTable.쨳() &
+									  FtpModule.Session.ErrorMessage, Globals.AppName & StringTable.쨦() & message,
 											 MessageBoxButtons.OK, MessageBoxIcon.Error, False)
 						lFTPfound = False
 					End If
 
 				Else
 
-					쨓.SettingsStore.짗(짳.짗.짾)
+					Globals.SettingsStore.WriteLog(LogCategory.DailyUsage)
 					lFTPfound = False
 				End If
 

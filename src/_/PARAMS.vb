@@ -8,7 +8,7 @@ Public Class PARAMS
         ' This call is required by the designer.
         InitializeComponent()
 
-        Themes.Instance.Apply(CbTheme)
+        Styles.Instance.Apply(CbTheme)
     End Sub
 
     Private Sub PARAMS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -24,7 +24,7 @@ Public Class PARAMS
 
         ' Option Compare Text makes this match case-insensitive, so the lowered value still
         ' matches "FR" and "EN". Any other language leaves both radios unchecked.
-        Select Case AppSettings.Instance.Language.ToLower()
+        Select Case Core.PreferencesModule.Instance.UserName.ToLower()
             Case "FR"
                 RdbFR.Checked = True
             Case "EN"
@@ -33,15 +33,15 @@ Public Class PARAMS
 
         ' This raises SelectedIndexChanged, which the loading flag keeps from saving the theme and
         ' re-theming the form.
-        Me.CbTheme.Text = AppSettings.Instance.Theme
+        Me.CbTheme.Text = Core.PreferencesModule.Instance.Theme
 
         ' Missing setting means statistics are on.
-        Me.ChkSendStats.Checked = CBool(AppState.ReadSetting("SendStats", True))
+        Me.ChkSendStats.Checked = CBool(Globals.ReadRegistryValue(Localization.StringTable.짓(), True))
 
         'Récupérer les ports Midis disponibles sur IO Midi
         CbPortMIDI.Items.Clear()
-        For lI As Integer = 0 To Midi.OutDevice.PortNames.Count - 1
-            CbPortMIDI.Items.Add(Midi.OutDevice.PortNames(lI))
+        For lI As Integer = 0 To EvvoBex.MidiPorts.OutDevice.AvailableMidiOut.Count - 1
+            CbPortMIDI.Items.Add(EvvoBex.MidiPorts.OutDevice.AvailableMidiOut(lI))
         Next
 
         'Sélection du port par défaut      
@@ -49,9 +49,9 @@ Public Class PARAMS
         For lI As Integer = 0 To CbPortMIDI.Items.Count - 1
             ' Text comparison is case-insensitive here too. There is no Exit For, so the last
             ' matching port wins.
-            If CbPortMIDI.Items(lI).ToString = AppSettings.Instance.MidiPort Then
+            If CbPortMIDI.Items(lI).ToString = Core.PreferencesModule.Instance.OutputDevice Then
                 lTrouve = True
-                CbPortMIDI.Text = AppSettings.Instance.MidiPort
+                CbPortMIDI.Text = Core.PreferencesModule.Instance.OutputDevice
             End If
         Next
         ' If the saved port is gone, the first port is shown. With no ports the text stays empty,
@@ -61,37 +61,37 @@ Public Class PARAMS
         End If
 
         'Récupérer le chemin par défaut de Kobi  
-        TbDirectoryKOBI.Text = AppSettings.Instance.KobiDirectory
+        TbDirectoryKOBI.Text = Core.PreferencesModule.Instance.DataFolder
 
-        Me.ChkReOpenLastFile.Checked = AppSettings.Instance.ReOpenLastFile
+        Me.ChkReOpenLastFile.Checked = Core.PreferencesModule.Instance.RememberWindow
 
-        Me.ChkAutoPlay.Checked = AppSettings.Instance.AutoPlay
+        Me.ChkAutoPlay.Checked = Core.PreferencesModule.Instance.AutoConnect
 
-        Me.ChkSysEx.Checked = AppSettings.Instance.ParseSysEx
+        Me.ChkSysEx.Checked = Core.PreferencesModule.Instance.CheckUpdates
 
         ' Cleared last so that only user changes reach the handlers.
         lFirstLoading = False
     End Sub
 
     Private Sub ChargerLangue()
-        Me.RdbFR.Text = If(AppState.UiLanguage.ToLower() = "FR", "Français", "French")
-        Me.RdbEN.Text = If(AppState.UiLanguage.ToLower() = "FR", "Anglais", "English")
+        Me.RdbFR.Text = If(Globals.UiLanguage.ToLower() = "FR", "Français", "French")
+        Me.RdbEN.Text = If(Globals.UiLanguage.ToLower() = "FR", "Anglais", "English")
 
-        Me.LblTitlePortMIDI.Text = If(AppState.UiLanguage.ToLower() = "FR", "Port(s) midi de IO utilisé(s) :", "IO used MIDI Port(s) :")
-        Me.LblDirectoryKOBI.Text = If(AppState.UiLanguage.ToLower() = "FR", "Chemin du Programme KOBI :", "KOBI Programm directory :")
-        Me.ChkReOpenLastFile.Text = If(AppState.UiLanguage.ToLower() = "FR", "Réouvrir le dernier fichier au lancement :", "Reopen last file at startup:")
-        Me.ChkSendStats.Text = If(AppState.UiLanguage.ToLower() = "FR", "Activer l'envoi des statistiques :", "Activate statistics submission:")
-        Me.ChkAutoPlay.Text = If(AppState.UiLanguage.ToLower() = "FR", "Démarrage de la lecture après l'ouverture du fichier :", "Start playback after file open:")
-        Me.ChkSysEx.Text = If(AppState.UiLanguage.ToLower() = "FR", "Interpreter les messages Sysex :", "Interpret Sysex Messages:")
-        Me.BtnOK.Text = If(AppState.UiLanguage.ToLower() = "FR", "OK", "OK")
-        Me.BtnCancel.Text = If(AppState.UiLanguage.ToLower() = "FR", "Annuler", "Cancel")
+        Me.LblTitlePortMIDI.Text = If(Globals.UiLanguage.ToLower() = "FR", "Port(s) midi de IO utilisé(s) :", "IO used MIDI Port(s) :")
+        Me.LblDirectoryKOBI.Text = If(Globals.UiLanguage.ToLower() = "FR", "Chemin du Programme KOBI :", "KOBI Programm directory :")
+        Me.ChkReOpenLastFile.Text = If(Globals.UiLanguage.ToLower() = "FR", "Réouvrir le dernier fichier au lancement :", "Reopen last file at startup:")
+        Me.ChkSendStats.Text = If(Globals.UiLanguage.ToLower() = "FR", "Activer l'envoi des statistiques :", "Activate statistics submission:")
+        Me.ChkAutoPlay.Text = If(Globals.UiLanguage.ToLower() = "FR", "Démarrage de la lecture après l'ouverture du fichier :", "Start playback after file open:")
+        Me.ChkSysEx.Text = If(Globals.UiLanguage.ToLower() = "FR", "Interpreter les messages Sysex :", "Interpret Sysex Messages:")
+        Me.BtnOK.Text = If(Globals.UiLanguage.ToLower() = "FR", "OK", "OK")
+        Me.BtnCancel.Text = If(Globals.UiLanguage.ToLower() = "FR", "Annuler", "Cancel")
 
     End Sub
 
     Private Sub AfficherTexte()
-        Themes.Instance.Apply(AppSettings.Instance.Theme)
+        Styles.Instance.Apply(Core.PreferencesModule.Instance.Theme)
 
-        Call Themes.Instance.Apply(Me, True, "Parameters")
+        Call Styles.Instance.Apply(Me, True, "Parameters")
 
     End Sub
 
@@ -104,13 +104,13 @@ Public Class PARAMS
 
         Select Case lType
             Case CType(BtnOK.Tag, String)
-                AppSettings.Instance.MidiPort = CbPortMIDI.Text
-                AppSettings.Instance.KobiDirectory = TbDirectoryKOBI.Text
-                AppSettings.Instance.ReOpenLastFile = Me.ChkReOpenLastFile.Checked
-                AppSettings.Instance.ParseSysEx = Me.ChkSysEx.Checked
-                AppSettings.Instance.AutoPlay = Me.ChkAutoPlay.Checked
+                Core.PreferencesModule.Instance.OutputDevice = CbPortMIDI.Text
+                Core.PreferencesModule.Instance.DataFolder = TbDirectoryKOBI.Text
+                Core.PreferencesModule.Instance.RememberWindow = Me.ChkReOpenLastFile.Checked
+                Core.PreferencesModule.Instance.CheckUpdates = Me.ChkSysEx.Checked
+                Core.PreferencesModule.Instance.AutoConnect = Me.ChkAutoPlay.Checked
                 Cursor = Cursors.WaitCursor
-                AppState.SendStats = Me.ChkSendStats.Checked
+                Globals.SetServiceEnabled(Me.ChkSendStats.Checked)
                 Cursor = Cursors.Default
                 Me.DialogResult = DialogResult.OK
             Case CType(BtnCancel.Tag, String)
@@ -125,22 +125,22 @@ Public Class PARAMS
     ''' Checking the radio raises CheckedChanged, which reloads the captions in the new language.
     ''' </summary>
     Private Sub RdbFR_Click(sender As Object, e As EventArgs) Handles PbFR.Click
-        AppSettings.Instance.Language = "FR"
-        AppState.UiLanguage = AppSettings.Instance.Language
+        Core.PreferencesModule.Instance.UserName = "FR"
+        Globals.UiLanguage = Core.PreferencesModule.Instance.UserName
         RdbFR.Checked = True
     End Sub
 
     Private Sub RdbEN_Click(sender As Object, e As EventArgs) Handles PbEN.Click
-        AppSettings.Instance.Language = "EN"
-        AppState.UiLanguage = AppSettings.Instance.Language
+        Core.PreferencesModule.Instance.UserName = "EN"
+        Globals.UiLanguage = Core.PreferencesModule.Instance.UserName
         RdbEN.Checked = True
     End Sub
 
     Private Sub RdbFR_CheckedChanged(sender As Object, e As EventArgs) Handles RdbFR.CheckedChanged
         If lFirstLoading = False Then
             If RdbFR.Checked Then
-                AppSettings.Instance.Language = "FR"
-                AppState.UiLanguage = AppSettings.Instance.Language
+                Core.PreferencesModule.Instance.UserName = "FR"
+                Globals.UiLanguage = Core.PreferencesModule.Instance.UserName
             End If
 
             ' This runs for both the radio being unchecked and the one being checked.
@@ -151,8 +151,8 @@ Public Class PARAMS
     Private Sub RdbEN_CheckedChanged(sender As Object, e As EventArgs) Handles RdbEN.CheckedChanged
         If lFirstLoading = False Then
             If RdbEN.Checked Then
-                AppSettings.Instance.Language = "EN"
-                AppState.UiLanguage = AppSettings.Instance.Language
+                Core.PreferencesModule.Instance.UserName = "EN"
+                Globals.UiLanguage = Core.PreferencesModule.Instance.UserName
             End If
 
             ChargerLangue()
@@ -161,7 +161,7 @@ Public Class PARAMS
 
     Private Sub CbTheme_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CbTheme.SelectedIndexChanged
         If lFirstLoading = False Then
-            AppSettings.Instance.Theme = Me.CbTheme.Text
+            Core.PreferencesModule.Instance.Theme = Me.CbTheme.Text
             AfficherTexte()
         End If
     End Sub
@@ -170,10 +170,10 @@ Public Class PARAMS
         Dim lFolderBrousew As New FolderBrowserDialog
 
         lFolderBrousew.ShowNewFolderButton = True
-        lFolderBrousew.Description = If(AppState.UiLanguage.ToLower() = "FR", "Répertoire d'installation", "Installation folder")
+        lFolderBrousew.Description = If(Globals.UiLanguage.ToLower() = "FR", "Répertoire d'installation", "Installation folder")
         ' The browser starts from the saved folder, not from a folder picked earlier in this
         ' session but not yet saved.
-        lFolderBrousew.SelectedPath = AppSettings.Instance.KobiDirectory
+        lFolderBrousew.SelectedPath = Core.PreferencesModule.Instance.DataFolder
 
         If lFolderBrousew.ShowDialog() = DialogResult.OK Then
             Me.TbDirectoryKOBI.Text = lFolderBrousew.SelectedPath
@@ -186,7 +186,7 @@ Public Class PARAMS
         ' Disabled for the duration of the call so repeated clicks can't start overlapping tests.
         Me.BtnTest.Enabled = False
 
-        Midi.OutDevice.Test(Me.CbPortMIDI.Text)
+        EvvoBex.MidiPorts.OutDevice.playMidiOutSimple(Me.CbPortMIDI.Text)
 
         Me.BtnTest.Enabled = True
     End Sub

@@ -86,7 +86,7 @@ Public Module RecentItems
                         rk.SetValue((I + 1).ToString.PadLeft(2, "0"c), items(I))
                     Next
                 Catch ex As Exception
-                    쨓.Log.짗(StringTable.짳째 & ex.Message.Replace(StringTable.쨳, StringTable.짟), True)
+                    Globals.Log.Write(StringTable.짳째 & ex.Message.Replace(StringTable.쨳, StringTable.짟), True)
                 End Try
                 rk.Flush()
                 rk.Close()

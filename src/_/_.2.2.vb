@@ -149,7 +149,7 @@ Module 짠
         Dim penWidth As Integer = 1
         ' Inset by one and shrunk by pen width plus one so the stroke stays inside the image: a
         ' 40×16 image gets the rectangle 1,1,38,14.
-        Dim outline As GraphicsPath = 쨓.짗(New Rectangle(1, 1, img.Width - penWidth - 1, img.Height - penWidth - 1), 1)
+        Dim outline As GraphicsPath = Globals.RoundedRectangle(New Rectangle(1, 1, img.Width - penWidth - 1, img.Height - penWidth - 1), 1)
         g.DrawPath(New Pen(borderColor, penWidth), outline)
         If highlighted Then
             ' With a single surround colour, the fill fades from white at the centre to fillColor

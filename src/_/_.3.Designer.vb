@@ -43,11 +43,11 @@ Partial Class 짆
         Me.BtnMasterResetMute = New System.Windows.Forms.Button()
         Me.LblFaderValue = New System.Windows.Forms.Label()
         Me.BtnMasterSetMute = New System.Windows.Forms.Button()
-        Me.PotPan = New 쨼()
-        Me.PotReverb = New 쨼()
-        Me.PotChorus = New 쨼()
+        Me.PotPan = New CustomControls.PotControl()
+        Me.PotReverb = New CustomControls.PotControl()
+        Me.PotChorus = New CustomControls.PotControl()
         Me.VuMeter = New 쨶()
-        Me.Fader = New 짱()
+        Me.Fader = New Fader()
         Me.PnlMeter.SuspendLayout()
         CType(Me.PbSolo, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PbMute, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -238,60 +238,60 @@ Partial Class 짆
         'PotPan
         '
         Me.PotPan.BackColor = System.Drawing.SystemColors.Control
-        Me.PotPan.쨺 = 64.0!
+        Me.PotPan.DoubleClickValue = 64.0!
         Me.PotPan.ForeColor = System.Drawing.Color.Aqua
-        Me.PotPan.쨋 = 0.07!
-        Me.PotPan.쨯 = 1.0!
-        Me.PotPan.쩁 = System.Drawing.Color.Aqua
-        Me.PotPan.짚 = 0.15!
-        Me.PotPan.짳 = 0.4!
+        Me.PotPan.CapDiameter = 0.07!
+        Me.PotPan.MoveStep = 1.0!
+        Me.PotPan.IndexColor = System.Drawing.Color.Aqua
+        Me.PotPan.IndexStart = 0.15!
+        Me.PotPan.IndexEnd = 0.4!
         Me.PotPan.Location = New System.Drawing.Point(1, 262)
-        Me.PotPan.쨃 = 127
-        Me.PotPan.짗 = 쨼.PotMode.Centered
+        Me.PotPan.Maximum = 127
+        Me.PotPan.Mode = CustomControls.PotControl.PotMode.Balance
         Me.PotPan.Name = Localization.StringTable.짚짫()
-        Me.PotPan.짦 = 0.12!
+        Me.PotPan.RingDiameter = 0.12!
         Me.PotPan.Size = New System.Drawing.Size(30, 30)
         Me.PotPan.TabIndex = 7
-        Me.PotPan.짾 = 0.1!
-        Me.PotPan.짻 = 64.0!
+        Me.PotPan.SectorLineWidth = 0.1!
+        Me.PotPan.Value = 64.0!
         '
         'PotReverb
         '
         Me.PotReverb.BackColor = System.Drawing.SystemColors.Control
-        Me.PotReverb.쨺 = 0.0!
+        Me.PotReverb.DoubleClickValue = 0.0!
         Me.PotReverb.ForeColor = System.Drawing.Color.Tomato
-        Me.PotReverb.쨋 = 0.07!
-        Me.PotReverb.쨯 = 1.0!
-        Me.PotReverb.쩁 = System.Drawing.Color.Tomato
-        Me.PotReverb.짚 = 0.15!
-        Me.PotReverb.짳 = 0.4!
+        Me.PotReverb.CapDiameter = 0.07!
+        Me.PotReverb.MoveStep = 1.0!
+        Me.PotReverb.IndexColor = System.Drawing.Color.Tomato
+        Me.PotReverb.IndexStart = 0.15!
+        Me.PotReverb.IndexEnd = 0.4!
         Me.PotReverb.Location = New System.Drawing.Point(2, 222)
-        Me.PotReverb.쨃 = 100
+        Me.PotReverb.Maximum = 100
         Me.PotReverb.Name = Localization.StringTable.짚쨊()
-        Me.PotReverb.짦 = 0.12!
+        Me.PotReverb.RingDiameter = 0.12!
         Me.PotReverb.Size = New System.Drawing.Size(30, 30)
         Me.PotReverb.TabIndex = 6
-        Me.PotReverb.짾 = 0.1!
-        Me.PotReverb.짻 = 0.0!
+        Me.PotReverb.SectorLineWidth = 0.1!
+        Me.PotReverb.Value = 0.0!
         '
         'PotChorus
         '
         Me.PotChorus.BackColor = System.Drawing.SystemColors.Control
-        Me.PotChorus.쨺 = 0.0!
+        Me.PotChorus.DoubleClickValue = 0.0!
         Me.PotChorus.ForeColor = System.Drawing.Color.Yellow
-        Me.PotChorus.쨋 = 0.07!
-        Me.PotChorus.쨯 = 1.0!
-        Me.PotChorus.쩁 = System.Drawing.Color.Yellow
-        Me.PotChorus.짚 = 0.15!
-        Me.PotChorus.짳 = 0.4!
+        Me.PotChorus.CapDiameter = 0.07!
+        Me.PotChorus.MoveStep = 1.0!
+        Me.PotChorus.IndexColor = System.Drawing.Color.Yellow
+        Me.PotChorus.IndexStart = 0.15!
+        Me.PotChorus.IndexEnd = 0.4!
         Me.PotChorus.Location = New System.Drawing.Point(2, 182)
-        Me.PotChorus.쨃 = 100
+        Me.PotChorus.Maximum = 100
         Me.PotChorus.Name = Localization.StringTable.짚쨽()
-        Me.PotChorus.짦 = 0.12!
+        Me.PotChorus.RingDiameter = 0.12!
         Me.PotChorus.Size = New System.Drawing.Size(30, 30)
         Me.PotChorus.TabIndex = 5
-        Me.PotChorus.짾 = 0.1!
-        Me.PotChorus.짻 = 0.0!
+        Me.PotChorus.SectorLineWidth = 0.1!
+        Me.PotChorus.Value = 0.0!
         '
         'VuMeter
         '
@@ -303,7 +303,7 @@ Partial Class 짆
         Me.VuMeter.쨯 = 0
         Me.VuMeter.Location = New System.Drawing.Point(15, 1)
         Me.VuMeter.쨢 = System.Drawing.Color.Empty
-        Me.VuMeter.짗 = 쨶.LevelScale.Vertical_Up
+        Me.VuMeter.짗 = 쨶.LevelScale.Linear
         Me.VuMeter.Name = Localization.StringTable.짚짽()
         Me.VuMeter.Size = New System.Drawing.Size(8, 151)
         Me.VuMeter.TabIndex = 1
@@ -311,15 +311,15 @@ Partial Class 짆
         'Fader
         '
         Me.Fader.BackColor = System.Drawing.SystemColors.Control
-        Me.Fader.짵 = 100
+        Me.Fader.DoubleClickValue = 100
         Me.Fader.ForeColor = System.Drawing.Color.Gainsboro
         Me.Fader.Location = New System.Drawing.Point(2, 368)
-        Me.Fader.짙 = 127
+        Me.Fader.Maximum = 127
         Me.Fader.Name = Localization.StringTable.쨋짚()
         Me.Fader.Size = New System.Drawing.Size(28, 195)
-        Me.Fader.째 = System.Drawing.Color.Yellow
+        Me.Fader.LineColor = System.Drawing.Color.Yellow
         Me.Fader.TabIndex = 0
-        Me.Fader.쨈 = 64
+        Me.Fader.CurrentValue = 64
         '
         'Track
         '
@@ -353,16 +353,16 @@ Partial Class 짆
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Fader As 짱
+    Friend WithEvents Fader As Fader
     Friend WithEvents PnlMeter As System.Windows.Forms.Panel
     Friend WithEvents LblInstV As System.Windows.Forms.Label
     Friend WithEvents PbSolo As System.Windows.Forms.PictureBox
     Friend WithEvents PbMute As System.Windows.Forms.PictureBox
     Friend WithEvents LblName As System.Windows.Forms.Label
     Friend WithEvents PbMeter As System.Windows.Forms.PictureBox
-    Friend WithEvents PotChorus As 쨼
-    Friend WithEvents PotReverb As 쨼
-    Friend WithEvents PotPan As 쨼
+    Friend WithEvents PotChorus As CustomControls.PotControl
+    Friend WithEvents PotReverb As CustomControls.PotControl
+    Friend WithEvents PotPan As CustomControls.PotControl
     Friend WithEvents LblChorus As System.Windows.Forms.Label
     Friend WithEvents LblReverb As System.Windows.Forms.Label
     Friend WithEvents LblPan As System.Windows.Forms.Label

@@ -36,18 +36,18 @@ Module 쨐
     ''' Must run before ShowAbout, which takes its colours from the values set here.
     ''' </summary>
     Public Sub Initialize()
-        쨓.PanelBackColor = Color.FromArgb(220, 220, 220)
-        쨓.PrimaryTextColor = Color.DarkBlue
-        쨓.SecondaryTextColor = Color.Aqua
+        Globals.PanelBackColor = Color.FromArgb(220, 220, 220)
+        Globals.PrimaryTextColor = Color.DarkBlue
+        Globals.SecondaryTextColor = Color.Aqua
 
-        쨓.StatusText = 쨓.짦()
-        With 쨓.Log
-            .짗(50)
-            .짙(False)
-            .짵(True)
-            .짾(True)
-            .쨯(False)
-            .쨈(True)
+        Globals.StatusText = Globals.GetLongSerial()
+        With Globals.Log
+            .MaxFiles = 50
+            .ShowLastError = False
+            .DebugMode = True
+            .ShowTimestamp = True
+            .IsVerbose = False
+            .OpenOnClose = True
         End With
     End Sub
 
@@ -60,18 +60,18 @@ Module 쨐
 
         ' The rule lines are exactly as long as this title, so a 20-character title gets 20 "="
         ' under it and again at the end.
-        Dim t As String = StringTable.쨋쨄() & 쨓.AppShortName
+        Dim t As String = StringTable.쨋쨄() & Globals.AppShortName
         writer.WriteLine(t)
         writer.WriteLine(StrDup(t.Length, "="))
 
         ' Labels are padded to 25 so the colons line up: "Model Name" (10 characters) gets 15
         ' trailing spaces.
-        writer.WriteLine("Model Name".PadRight(25) & ": " & 쨡.Instance.짵())
+        writer.WriteLine("Model Name".PadRight(25) & ": " & Core.PreferencesModule.Instance.OutputDevice)
         ' If the value is fractional, CInt rounds half to even, so 2.5 prints as 2. A value that
         ' cannot convert throws.
-        writer.WriteLine("Pitch Bend Range".PadRight(25) & ": " & CInt(쨓.쨢("Pitch Bend Range", 0)))
-        writer.WriteLine("Master Tune".PadRight(25) & ": " & CInt(쨓.쨢("Master Tune", 0)))
-        writer.WriteLine("Initial Tempo".PadRight(25) & ": " & CInt(쨓.쨢("Initial Tempo", 0)))
+        writer.WriteLine("Pitch Bend Range".PadRight(25) & ": " & CInt(Globals.ReadRegistryValue("Pitch Bend Range", 0)))
+        writer.WriteLine("Master Tune".PadRight(25) & ": " & CInt(Globals.ReadRegistryValue("Master Tune", 0)))
+        writer.WriteLine("Initial Tempo".PadRight(25) & ": " & CInt(Globals.ReadRegistryValue("Initial Tempo", 0)))
 
         writer.WriteLine(StrDup(t.Length, "="))
     End Sub
@@ -83,39 +83,39 @@ Module 쨐
     ''' </summary>
     Public Sub ShowAbout(ByRef rtb As RichTextBox)
         ' bg takes the text colour and fc the panel colour, the same pair Initialize sets.
-        Dim bg As Color = 쨓.PrimaryTextColor, fc As Color = 쨓.PanelBackColor, fn As String = SystemFonts.DefaultFont.Name
-        쨓.짗(rtb, StringTable.쨋쨍() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
-        쨓.짗(rtb, StringTable.쨋짐() & Environment.NewLine, New Font(fn, 11.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
-        쨓.짗(rtb, StringTable.쨋짲() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
-        쨓.짗(rtb, StringTable.쨋짞() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, 쨓.AppName, New Font(fn, 10.0, FontStyle.Italic Or FontStyle.Bold), Color.FromArgb(99, 36, 35), fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨷() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋짨() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋짼() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, 쨓.AppName, New Font(fn, 10.0, FontStyle.Italic Or FontStyle.Bold), Color.FromArgb(99, 36, 35), fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨱() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋짖() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋짴() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋짒() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨨() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨩() & 쨓.짾(Path.Combine(쨓.InstallDirectory, StringTable.쨋짬())) & StringTable.쨋쨥() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨖() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨴() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨛() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨤() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨸() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쩅() & 쨓.짾(Path.Combine(쨓.InstallDirectory, StringTable.쨋쨣())) & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋짣() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
-        쨓.짗(rtb, StringTable.쨋쨳() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
-        쨓.짗(rtb, StringTable.쨋쨪() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
-        쨓.짗(rtb, StringTable.쨋쩃() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Center)
+        Dim bg As Color = Globals.PrimaryTextColor, fc As Color = Globals.PanelBackColor, fn As String = SystemFonts.DefaultFont.Name
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨍() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짐() & Environment.NewLine, New Font(fn, 11.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짲() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짞() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Globals.AppName, New Font(fn, 10.0, FontStyle.Italic Or FontStyle.Bold), Color.FromArgb(99, 36, 35), fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨷() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짨() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짼() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Globals.AppName, New Font(fn, 10.0, FontStyle.Italic Or FontStyle.Bold), Color.FromArgb(99, 36, 35), fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨱() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짖() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짴() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짒() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨨() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨩() & Globals.GetFileVersion(Path.Combine(Globals.InstallDirectory, StringTable.쨋짬())) & StringTable.쨋쨥() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨖() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨴() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨛() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨤() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨸() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쩅() & Globals.GetFileVersion(Path.Combine(Globals.InstallDirectory, StringTable.쨋쨣())) & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋짣() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Left)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨳() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쨪() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Bold), bg, fc, HorizontalAlignment.Center)
+        Globals.AppendFormattedText(rtb, StringTable.쨋쩃() & Environment.NewLine, New Font(fn, 10.0, FontStyle.Regular), bg, fc, HorizontalAlignment.Center)
 
     End Sub
 

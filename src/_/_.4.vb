@@ -59,10 +59,10 @@ Public Class 짆
      Description("Couleur du trait sur le curseur")>
     Public Property BaseLineColorA() As Color
         Set(value As Color)
-            Me.Fader.째 = value
+            Me.Fader.LineColor = value
         End Set
         Get
-            Return Me.Fader.째
+            Return Me.Fader.LineColor
         End Get
     End Property
 
@@ -104,7 +104,7 @@ Public Class 짆
                 Case Else
                     ' Only the low seven bits index the instrument list, so 130 shows entry 2 and
                     ' -2 shows entry 126.
-                    setInstrument.Invoke(짥.Instruments(_patch And 127))
+                    setInstrument.Invoke(EvvoBex.MidiPorts.Instruments(_patch And 127))
             End Select
 
             Me.LblInstV.Invalidate()
@@ -137,7 +137,7 @@ Public Class 짆
     Public ReadOnly Property LevelPercent As Single
         Get
             ' This is the fader value as a fraction of its maximum, for example 64 / 127 ≈ 0.504.
-            Return CSng(Me.Fader.쨈 / Me.Fader.짙)
+            Return CSng(Me.Fader.CurrentValue / Me.Fader.Maximum)
         End Get
     End Property
 
@@ -193,10 +193,10 @@ Public Class 짆
      Description("MouseWheel autorisé")>
     Public Property AllowWheel() As Boolean
         Set(value As Boolean)
-            Me.Fader.짾 = value
+            Me.Fader.MouseWheelEnabled = value
         End Set
         Get
-            Return Me.Fader.짾
+            Return Me.Fader.MouseWheelEnabled
         End Get
     End Property
 
@@ -209,10 +209,10 @@ Public Class 짆
      Description("Valeur mini du fader")>
     Public Property MinimumLevel() As Integer
         Set(value As Integer)
-            Me.Fader.쨯 = value
+            Me.Fader.Minimum = value
         End Set
         Get
-            Return Me.Fader.쨯
+            Return Me.Fader.Minimum
         End Get
     End Property
 
@@ -225,10 +225,10 @@ Public Class 짆
      Description("Valeur maxi du fader")>
     Public Property MaximumLevel() As Integer
         Set(value As Integer)
-            Me.Fader.짙 = value
+            Me.Fader.Maximum = value
         End Set
         Get
-            Return Me.Fader.짙
+            Return Me.Fader.Maximum
         End Get
     End Property
 
@@ -241,10 +241,10 @@ Public Class 짆
      Description("Valeur du fader sur DoubleClic")>
     Public Property DefaultLevel() As Integer
         Set(value As Integer)
-            Me.Fader.짵 = value
+            Me.Fader.DoubleClickValue = value
         End Set
         Get
-            Return Me.Fader.짵
+            Return Me.Fader.DoubleClickValue
         End Get
     End Property
 
@@ -260,11 +260,11 @@ Public Class 짆
             ' The flag stops ChorusChanged from echoing a value the host set itself. It relies on
             ' the pot raising ValueChanged during the assignment.
             _raiseEvents = False
-            Me.PotChorus.짻 = value
+            Me.PotChorus.Value = value
             _raiseEvents = True
         End Set
         Get
-            Return CInt(Me.PotChorus.짻)
+            Return CInt(Me.PotChorus.Value)
         End Get
     End Property
 
@@ -278,11 +278,11 @@ Public Class 짆
     Public Property ReverbValue() As Integer
         Set(value As Integer)
             _raiseEvents = False
-            Me.PotReverb.짻 = value
+            Me.PotReverb.Value = value
             _raiseEvents = True
         End Set
         Get
-            Return CInt(Me.PotReverb.짻)
+            Return CInt(Me.PotReverb.Value)
         End Get
     End Property
 
@@ -296,11 +296,11 @@ Public Class 짆
     Public Property PanVal() As Integer
         Set(value As Integer)
             _raiseEvents = False
-            Me.PotPan.짻 = value
+            Me.PotPan.Value = value
             _raiseEvents = True
         End Set
         Get
-            Return CInt(Me.PotPan.짻)
+            Return CInt(Me.PotPan.Value)
         End Get
     End Property
 
@@ -317,7 +317,7 @@ Public Class 짆
             ' _level is set before the fader so the getter returns the requested value even if no
             ' ValueChanged follows.
             _level = value
-            Me.Fader.쨈 = _level
+            Me.Fader.CurrentValue = _level
             ' DoEvents runs pending messages while the flag is still False, so any fader change
             ' handled in that window raises no FaderChanged, including one made by the user.
             Application.DoEvents()
@@ -354,13 +354,13 @@ Public Class 짆
                        ' outside is not raised back as FaderChanged. This only holds if the fader
                        ' raises ValueChanged during the assignment.
                        _raiseEvents = False
-                       Me.Fader.쨈 = o
+                       Me.Fader.CurrentValue = o
                        _raiseEvents = True
                    End Sub
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent(). 
-        Me.Fader.짗 = New System.Drawing.Size(15, 32)
-        Me.Fader.쨢 = Color.Gray
+        Me.Fader.SliderSize = New System.Drawing.Size(15, 32)
+        Me.Fader.TrackColor = Color.Gray
         Me.LblInstV.Left += 1
 
         Me.LblInstV.BackColor = Color.Black
@@ -380,8 +380,8 @@ Public Class 짆
         ' The fader is set before its handler is attached, so this start value raises no
         ' FaderChanged and leaves _levelRatio and the value label untouched. _level is copied by
         ' hand for the same reason.
-        Me.Fader.쨈 = 80
-        _level = Me.Fader.쨈
+        Me.Fader.CurrentValue = 80
+        _level = Me.Fader.CurrentValue
         AddHandler Me.Fader.ValueChanged, AddressOf Fader_ValueChanged
         ' With the defaults (standard, no solo anywhere, not muted) this leaves the strip audible.
         UpdateAudible()  ' Initialise Solo ok
@@ -510,7 +510,7 @@ Public Class 짆
                 Me.Width = 50
                 With Me.Fader
                     .Width = Me.Width - 6 ' Width
-                    .짗 = New Size(25, 32)
+                    .SliderSize = New Size(25, 32)
                 End With
 
                 Me.LblName.Width = Me.Width - 3
@@ -590,12 +590,12 @@ Public Class 짆
     End Sub
 
     Private Sub Fader_ValueChanged(ByVal o As Object, ByVal [as] As EventArgs)
-        _level = Me.Fader.쨈
+        _level = Me.Fader.CurrentValue
         ' "/" is floating division in VB, so 64 / 127 gives about 0.504 rather than 0.
-        _levelRatio = CSng(Me.Fader.쨈 / Me.Fader.짙)
+        _levelRatio = CSng(Me.Fader.CurrentValue / Me.Fader.Maximum)
         ' The percent shown is rounded by CInt. For example, 64 of 127 gives 50.39, shown as 50,
         ' and 127 of 127 shows 100.
-        Me.LblFaderValue.Text = CInt((Me.Fader.쨈 / Me.Fader.짙) * 100).ToString
+        Me.LblFaderValue.Text = CInt((Me.Fader.CurrentValue / Me.Fader.Maximum) * 100).ToString
 
         UpdateAudible() ' Manage IsAudible
 

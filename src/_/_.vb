@@ -13,7 +13,7 @@ Public Class 쨺
 	Const EM_SETTABSTOPS As Integer = 203
 
 	<DllImport("user32.dll", CharSet:=CharSet.Auto, EntryPoint:="SendMessage")> _
-	Public Shared Function 짗(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As Integer, ByRef lParam As IntPtr) As IntPtr
+	Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As Integer, ByRef lParam As IntPtr) As IntPtr
 	End Function
 
 	<DllImport("user32.dll", EntryPoint:="HideCaret")> _
@@ -44,16 +44,16 @@ Public Class 쨺
     'Load Form
     Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Text = If(쨓.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짷(), StringTable.쨢쨀())
+        Text = If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짷(), StringTable.쨢쨀())
 
-        짧.Instance.fr(Me, True, StringTable.쨢쨭())
+        Styles.Instance.Apply(Me, True, StringTable.쨢쨭())
 
         'Créer le Doc
 
         notes.Clear()
         Dim NoteTxt As String = String.Empty
 
-        Using sr As New System.IO.StreamReader(System.IO.Path.Combine(쨓.ExecutableDirectory, 쨓.AppName & StringTable.쨢짋()))
+        Using sr As New System.IO.StreamReader(System.IO.Path.Combine(Globals.ExecutableDirectory, Globals.AppName & StringTable.쨢짋()))
             Dim sLigne As String
             Dim iEntetes As Integer = 0
             Do
@@ -91,14 +91,14 @@ Public Class 쨺
             .Clear()
             .Font = New Font(StringTable.쨢쩂(), 13, FontStyle.Regular)
             Dim lTabs As New IntPtr(12)   'Celoche pour 14 pt.
-            짗(.Handle, EM_SETTABSTOPS, 1, lTabs)
+            SendMessage(.Handle, EM_SETTABSTOPS, 1, lTabs)
 
             'Charge la Note courante
             .Text = NoteTxt
             .Tag = 0  'page précédente
             ShowPage()
 
-            쨓.째(StringTable.쨢쨰())
+            Globals.IncrementRegistryValue(StringTable.쨢쨰())
 
         End With
 
