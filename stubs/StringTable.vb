@@ -1,5 +1,7 @@
 ' Stand-in for the program's hidden string table, which is not part of this code: every member gives
 ' its own name as its value. FtpHostName and FtpIpAddress read the FtpHost setting (App.config).
+' 짹 and 짶 are date formats of one character, which .NET reads as a standard format and refuses:
+' the custom-format prefix % makes them format as their own name.
 Namespace Localization
     Public NotInheritable Class StringTable
         Public Shared ReadOnly Property FtpHostName As String = Configuration.ConfigurationManager.AppSettings("FtpHost")
@@ -377,7 +379,7 @@ Namespace Localization
         Public Shared ReadOnly Property 짵쨙 As String = "짵쨙"
         Public Shared ReadOnly Property 짵쨽 As String = "짵쨽"
         Public Shared ReadOnly Property 짵쩂 As String = "짵쩂"
-        Public Shared ReadOnly Property 짶 As String = "짶"
+        Public Shared ReadOnly Property 짶 As String = "%짶"
         Public Shared ReadOnly Property 째짆 As String = "째짆"
         Public Shared ReadOnly Property 째짇 As String = "째짇"
         Public Shared ReadOnly Property 째질 As String = "째질"
@@ -506,7 +508,7 @@ Namespace Localization
         Public Shared ReadOnly Property 째쩃 As String = "째쩃"
         Public Shared ReadOnly Property 째쩄 As String = "째쩄"
         Public Shared ReadOnly Property 째쩅 As String = "째쩅"
-        Public Shared ReadOnly Property 짹 As String = "짹"
+        Public Shared ReadOnly Property 짹 As String = "%짹"
         Public Shared ReadOnly Property 짼 As String = "짼"
         Public Shared ReadOnly Property 짾질 As String = "짾질"
         Public Shared ReadOnly Property 짿 As String = "짿"

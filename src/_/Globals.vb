@@ -36,7 +36,7 @@ Namespace 짗
         Public Const QuoteChar As String = """"
 
         ''' <summary>
-        ''' Stays Nothing until Initialize finishes. Terminate, SetServiceEnabled, Logger.Open and
+        ''' Stays Nothing until Initialize finishes. Terminate, SetServiceEnabled and
         ''' the fallback in Logger.Write all dereference it.
         ''' </summary>
         Friend SettingsStore As LogWriter
@@ -717,7 +717,8 @@ Namespace 짗
         ''' Retourne la lettre du disque système
         ''' </summary>
         Public Function GetSystemDriveLetter() As String
-            Return Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.System)).Replace(StringTable.쨈집(), StringTable.짛()).Replace(StringTable.쨈쨲(), StringTable.짛())
+            ' The separator keeps the path legal where the system folder is empty (Mono), whose root is then "/".
+            Return Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.System) & Path.DirectorySeparatorChar).Replace(StringTable.쨈집(), StringTable.짛()).Replace(StringTable.쨈쨲(), StringTable.짛())
         End Function
 
         Public Function GetProcessorSignature() As String
@@ -2769,7 +2770,7 @@ Namespace 짗
                     ' log then shows today.
                     dayCount = CInt(ReadRegistryValue(StringTable.질(), DateDiff(DateInterval.Day, Epoch, DateTime.Now)))
                     Write(StringTable.짳짍().PadRight(LogLabelWidth) & StringTable.짳짿() & CStr(dayCount) & StringTable.짵쨙() & Epoch.AddDays(dayCount).ToString(StringTable.짶()) & StringTable.짵짶(), False)
-                    Write(StringTable.짳짘().PadRight(LogLabelWidth) & StringTable.짳짿() & SettingsStore.LogFolder, False)
+                    Write(StringTable.짳짘().PadRight(LogLabelWidth) & StringTable.짳짿() & SettingsStore?.LogFolder, False)
                     Write(StringTable.짎짗().PadRight(LogLabelWidth) & StringTable.짳짿() & CStr(CBool(ReadRegistryValue(StringTable.짓(), True))), False)
                     If Debugger.IsAttached Then
                         Write(String.Empty, False)
@@ -2819,7 +2820,13 @@ Namespace 짗
                     Write(StringTable.짎쨈() & Now.ToString(StringTable.짎짙()), True)
                     _writer.Close()
                     If _openOnClose Then
-                        Process.Start(_filePath)
+                        ' Where no program opens the file (Mono opens no document), that is kept as the last error.
+                        Try
+                            Process.Start(_filePath)
+                        Catch ex As ComponentModel.Win32Exception
+                            _lastError = ex.Message
+                            _hasError = True
+                        End Try
                     End If
                 End If
                 ' Cleared even when already Nothing. The next Write opens a new file, with
