@@ -22,7 +22,8 @@ Public NotInheritable Class Program
 
     ''' <summary>
     ''' Start-up in the order the code implies: globals, preferences and theme, command line,
-    ''' first-run record, then the splash around the update check when one is due.
+    ''' first-run record, the solo and mute badges of the track strips, then the splash around the
+    ''' update check when one is due.
     ''' </summary>
     Public Shared Sub Start()
         Application.EnableVisualStyles()
@@ -32,6 +33,10 @@ Public NotInheritable Class Program
         Styles.Instance.Apply(Core.PreferencesModule.Instance.Theme)
         짗.CommandLineHandler.HandleArguments()
         짗.쨃.짗()
+        For tag As Integer = 0 To 3
+            짗.짠.Badges(tag) = New Bitmap(40, 16) With {.Tag = tag}
+            짗.짠.DrawBadge(짗.짠.Badges(tag), Styles.Instance.Style_Du_Programme.Fond)
+        Next
 
         Options.SplashMode = True
         짗.LoadingStatus.StartLoading(1000, True, False)

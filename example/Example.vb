@@ -1,0 +1,37 @@
+''' <summary>
+''' Plays the part of the main window, which is not in this code: runs the program's own start-up,
+''' opens the screen named on the command line, then runs the program's own shut-down.
+''' </summary>
+Module Example
+    Sub Main(args As String())
+        Program.Start()
+        Select Case If(args.Length > 0, args(0), "")
+            Case "notes"
+                Using screen As New 짗.쨺() : screen.ShowDialog() : End Using
+            Case "contact"
+                Using screen As New 짗.GoodContact() : screen.ShowDialog() : End Using
+            Case "settings"
+                Using screen As New 짗.PARAMS() : screen.ShowDialog() : End Using
+            Case "about"
+                Using screen As New EvvoBex.AboutForm() : screen.ShowDialog() : End Using
+            Case "slice"
+                짗.짠.SliceConfig.Channel = 9
+                짗.짠.SliceConfig.Patch = 24
+                Using screen As New AppCore.FrmSliceConfig() : screen.ShowDialog() : End Using
+            Case "events"
+                짗.짠.StatusText = args(1)
+                Using screen As New OBSAFEN.FrmView_MIDI_Events() : screen.ShowDialog() : End Using
+            Case "strip"
+                Using host As New Form() With {.Text = "strip", .AutoSize = True}
+                    Dim standard As New 짗.짆() With {.Left = 0}
+                    Dim master As New 짗.짆() With {.DisplayA = 짗.짆.ChannelMode.Master}
+                    master.Left = standard.Right
+                    host.Controls.AddRange({standard, master})
+                    host.ShowDialog()
+                End Using
+            Case Else
+                Console.Error.WriteLine("example notes|contact|settings|about|slice|events FILE|strip")
+        End Select
+        짗.Globals.Terminate()
+    End Sub
+End Module

@@ -1,0 +1,46 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs the program's own start-up once for the test run, and answers the modal screens that a
+''' test opens.
+''' </summary>
+Public Module TestHost
+    Private started As Boolean
+
+    ''' <summary>
+    ''' Runs action outside xunit's context: the statistics worker that the start-up launches is
+    ''' an operation that never ends, and xunit would wait for it.
+    ''' </summary>
+    Public Sub WithoutContext(action As Action)
+        Dim saved As SynchronizationContext = SynchronizationContext.Current
+        SynchronizationContext.SetSynchronizationContext(Nothing)
+        Try
+            action()
+        Finally
+            SynchronizationContext.SetSynchronizationContext(saved)
+        End Try
+    End Sub
+
+    Public Sub EnsureStarted()
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        If started Then Exit Sub
+        started = True
+        WithoutContext(AddressOf Program.Start)
+    End Sub
+
+    ''' <summary>
+    ''' When the next form of type T is shown, runs answer on it (from the form's own message
+    ''' loop), so a modal screen can be driven and closed.
+    ''' </summary>
+    Public Sub WhenShown(Of T As Form)(answer As Action(Of T))
+        Dim timer As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim shown As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   If shown Is Nothing Then Exit Sub
+                                   timer.Stop()
+                                   timer.Dispose()
+                                   answer(shown)
+                               End Sub
+        timer.Start()
+    End Sub
+End Module
