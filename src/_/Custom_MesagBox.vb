@@ -260,9 +260,9 @@ Public Class Custom_MesagBox
             ' Any unrecognised tag is treated as Cancel.
             SH_UserDialogResult = DialogResult.Cancel
         End If
-        ' Disposing the modal form ends ShowDialog, so SH_UserDialogResult must be set before this
-        ' line.
-        SH_CustomMessageBox.Dispose()
+        ' Closing the modal form ends ShowDialog, so SH_UserDialogResult must be set before this
+        ' line. (Disposing it instead leaves the screens below disabled under Mono.)
+        SH_CustomMessageBox.Close()
     End Sub
 
     Private Shared Sub IconKindSetup(ByVal SH_MessageBoxIcon As MessageBoxIcon)

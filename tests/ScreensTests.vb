@@ -1,0 +1,55 @@
+Public Class ScreensTests
+    <Fact>
+    Public Sub NotesShowTheShippedFilePageByPage()
+        TestHost.EnsureStarted()
+        Dim viewings As Integer = CInt(짗.Globals.ReadRegistryValue(Localization.StringTable.쨢쨰, 0))
+        Using notes As New 짗.쨺()
+            notes.Show()
+            ' The buttons' steps are hidden strings; the test gives them the numbers they stand for.
+            notes.BtnDown.Tag = 1 : notes.BtnUp.Tag = -1
+            Assert.Contains("First page", notes.TbNotes.Text)
+            Assert.False(notes.BtnUp.Visible) : Assert.True(notes.BtnDown.Visible)
+            notes.BtnDown.PerformClick()
+            Assert.Contains("Second page", notes.TbNotes.Text)
+            Assert.True(notes.BtnUp.Visible) : Assert.True(notes.BtnDown.Visible)
+            notes.BtnDown.PerformClick()
+            Assert.Contains("Third page", notes.TbNotes.Text)
+            Assert.False(notes.BtnDown.Visible)
+            notes.BtnUp.PerformClick()
+            Assert.Contains("Second page", notes.TbNotes.Text)
+        End Using
+        Assert.Equal(viewings + 1, CInt(짗.Globals.ReadRegistryValue(Localization.StringTable.쨢쨰, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub ContactSendsTheMessageOrAsksForTheMissingField()
+        TestHost.EnsureStarted()
+        Dim folder As String = 짗.Globals.SettingsStore.LogFolder
+        Using contact As New 짗.GoodContact()
+            contact.Show()
+            ' An address of spaces counts as empty: Yes keeps the screen and the text.
+            contact.TbMessage.Text = "Hello there" : contact.TbMail.Text = "   "
+            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "Yes"))
+            MessageBoxTests.Click(contact.BtnSend)
+            Assert.False(contact.IsDisposed)
+            Assert.Equal("Hello there", contact.TbMessage.Text)
+
+            Dim before As String() = Directory.GetFiles(folder)
+            contact.TbMail.Text = " user@example.org "
+            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "OK"))
+            MessageBoxTests.Click(contact.BtnSend)
+            Dim text As String = File.ReadAllText(Directory.GetFiles(folder).Except(before).Single())
+            Assert.Contains("user@example.org" & vbCrLf, text.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+            Assert.Contains("Hello there", text)
+            Application.DoEvents()
+            Assert.True(contact.IsDisposed)
+        End Using
+        Using contact As New 짗.GoodContact()
+            contact.Show()
+            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "No"))
+            MessageBoxTests.Click(contact.BtnSend)
+            Application.DoEvents()
+            Assert.True(contact.IsDisposed)
+        End Using
+    End Sub
+End Class
