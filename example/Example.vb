@@ -23,7 +23,7 @@ Module Example
                 Using screen As New OBSAFEN.FrmView_MIDI_Events() : screen.ShowDialog() : End Using
             Case "strip"
                 Using host As New Form() With {.Text = "strip", .AutoSize = True}
-                    Dim standard As New 짗.짆() With {.Left = 0}
+                    Dim standard As New 짗.짆() With {.Left = 0, .PatchNumber = 0, .Solo = False, .Mute = False, .Level = 100}
                     Dim master As New 짗.짆() With {.DisplayA = 짗.짆.ChannelMode.Master}
                     master.Left = standard.Right
                     host.Controls.AddRange({standard, master})
