@@ -120,9 +120,9 @@ Module Logging
                     Dim org As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
                     Dim obh As Integer
                     obh = CInt(Globals.ReadRegistryValue(StringTable.짚쨗, org))
-                    ' If today's day count is not greater than the value read back, the method
-                    ' exits before any file or purge signal.
-                    If org > obh Then
+                    ' The value read back is the next day allowed; before it, the method exits
+                    ' before any file or purge signal.
+                    If org >= obh Then
                         Globals.WriteRegistryValue(StringTable.짚쨗, org + 1)
                     Else
                         Exit Sub
@@ -131,7 +131,7 @@ Module Logging
                     Dim org As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
                     Dim obh As Integer
                     obh = CInt(Globals.ReadRegistryValue(StringTable.짚쨍, org))
-                    If org > obh Then
+                    If org >= obh Then
                         Globals.WriteRegistryValue(StringTable.짚쨍, org + 1)
                     Else
                         Exit Sub
