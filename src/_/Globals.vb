@@ -301,9 +301,9 @@ Namespace 짗
         End Sub
 
         ''' <summary>
-        ''' The value is written on every call. 짳.짗 is told only when the state differs from the
+        ''' The value is written on every call. WriteLog is told only when the state differs from the
         ''' stored one, and an absent value counts as True. With nothing stored and state False, the
-        ''' call writes False and reports Disabled.
+        ''' call writes False and reports Failure.
         ''' </summary>
         Public Sub SetServiceEnabled(ByVal state As Boolean)
             Dim previousValue As Boolean = CBool(ReadRegistryValue(StringTable.짓(), True))
@@ -2421,7 +2421,7 @@ Namespace 짗
 
         ''' <summary>
         ''' Writes one session log file, opened on the first Write. Open keeps the folder down to
-        ''' _maxFiles older logs.
+        ''' _maxFiles logs, this session's included.
         ''' </summary>
         Public Class Logger
             Private Const MaxLevel As Integer = 10
@@ -2673,10 +2673,10 @@ Namespace 짗
                     'Supprime les fichiers les plus anciens
                     If UBound(names) >= _maxFiles Then
                         ' names(0) is the empty slot created above, so files sit at indices 1 to
-                        ' n, newest first. With _maxFiles at 50 and 60 existing logs, indices 49
-                        ' to 60 are deleted. That leaves the 48 newest logs before this session's
+                        ' n, newest first. With _maxFiles at 50 and 60 existing logs, indices 50
+                        ' to 60 are deleted. That leaves the 49 newest logs before this session's
                         ' file is added.
-                        For i As Integer = _maxFiles - 1 To UBound(names)
+                        For i As Integer = _maxFiles To UBound(names)
                             File.Delete(Path.Combine(_folder, names(i)))
                         Next
                     End If
