@@ -561,6 +561,8 @@ Public Module FtpModule
 
                     _ErrorMessage = ex.Message
 
+                    FtpStatus = False
+
                 End Try
             End Using
 
@@ -975,6 +977,11 @@ Public Module FtpModule
                     Case FluentFTP.FtpStatus.Success
 
                         FtpStatus = True
+
+                    ' UploadFile reports a missing local file as Failed, without an exception.
+                    Case FluentFTP.FtpStatus.Failed
+
+                        FtpStatus = False
 
                     Case FluentFTP.FtpStatus.Skipped
 
