@@ -6,8 +6,6 @@ Namespace EvvoBex
 Public Module RichTextBoxHelper
     Public Sub Terminate_Overscroll_RichTextBox(rtb As RichTextBox)
         rtb.ScrollBars = RichTextBoxScrollBars.None
-        rtb.ReadOnly = True
-        rtb.TabStop = False
         AddHandler rtb.MouseWheel, AddressOf IgnoreWheel
         AddHandler rtb.VScroll, AddressOf BackToTop
     End Sub
