@@ -13,6 +13,7 @@ Module Example
             Case "settings"
                 Using screen As New 짗.PARAMS() : screen.ShowDialog() : End Using
             Case "about"
+                Program.Options.NewVersionAvailable = args.Length > 1 AndAlso args(1) = "new"
                 Using screen As New EvvoBex.AboutForm() : screen.ShowDialog() : End Using
             Case "slice"
                 짗.짠.SliceConfig.Channel = 9
