@@ -38,7 +38,9 @@ Public Class ScreensTests
             contact.TbMail.Text = " user@example.org "
             TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "OK"))
             MessageBoxTests.Click(contact.BtnSend)
-            Dim text As String = File.ReadAllText(Directory.GetFiles(folder).Except(before).Single())
+            Dim sent As String = Directory.GetFiles(folder).Except(before).Single()
+            Dim text As String = File.ReadAllText(sent)
+            File.Delete(sent)
             Assert.Contains("user@example.org" & vbCrLf, text.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
             Assert.Contains("Hello there", text)
             Application.DoEvents()

@@ -41,7 +41,7 @@ Public Class StartupTests
         start.EnvironmentVariables("HOME") = copy
         Using app As Process = Process.Start(start)
             ' The message box, captioned with the program's name, waits; Return answers it.
-            Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --onlyvisible --name ^App$ key --window %1 Return") With {.UseShellExecute = False})
+            Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --onlyvisible --pid " & app.Id & " --name ^App$ key --window %1 Return") With {.UseShellExecute = False})
             Assert.True(search.WaitForExit(60000))
             Assert.True(app.WaitForExit(30000))
             Assert.Equal(0, app.ExitCode)
