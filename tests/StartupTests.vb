@@ -41,9 +41,14 @@ Public Class StartupTests
         start.EnvironmentVariables("HOME") = copy
         Using app As Process = Process.Start(start)
             ' The message box, captioned with the program's name, waits; Return answers it.
-            Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --onlyvisible --pid " & app.Id & " --name ^App$ key --window %1 Return") With {.UseShellExecute = False})
-            Assert.True(search.WaitForExit(60000))
-            Assert.True(app.WaitForExit(30000))
+            Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --onlyvisible --pid " & app.Id & " --name ^App$") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim window As String = search.StandardOutput.ReadLine()
+            Assert.NotNull(window)
+            For attempt As Integer = 1 To 20
+                Process.Start(New ProcessStartInfo("xdotool", "key --window " & window & " Return") With {.UseShellExecute = False}).WaitForExit()
+                If app.WaitForExit(1000) Then Exit For
+            Next
+            Assert.True(app.HasExited)
             Assert.Equal(0, app.ExitCode)
         End Using
         ' It stopped before the machine was recorded.
