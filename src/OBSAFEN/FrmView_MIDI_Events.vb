@@ -671,8 +671,6 @@ Partial Public Class FrmView_MIDI_Events
     Private Sub Erreur_Lecture_Entete_MIDI(sMessage As String, SH_BackColor As Boolean)
         짗.Globals.Log.Write(sMessage & " : " & 짗.짠.StatusText, True)
         짗.Custom_MesagBox.Show(sMessage & vbNewLine & 짗.짠.StatusText, Text, MessageBoxButtons.OK, MessageBoxIcon.Error, SH_BackColor)
-        ' Sous Mono, une boîte modale ouverte pendant Load laisse la fenêtre désactivée.
-        Enabled = True
     End Sub
 
 End Class
