@@ -265,7 +265,7 @@ Namespace 짗
                 End
             End If
 
-            ' SettingsStore is assigned only after store.짗 returns. Code reached from inside that
+            ' SettingsStore is assigned only after the LogFolder setter returns. Code reached from inside that
             ' call still sees Nothing.
             Dim store As New LogWriter()
             store.LogFolder = Path.Combine(RoamingAppDataPath, StringTable.쨯쩀())
