@@ -6,13 +6,6 @@ Public Class MessageBoxTests
         box.PnlFooter.Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)().Single(Function(b) CStr(b.Tag) = key).PerformClick()
     End Sub
 
-    ''' <summary>
-    ''' Raises a button's Click as a user's click does, whether or not its form has the focus.
-    ''' </summary>
-    Friend Shared Sub Click(target As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub EachButtonSetShowsItsButtonsAndReturnsThePressedOneOrItsEscapeOnX()
         WindowsFormsSynchronizationContext.AutoInstall = False

@@ -30,14 +30,14 @@ Public Class ScreensTests
             ' An address of spaces counts as empty: Yes keeps the screen and the text.
             contact.TbMessage.Text = "Hello there" : contact.TbMail.Text = "   "
             TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "Yes"))
-            MessageBoxTests.Click(contact.BtnSend)
+            Raise(contact.BtnSend, "OnClick", EventArgs.Empty)
             Assert.False(contact.IsDisposed)
             Assert.Equal("Hello there", contact.TbMessage.Text)
 
             Dim before As String() = Directory.GetFiles(folder)
             contact.TbMail.Text = " user@example.org "
             TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "OK"))
-            MessageBoxTests.Click(contact.BtnSend)
+            Raise(contact.BtnSend, "OnClick", EventArgs.Empty)
             Dim sent As String = Directory.GetFiles(folder).Except(before).Single()
             Dim text As String = File.ReadAllText(sent)
             File.Delete(sent)
@@ -49,7 +49,7 @@ Public Class ScreensTests
         Using contact As New 짗.GoodContact()
             contact.Show()
             TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "No"))
-            MessageBoxTests.Click(contact.BtnSend)
+            Raise(contact.BtnSend, "OnClick", EventArgs.Empty)
             Application.DoEvents()
             Assert.True(contact.IsDisposed)
         End Using

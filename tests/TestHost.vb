@@ -29,6 +29,14 @@ Public Module TestHost
     End Sub
 
     ''' <summary>
+    ''' Plays a user action through a control's own On... method (OnClick, OnMouseDown ...), whether
+    ''' or not its form has the focus.
+    ''' </summary>
+    Public Sub Raise(control As Control, name As String, e As EventArgs)
+        GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
+    End Sub
+
+    ''' <summary>
     ''' When the next form of type T is shown, runs answer on it (from the form's own message
     ''' loop), so a modal screen can be driven and closed.
     ''' </summary>

@@ -5,10 +5,6 @@ Imports System.Reflection
 ''' through the controls' own On... methods (click, double click, wheel, mouse down/move).
 ''' </summary>
 Public Class TrackStripTests
-    Private Shared Sub Raise(control As Control, name As String, e As EventArgs)
-        GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {e})
-    End Sub
-
     <Fact>
     Public Sub SoloAndMuteClicksDecideWhichStripsAreAudible()
         TestHost.EnsureStarted()
