@@ -9,18 +9,6 @@ Public Class AboutTests
         Program.Options.NewVersionAvailable = False
     End Sub
 
-    ''' <summary>
-    ''' Pumps messages until done holds, for at most two seconds.
-    ''' </summary>
-    Private Shared Function Pump(done As Func(Of Boolean)) As Boolean
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        While Not done() AndAlso clock.ElapsedMilliseconds < 2000
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return done()
-    End Function
-
     <Fact>
     Public Sub AboutBoxHoldsTheCreditsAndClosesOnOK()
         TestHost.EnsureStarted()

@@ -41,7 +41,8 @@ Public Class ScreensTests
             Dim sent As String = Directory.GetFiles(folder).Except(before).Single()
             Dim text As String = File.ReadAllText(sent)
             File.Delete(sent)
-            Assert.Contains("user@example.org" & vbCrLf, text.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+            ' The address is sent trimmed.
+            Assert.Contains(text.Split({vbCrLf, vbLf}, StringSplitOptions.None), Function(line) line.EndsWith(Localization.StringTable.쨋쨗 & "user@example.org"))
             Assert.Contains("Hello there", text)
             Application.DoEvents()
             Assert.True(contact.IsDisposed)

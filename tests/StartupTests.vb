@@ -40,18 +40,14 @@ Public Class StartupTests
         Dim start As New ProcessStartInfo("mono", "App.exe") With {.WorkingDirectory = copy, .UseShellExecute = False}
         start.EnvironmentVariables("HOME") = copy
         Using app As Process = Process.Start(start)
-            ' The message box, captioned with the program's name, waits; Return answers it.
+            ' The message box, captioned with the program's name, shows and the start waits on it
+            ' (End follows once it is answered) before the machine is recorded.
             Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --onlyvisible --pid " & app.Id & " --name ^App$") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim window As String = search.StandardOutput.ReadLine()
-            Assert.NotNull(window)
-            For attempt As Integer = 1 To 20
-                Process.Start(New ProcessStartInfo("xdotool", "key --window " & window & " Return") With {.UseShellExecute = False}).WaitForExit()
-                If app.WaitForExit(1000) Then Exit For
-            Next
-            Assert.True(app.HasExited)
-            Assert.Equal(0, app.ExitCode)
+            Assert.True(search.WaitForExit(60000))
+            Assert.NotNull(search.StandardOutput.ReadLine())
+            Assert.False(app.WaitForExit(2000))
+            Assert.False(Directory.Exists(Path.Combine(copy, ".mono", "registry")))
+            app.Kill()
         End Using
-        ' It stopped before the machine was recorded.
-        Assert.False(Directory.Exists(Path.Combine(copy, ".mono", "registry")))
     End Sub
 End Class

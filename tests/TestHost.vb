@@ -29,6 +29,18 @@ Public Module TestHost
     End Sub
 
     ''' <summary>
+    ''' Pumps messages until done holds, for at most the given time.
+    ''' </summary>
+    Public Function Pump(done As Func(Of Boolean), Optional milliseconds As Integer = 2000) As Boolean
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        While Not done() AndAlso clock.ElapsedMilliseconds < milliseconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Return done()
+    End Function
+
+    ''' <summary>
     ''' Plays a user action through a control's own On... method (OnClick, OnMouseDown ...), whether
     ''' or not its form has the focus.
     ''' </summary>

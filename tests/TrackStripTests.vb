@@ -90,12 +90,7 @@ Public Class TrackStripTests
         ' One step of the decay timer keeps 85 % (the strip's ratio), then it runs down to 0.
         strip.VuMeter.GetType().GetMethod("DecreaseTimer_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(strip.VuMeter, {Nothing, EventArgs.Empty})
         Assert.Equal(85, strip.VuMeter.쨈)
-        Dim deadline As Date = Now.AddSeconds(5)
-        Do While strip.VuMeter.쨈 > 0 AndAlso Now < deadline
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-        Assert.Equal(0, strip.VuMeter.쨈)
+        Assert.True(Pump(Function() strip.VuMeter.쨈 = 0, 5000))
     End Sub
 
     <Fact>
