@@ -136,9 +136,9 @@ Public Class UpdateTests
             Assert.False(s.FtpFileExists("a.txt"))
             Assert.True(s.FTPGetLastModified("b.txt", modified))
             Assert.InRange(modified, Date.Now.AddDays(-1), Date.Now.AddDays(1))
-            ' Files only (the name listing keeps each name less its last character, as written).
+            ' Files only: the folder is left out.
             Assert.True(s.FTPGetNameListing(names))
-            Assert.StartsWith(Assert.Single(names), "b.txt")
+            Assert.Equal({"b.txt"}, names)
             Assert.True(s.FTPGetListing("/", files))
             Assert.Equal({"b.txt"}, files)
             Assert.True(s.FtpGetFile("b.txt", local & "2"))

@@ -784,7 +784,7 @@ Public Module FtpModule
                         If ftp.DirectoryExists(wRead) = False Then
 
                             ' ディレクトリターンの取得
-                            fileList.Add(Globals.LeftPart(wRead, wRead.Length - 1))
+                            fileList.Add(wRead)
 
                         End If
 
