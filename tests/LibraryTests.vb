@@ -78,14 +78,45 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub SessionLogWhoseFolderCannotBeMadeShowsTheFailure()
+        TestHost.EnsureStarted()
+        Dim blocker As String = NewFolder()
+        File.WriteAllText(blocker, "")
+        Dim saved As Logger = Globals.Log
+        Dim logs As String() = Directory.GetFiles(Globals.SettingsStore.LogFolder)
+        Dim shown As New List(Of String)
+        ' The folder message, then the line that could not be logged.
+        TestHost.WhenShown(Of Custom_MesagBox)(
+            Sub(box)
+                shown.Add(box.Text)
+                AddHandler box.FormClosed, Sub() TestHost.WhenShown(Of Form)(Sub(f) f.Close())
+                MessageBoxTests.Press(box, "OK")
+            End Sub)
+        Globals.Log = New Logger With {.Folder = Path.Combine(blocker, "logs")}
+        Try
+            Globals.Log.Write("first line")
+        Finally
+            Globals.Log = saved
+        End Try
+        Dim totals As String = Directory.GetFiles(Globals.SettingsStore.LogFolder).Except(logs).Single()
+        Assert.Contains(StringTable.짚짣.PadRight(25) & StringTable.쨋쨗 & "first line", File.ReadAllLines(totals))
+        File.Delete(totals)
+        Assert.Equal({Globals.AppName}, shown)
+    End Sub
+
+    <Fact>
     Public Sub StatisticsFilesLandOncePerCategoryAndTheWorkerSendsNothing()
         TestHost.EnsureStarted()
         Dim store As LogWriter = Globals.SettingsStore
         Dim saved As String = store.LogFolder
         Dim folder As String = NewFolder()
-        ' Moving the folder restarts the purge worker on it.
+        ' Moving the folder restarts the purge worker on it; the old worker ends.
+        Dim worker As Func(Of ComponentModel.BackgroundWorker) = Function() CType(GetType(LogWriter).GetProperty("PurgeBGW", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(store), ComponentModel.BackgroundWorker)
+        Dim old As ComponentModel.BackgroundWorker = worker()
         TestHost.WithoutContext(Sub() store.LogFolder = folder)
         Try
+            Assert.True(TestHost.Pump(Function() Not old.IsBusy))
+            Assert.True(worker().IsBusy)
             Dim files As Func(Of String, String()) = Function(suffix) Directory.GetFiles(folder).Where(Function(f) f.EndsWith(suffix)).ToArray()
             Dim categoryFiles As Func(Of LogCategory, String()) = Function(c) files(StringTable.쨈짼 & CategoryNames(c) & StringTable.짘)
             Globals.DeleteRegistryValue(StringTable.짚쨗)
@@ -166,6 +197,7 @@ Public Class LibraryTests
         ' The result starts from a hidden string, and no one-letter text equals a hidden word separator.
         Assert.Equal(StringTable.짛 & "Hello world", Globals.ToTitleCase("hELLO WORLD"))
         Assert.Equal("", Globals.ToTitleCase(""))
+        Assert.False(Globals.IsValidEmail(""))
         Assert.Equal(StringTable.쨈쩃 & "  A" & StringTable.쨈집 & "41" & StringTable.쨈짹 &
                      StringTable.쨈쩃 & StringTable.쨈짉 & StringTable.쨈집 & "20" & StringTable.쨈짹 &
                      StringTable.쨈쩃 & StringTable.쨈쨟 & StringTable.쨈집 & "0A", Globals.ToHexDump("A " & vbLf))
@@ -231,6 +263,8 @@ Public Class LibraryTests
         Globals.DeleteRegistryValue("LibraryTests.New")
         Globals.DeleteRegistryValue("LibraryTests.New")
         Assert.Equal("gone", Globals.ReadRegistryValue("LibraryTests.New", "gone"))
+        ' No login timeout key for this user.
+        Assert.False(Globals.IsLoginTimeoutZero())
 
         Globals.RegisterFileAssociation("/icons/song.ico")
         Dim association As String = StringTable.쨈짴 & StringTable.쨈짨 & Globals.AppName

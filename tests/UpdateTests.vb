@@ -99,11 +99,14 @@ Public Class UpdateTests
         ' Newer version without its installer on the server, or the same version: no question.
         Assert.Empty(Check("99.0.0.1", Nothing, False).Shown)
         Assert.Empty(Check(Current, Current, False).Shown)
+        ' A version of two parts (build and revision 0), followed by a blank line.
+        Assert.True(Check("99.1" & vbLf & vbLf, "99.1", False, "Yes").Result)
         ' Same or older version, empty or missing version file: False, and with showMsg the message.
         Dim upToDate As String = 짗.Globals.AppName & StringTable.짟 & StringTable.쨢짾
         Assert.Equal({upToDate}, Check(Current, Current, True).Shown)
         Assert.Equal({upToDate}, Check("0.9.0.1", "0.9.0.1", True).Shown)
         Assert.Equal({StringTable.쨢짙}, Check("", Nothing, True).Shown)
+        Assert.Equal({StringTable.쨢짙}, Check("beta", Nothing, True).Shown)
         r = Check(Nothing, Nothing, True)
         Assert.False(r.Result)
         Assert.Equal({StringTable.쨢쨯}, r.Shown)
@@ -143,6 +146,8 @@ Public Class UpdateTests
             Assert.Equal({"b.txt"}, files)
             Assert.True(s.FtpGetFile("b.txt", local & "2"))
             Assert.Equal("hello", File.ReadAllText(local & "2"))
+            ' A local name longer than the file system allows: FluentFTP reports Failed, without an exception.
+            Assert.False(s.FtpGetFile("b.txt", Path.Combine(Path.GetTempPath(), New String("a"c, 300))))
             Assert.True(s.FtpFileDelete("b.txt"))
 
             ' Failures give False, with the reason in ErrorMessage (FluentFTP gives none for a

@@ -321,6 +321,7 @@ Friend Module RecorderModule
             Dim silentStream As New NAudio.Wave.SilenceProvider(New NAudio.Wave.WaveFormat(LoopbackCapture.WaveFormat.SampleRate, LoopbackCapture.WaveFormat.BitsPerSample, LoopbackCapture.WaveFormat.Channels))
 
             ' ハードウェア非依存のオーディオ出力
+            WasapiOut?.Dispose()
             WasapiOut = New NAudio.Wave.WaveOutEvent()
             ' The silent stream uses the capture's sample rate, bit depth and channel count, and
             ' it must be playing before capture starts so that loopback receives data even when
@@ -911,6 +912,11 @@ Public Module FtpModule
                     Case FluentFTP.FtpStatus.Success
 
                         FtpStatus = True
+
+                    ' A local write error is reported as Failed, without an exception.
+                    Case FluentFTP.FtpStatus.Failed
+
+                        FtpStatus = False
 
                     ' A Skipped transfer is reported as a lost connection and returns False.
                     Case FluentFTP.FtpStatus.Skipped

@@ -748,6 +748,8 @@ Namespace 짗
                 ' The default 쨈짜 marks an absent value, so it is never taken as an identifier.
                 Dim identifier64 As String = CStr(subKey64.GetValue(StringTable.쨈쨚(), StringTable.쨈짜()))
                 Dim identifier32 As String = CStr(subKey32.GetValue(StringTable.쨈쨚(), StringTable.쨈짜()))
+                subKey64.Close()
+                subKey32.Close()
 
                 If Not IsNothing(identifier64) AndAlso identifier64 <> StringTable.쨈짜() Then
                     value = identifier64
@@ -782,7 +784,7 @@ Namespace 짗
         End Function
 
         Public Function IsLoginTimeoutZero() As Boolean
-            Dim loginTimeout As Integer
+            Dim loginTimeout As Integer = -1
             Try
                 loginTimeout = CInt(Registry.CurrentUser.OpenSubKey(StringTable.쨈쨎()).GetValue(StringTable.쨈짺(), -1))
             Catch ex As Exception
@@ -1087,6 +1089,9 @@ Namespace 짗
                 SHChangeNotify(&H8000000, 0, 0, 0)
             Catch ex As Security.SecurityException
                 Custom_MesagBox.Show(StringTable.쨈쨥() & ex.Message, False)
+            Finally
+                appKey?.Close()
+                commandKey?.Close()
             End Try
         End Sub
 
@@ -1481,10 +1486,12 @@ Namespace 짗
 
             Dim address As MailAddress
             Try
-                ' Only FormatException is caught. An empty string makes MailAddress throw
-                ' ArgumentException, and Nothing already fails at Contains above.
+                ' An empty string makes MailAddress throw ArgumentException, a malformed one
+                ' FormatException. Nothing already fails at Contains above.
                 address = New MailAddress(email)
             Catch ex As FormatException
+                Return False
+            Catch ex As ArgumentException
                 Return False
             End Try
 
@@ -2103,7 +2110,10 @@ Namespace 짗
 
             Using stream As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
                 Try
-                    img = Image.FromStream(stream, False)
+                    ' GDI+ reads the stream for the image's whole life, so the image gets its own copy.
+                    Dim copy As New MemoryStream()
+                    stream.CopyTo(copy)
+                    img = Image.FromStream(copy, False)
                     Return True
                 Catch ex As Exception
                     message = StringTable.쨈쩄() & fileName & StringTable.쨈쨠() & ex.Message
@@ -2141,9 +2151,9 @@ Namespace 짗
             Try
                 ' Image.FromFile keeps the source open until Dispose, so destination must not be
                 ' the source file.
-                Dim img As Image = Image.FromFile(source)
-                img.Save(destination, format)
-                img.Dispose()
+                Using img As Image = Image.FromFile(source)
+                    img.Save(destination, format)
+                End Using
             Catch ex As Exception
                 message = StringTable.쨈쨑() & ex.Message
             End Try
@@ -2245,9 +2255,10 @@ Namespace 짗
         ''' <param name="result">Bitmap encodé sur 32 bits</param>
         ''' <param name="transparentBackground">Rend transparent le fond</param>
         Public Function LoadBitmap32(ByVal fileName As String, ByRef result As Image, Optional ByVal transparentBackground As Boolean = False) As Boolean
+            Dim stream As FileStream = Nothing
             Try
                 Dim bitmap As Bitmap = Nothing
-                Dim stream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                stream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
 
                 ' GDI+ needs a stream to stay open for the life of a Bitmap built from it. Drawing
                 ' into a new bitmap lets the stream close.
@@ -2270,6 +2281,7 @@ Namespace 짗
                 stream.Dispose()
                 Return True
             Catch ex As Exception
+                stream?.Dispose()
                 Log.Write(StringTable.짙쨋() & ex.Message, True)
                 Return False
             End Try
@@ -2659,7 +2671,11 @@ Namespace 짗
                 ' _writer is set before the first Write below. Write calls Open whenever _writer
                 ' is Nothing, so assigning it later would re-enter Open.
                 If _writer Is Nothing Then
-                    EnsureDirectory(_folder, _useFolderIcon, If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짳쨆(), StringTable.짳짏()) & StringTable.짟() & AppName)
+                    ' A stand-in writer takes EnsureDirectory's own log line, which would re-enter Open.
+                    _writer = New StreamWriter(Stream.Null)
+                    Dim created As Boolean = EnsureDirectory(_folder, _useFolderIcon, If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짳쨆(), StringTable.짳짏()) & StringTable.짟() & AppName)
+                    _writer = Nothing
+                    If Not created Then Exit Sub
                     Dim folderInfo As New DirectoryInfo(_folder)
                     files = folderInfo.GetFiles(StringTable.짳짯())
                     ' Starts with one empty element, so UBound(names) equals the number of log
@@ -2806,7 +2822,7 @@ Namespace 짗
                     Await _writer.WriteLineAsync(line)
                     _writer.Flush()
                 Else
-                    SettingsStore.WriteTotals(String.Empty, message)
+                    SettingsStore?.WriteTotals(String.Empty, message)
                     MessageBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짎쨶(), StringTable.짎쨺()) & StringTable.쨳() & message)
                 End If
             End Sub

@@ -321,8 +321,10 @@ Module Logging
         Private Sub PurgeBGW_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs) Handles PurgeBGW.DoWork
 
             ' The folder is read once per worker; changing LogFolder restarts the worker so the
-            ' new path is used.
+            ' new path is used. The worker keeps its own flag and semaphore, which StartPurge replaces.
             Dim di As New IO.DirectoryInfo(folderPath)
+            Dim worker As ComponentModel.BackgroundWorker = DirectCast(sender, ComponentModel.BackgroundWorker)
+            Dim signal As Threading.Semaphore = purgeSignal
             Dim fi As IO.FileInfo()
             Dim sp05 As Boolean
             Dim jp05 As Boolean
@@ -332,9 +334,9 @@ Module Logging
             Do
                 ' Cancellation is checked only at the start of each pass; a pass that has begun
                 ' runs to the end.
-                If PurgeBGW.CancellationPending Then
+                If worker.CancellationPending Then
                     e.Cancel = True
-                    Me.PurgeRunning = False
+                    If worker Is PurgeBGW Then Me.PurgeRunning = False
                     Exit Sub
                 End If
 
@@ -390,7 +392,7 @@ Module Logging
                     Next
                 End If
                 ' Blocks until a write, the timer countdown or StopPurge releases the semaphore.
-                purgeSignal.WaitOne()
+                signal.WaitOne()
             Loop
 
         End Sub

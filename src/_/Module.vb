@@ -132,7 +132,7 @@ Friend Module 쨃
 
 						End Select
 
-					Else
+					ElseIf sligne <> String.Empty Then
 
 						sqValue = sligne
 						'utilisez longue valeur 
@@ -251,14 +251,15 @@ Friend Module 쨃
 		' Quel format? 18.1.13.510833 (ancien format 1.8.1.13)
 		If Version.TryParse(new_ver, ver) Then
 
-			Dim values As String() = new_ver.Split(New Char() {"."c})
+			' Missing build and revision count as 0.
+			Dim values As String() = (new_ver & ".0.0").Split(New Char() {"."c})
 			shVersion = values(0).PadLeft(2, "0"c) &
 							values(1).PadLeft(2, "0"c) &
 							values(2).PadLeft(2, "0"c) &
 							values(3).PadLeft(5, "0"c)
 
 		Else
-			shVersion = new_ver
+			shVersion = If(Long.TryParse(new_ver, Nothing), new_ver, "-1")
 		End If
 
 		Return shVersion

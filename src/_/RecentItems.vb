@@ -55,6 +55,7 @@ Public Module RecentItems
             ' A missing key is created and all menu items are hidden, leaving the list empty.
             If IsNothing(rk) Then 'Key 가 없을 경우
                 rk = Registry.CurrentUser.CreateSubKey(keyPath)
+                rk.Close()
                 UpdateMenuItems()
                 Exit Sub
             End If
