@@ -46,7 +46,7 @@ Public Class MidiEventsTests
                                      0, &HF0, 3, &H7E, &H7F, &HF7,
                                      0, &HFF, &H2F, 0)
         Dim tracks As Byte() = Text.Encoding.ASCII.GetBytes("MTrk").Concat(Bytes(0, 0, 0, track0.Length)).Concat(track0).
-            Concat(Text.Encoding.ASCII.GetBytes("MTrk")).Concat(Bytes(0, 0, 0, 4, 0, &HFF, &H2F, 0)).ToArray()
+            Concat(Text.Encoding.ASCII.GetBytes("MTrk")).Concat(Bytes(0, 0, 0, 8, 0, &HF0, 1, &HF7, 0, &HFF, &H2F, 0)).ToArray()
         IO.File.WriteAllBytes(file, Text.Encoding.ASCII.GetBytes("MThd").Concat(Bytes(0, 0, 0, 6, 0, 1, 0, 2, 1, &HE0)).Concat(tracks).ToArray())
         짗.짠.StatusText = file
 
@@ -78,6 +78,11 @@ Public Class MidiEventsTests
                                 jump.Item1.PerformClick()
                                 jumps.Add(If(f.DgvMIDI.Rows(jump.Item2).Selected, f.DgvMIDI.FirstDisplayedScrollingRowIndex, -1))
                             Next
+                            ' The next SysEx below the top row, twice.
+                            For Each press In {1, 2}
+                                f.Item_Click(f.MENU_Goto_NextSysEx, EventArgs.Empty)
+                                jumps.Add(f.DgvMIDI.FirstDisplayedScrollingRowIndex)
+                            Next
                         Catch ex As Exception
                             failure = ex
                         Finally
@@ -93,7 +98,7 @@ Public Class MidiEventsTests
         Assert.Equal(1, emptyRows)
         Assert.True(enabled)
         Assert.Equal(tracks.Length, consumed)
-        Assert.Equal(14, rows.Count)
+        Assert.Equal(15, rows.Count)
         Assert.Equal({"    00", "", "", "4D 54 72 6B ", "", "En-tête de piste", "MTrk"}, rows(0))
         Assert.Equal("50 octets", rows(1)(6))
         Assert.Equal({"    09", StringTable.짛 & "00 ", "0", "FF 51 03 07 A1 20 ", "", "Tempo", "500000 µs/noire (120 BPM)"}, rows(2))
@@ -109,9 +114,10 @@ Public Class MidiEventsTests
         Assert.Equal({"F0 03 7E 7F F7 ", "", "SysEx"}, rows(9).Skip(3).Take(3))
         Assert.Equal({"    37", "FF 2F 00 ", "Fin de piste"}, {rows(10)(0), rows(10)(3), rows(10)(5)})
         Assert.Equal({"    3A", "MTrk"}, {rows(11)(0), rows(11)(6)})
-        Assert.Equal("Fin de piste", rows(13)(5))
-        Assert.Equal({"0:10:Piste 0", "11:13:Piste 1"}, markers.Select(Function(m) m.Note & ":" & m.Velocity & ":" & m.Label))
-        Assert.Equal({10, 11, 0}, jumps)
+        Assert.Equal("SysEx", rows(13)(5))
+        Assert.Equal("Fin de piste", rows(14)(5))
+        Assert.Equal({"0:10:Piste 0", "11:14:Piste 1"}, markers.Select(Function(m) m.Note & ":" & m.Velocity & ":" & m.Label))
+        Assert.Equal({10, 11, 0, 9, 13}, jumps)
     End Sub
 
     Private Shared Function FindButton(parent As Control) As Button

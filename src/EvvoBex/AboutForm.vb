@@ -73,14 +73,14 @@ Partial Public Class AboutForm
 
     Private Sub Central_about(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim pri_screen = System.Windows.Forms.Screen.AllScreens.First
+        Dim pri_screen = System.Windows.Forms.Screen.PrimaryScreen
         Dim sec_screen = System.Windows.Forms.Screen.AllScreens.FirstOrDefault(Function(n) Not n.Primary)
         Dim screenArea As Rectangle
 
         If Program.Options.ScreenIndex = 0 Then
             screenArea = pri_screen.Bounds
         Else
-            ' A nonzero index with only one monitor falls back to the first screen.
+            ' A nonzero index with only one monitor falls back to the primary screen.
             If Not sec_screen Is Nothing Then screenArea = sec_screen.Bounds Else screenArea = pri_screen.Bounds
         End If
 

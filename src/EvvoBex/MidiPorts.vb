@@ -390,7 +390,10 @@ Public Module MidiPorts
             mhdr.dwBytesRecorded = size
             midiOutPrepareHeader(midiOutHandle, mhdr, 48)
             midiOutLongMsg(midiOutHandle, mhdr, 48)
-            midiOutUnprepareHeader(midiOutHandle, mhdr, 48)
+            ' The driver may still be playing the buffer after midiOutLongMsg returns.
+            While midiOutUnprepareHeader(midiOutHandle, mhdr, 48) = MIDIERR_STILLPLAYING
+                System.Threading.Thread.Sleep(1)
+            End While
             Marshal.FreeHGlobal(mhdr.lpData)
         End Sub
         Public Sub outputGMOnMessage()

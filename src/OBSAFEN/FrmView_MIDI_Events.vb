@@ -280,9 +280,10 @@ Partial Public Class FrmView_MIDI_Events
                     Exit Sub
                 End If
             Case CType(MENU_Goto_NextSysEx.Tag, String)
-                For m = DgvMIDI.FirstDisplayedScrollingRowIndex To DgvMIDI.Rows.Count - 1
+                For m = DgvMIDI.FirstDisplayedScrollingRowIndex + 1 To DgvMIDI.Rows.Count - 1
                     If CType(DgvMIDI.Rows(m).Cells(5).Value, String) = "SysEx" Then
                         DgvMIDI.FirstDisplayedScrollingRowIndex = m
+                        Exit For
                     End If
                 Next
 

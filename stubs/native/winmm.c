@@ -1,6 +1,8 @@
 /* Device stand-in for the winmm.dll MIDI output functions (Mono has no winmm): it lists the
    mapper (-1) and one output port (0), and writes every message it is sent, as hex bytes, one line
-   each, to the file that the WINMM_LOG environment variable names. */
+   each, to the file that the WINMM_LOG environment variable names. A long message is still playing
+   when midiOutLongMsg returns: the first unprepare answers MIDIERR_STILLPLAYING, the next one
+   writes its bytes. */
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -9,6 +11,7 @@
 #define MMSYSERR_NOERROR 0
 #define MMSYSERR_BADDEVICEID 2
 #define MMSYSERR_INVALHANDLE 5
+#define MIDIERR_STILLPLAYING 65
 
 #pragma pack(push, 1)
 typedef struct {
@@ -24,6 +27,8 @@ typedef struct {
     unsigned char *lpData;
     int32_t dwBufferLength, dwBytesRecorded;
 } MIDIHDR;
+
+static int playing; /* 1: long message sent, 2: unprepare answered still playing */
 
 static const char *port_name(int id)
 {
@@ -74,13 +79,20 @@ int midiOutShortMsg(intptr_t handle, int32_t message)
 }
 
 int midiOutPrepareHeader(intptr_t handle, MIDIHDR *header, int size) { return handle ? MMSYSERR_NOERROR : MMSYSERR_INVALHANDLE; }
-int midiOutUnprepareHeader(intptr_t handle, MIDIHDR *header, int size) { return handle ? MMSYSERR_NOERROR : MMSYSERR_INVALHANDLE; }
+int midiOutUnprepareHeader(intptr_t handle, MIDIHDR *header, int size)
+{
+    if (handle == 0) return MMSYSERR_INVALHANDLE;
+    if (playing == 1) { playing = 2; return MIDIERR_STILLPLAYING; }
+    if (playing == 2) write_bytes(header->lpData, header->dwBufferLength);
+    playing = 0;
+    return MMSYSERR_NOERROR;
+}
 
 int midiOutLongMsg(intptr_t handle, MIDIHDR *header, int size)
 {
     if (handle == 0) return MMSYSERR_INVALHANDLE;
-    write_bytes(header->lpData, header->dwBufferLength);
+    playing = 1;
     return MMSYSERR_NOERROR;
 }
 
-int midiOutClose(intptr_t handle) { return handle ? MMSYSERR_NOERROR : MMSYSERR_INVALHANDLE; }
+int midiOutClose(intptr_t handle) { playing = 0; return handle ? MMSYSERR_NOERROR : MMSYSERR_INVALHANDLE; }
