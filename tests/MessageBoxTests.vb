@@ -32,6 +32,13 @@ Public Class MessageBoxTests
             Assert.Equal(c.Item2, keys)
             TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) Press(box, c.Item4))
             Assert.Equal(c.Item5, 짗.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
+            ' Alt+F4 (and, under Mono, a window manager's X) arrives as the system command SC_CLOSE.
+            TestHost.WhenShown(Of 짗.Custom_MesagBox)(
+                Sub(box)
+                    GetType(짗.Custom_MesagBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {Message.Create(box.Handle, &H112, New IntPtr(&HF060), IntPtr.Zero)})
+                    box.Close()
+                End Sub)
+            Assert.Equal(c.Item3, 짗.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
         Next
     End Sub
 End Class

@@ -57,11 +57,23 @@ Public Class TrackStripTests
         Raise(fader.PbSlider, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(100, fader.CurrentValue)
         Assert.Equal(2, changes)
+        ' With a Minimum the thumb's travel starts there.
+        fader.Minimum = 20
+        fader.CurrentValue = 64
+        Assert.Equal(64, fader.CurrentValue)
+        ' Two pixels taller than its thumb, a fader has a single position, and it can be widened.
+        Dim tight As New 짗.Fader()
+        tight.Height = tight.PbSlider.Height + 2
+        tight.Width = 40
+        Assert.Equal(1, tight.PbSlider.Top)
     End Sub
 
     <Fact>
     Public Sub PotKeepsItsLimitsAndResetsToItsCentre()
-        Dim pot As New CustomControls.PotControl() With {.Maximum = 500}
+        Dim pot As New CustomControls.PotControl()
+        Raise(pot, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal(80.0F, pot.Value)
+        pot.Maximum = 500
         Assert.Equal(280, pot.Maximum)
         pot.Maximum = 127
         pot.Value = 200
@@ -77,13 +89,25 @@ Public Class TrackStripTests
         Raise(pot, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(20.0F, pot.Value)
         pot.Mode = CustomControls.PotControl.PotMode.Balance
+        Raise(pot, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal(69.0F, pot.Value)
         pot.Minimum = 0
         Raise(pot, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(64.0F, pot.Value)
+        ' Maximum lowered onto Minimum while the value differs: the pot still paints.
+        pot.Maximum = 0
+        Paint(pot, pot.ClientRectangle).Dispose()
     End Sub
 
     <Fact>
     Public Sub MeterShowsTheLevelScaledByTheFaderAndFallsBack()
+        ' Before anyone moves the fader, its start value 80 of 127 scales the meter.
+        Dim fresh As New 짗.짆()
+        fresh.json_Vol(100)
+        Assert.Equal({"63", "63"}, {fresh.VuMeter.쨈.ToString(), fresh.LblFaderValue.Text})
+        ' A maximum of 0 is kept at 1, so the mask still has a scale.
+        fresh.VuMeter.째 = 0
+        Assert.Equal(1, fresh.VuMeter.째)
         Dim strip As New 짗.짆() With {.Level = 127}
         strip.json_Vol(100)
         Assert.Equal(100, strip.VuMeter.쨈)
@@ -92,6 +116,31 @@ Public Class TrackStripTests
         Assert.Equal(85, strip.VuMeter.쨈)
         Assert.True(Pump(Function() strip.VuMeter.쨈 = 0, 5000))
     End Sub
+
+    <Fact>
+    Public Sub RoundedGroupBoxRepaintsAPartAsTheWholeDrawsIt()
+        Dim box As New 짗.RoundedGroupBox() With {.Size = New Size(200, 100), .Text = "text"}
+        Dim part As New Rectangle(150, 50, 50, 50)
+        Using whole As Bitmap = Paint(box, box.ClientRectangle), corner As Bitmap = Paint(box, part)
+            For x As Integer = part.Left To part.Right - 1
+                For y As Integer = part.Top To part.Bottom - 1
+                    Assert.Equal(whole.GetPixel(x, y), corner.GetPixel(x, y))
+                Next
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Paints the control into a bitmap as Windows does when only clip needs repainting.
+    ''' </summary>
+    Private Shared Function Paint(control As Control, clip As Rectangle) As Bitmap
+        Dim shot As New Bitmap(control.Width, control.Height)
+        Using g As Graphics = Graphics.FromImage(shot)
+            g.Clip = New Region(clip)
+            Raise(control, "OnPaint", New PaintEventArgs(g, clip))
+        End Using
+        Return shot
+    End Function
 
     <Fact>
     Public Sub ValuesSetByTheHostRaiseNoEventUserChangesDo()

@@ -18,7 +18,7 @@ Public Class PotControl
     Public Event ValueChanged As ValueChangedHandler
     Private ReadOnly captions As List(Of String) = New List(Of String) From {Localization.StringTable.SureToDeleteExistingExports(), Localization.StringTable.setImage()}
     Private Const MaxAngle As Int32 = 280
-    Private resetValue As Int32 = 50
+    Private resetValue As Int32 = 80
     Private lastMousePos As Point
     Public Sub New()
         InitializeComponent()
@@ -39,6 +39,7 @@ Public Class PotControl
         End Get
         Set(ByVal d As PotMode)
             modeValue = d
+            Me.UpdateResetValue()
             Me.Invalidate()
         End Set
     End Property
@@ -64,9 +65,8 @@ Public Class PotControl
             Return currentValue
         End Get
         Set(ByVal d As Single)
-            ' Only the upper bound is applied here. The wheel and drag handlers clamp to minValue
-            ' before calling this. ValueChanged is raised even when the value is unchanged.
-            currentValue = Math.Min(d, maxValue)
+            ' Kept within Minimum to Maximum. ValueChanged is raised even when the value is unchanged.
+            currentValue = Math.Max(minValue, Math.Min(d, maxValue))
             Me.Invalidate()
             RaiseEvent ValueChanged(Me, New EventArgs)
         End Set
@@ -112,8 +112,8 @@ Public Class PotControl
         End Get
         Set(ByVal d As Single)
             dblClickValue = d
-            ' CInt rounds to the nearest even integer on halves, so 2.5 gives 2.
-            resetValue = CInt(d)
+            ' In Standard mode CInt rounds to the nearest even integer on halves, so 2.5 gives 2.
+            Me.UpdateResetValue()
         End Set
     End Property
     ''' <summary>
@@ -274,8 +274,9 @@ Public Class PotControl
         ' Pot_SizeChanged.
         Dim i As Single = Me.Width \ 2, i0 As Int32 = 0, i1 As Int32 = 0
         ' Arc length in degrees. With Minimum 0, Maximum 100 and Value 80 this gives 280 * 80 /
-        ' 100 = 224. It is skipped at the minimum, so the arc is then 0.
-        If (currentValue <> minValue) Then i1 = MaxAngle * (currentValue - minValue) / (maxValue - minValue)
+        ' 100 = 224. It is skipped at the minimum or when Minimum equals Maximum, so the arc is
+        ' then 0.
+        If (currentValue <> minValue AndAlso maxValue <> minValue) Then i1 = MaxAngle * (currentValue - minValue) / (maxValue - minValue)
         With d.Graphics
             .SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             .Clear(Me.BackColor)
@@ -313,9 +314,11 @@ Public Class PotControl
                 .FillEllipse(l0, i2)
             End Using
             i0 += CInt(Me.Width * ringSize)
-            .FillEllipse(New SolidBrush(Color.FromArgb(255, 62, 64, 72)), New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2))
+            Using b0 As New SolidBrush(Color.FromArgb(255, 62, 64, 72))
+                .FillEllipse(b0, New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2))
+            End Using
             i0 += CInt(Me.Width * capSize)
-            .FillEllipse(New SolidBrush(Color.LightGray), New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2))
+            .FillEllipse(Brushes.LightGray, New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2))
             If (lineThickness > 0) Then
                 Dim i3 As Int32 = 130 + i1
                 For x As Int32 = i3 - lineThickness \ 2 To i3 + lineThickness \ 2
@@ -329,8 +332,7 @@ Public Class PotControl
         MyBase.OnPaint(d)
     End Sub
     ''' <summary>
-    ''' This is called only from the Minimum and Maximum setters, so changing Mode alone leaves
-    ''' resetValue as it was.
+    ''' Called from the Mode, Minimum, Maximum and DoubleClickValue setters.
     ''' </summary>
     Private Sub UpdateResetValue()
         If (modeValue = PotMode.Balance) Then

@@ -78,11 +78,11 @@ Public Class Custom_MesagBox
     ''' </summary>
     ''' <param name="m">Windows 메시지를 캡슐화하는 구조입니다. Message 구조체에는 창 핸들과 같은 필드가 포함됩니다.</param>
     Protected Overrides Sub WndProc(ByRef m As Message)
-        'Clicking X button - close Message Box
-        If m.Msg = &HA1 AndAlso m.WParam.ToInt32() = 20 Then
-            ' Closing with the X button gives the result of the set's escape choice: OK for OK, No
-            ' for YesNo, Abort for AbortRetryIgnore, and Cancel for the other sets. It relies on
-            ' MessageBoxButtons having been recorded by the shared ButtonsSetup.
+        'Clicking X button, or the close command (SC_CLOSE) of Alt+F4 - close Message Box
+        If (m.Msg = &HA1 AndAlso m.WParam.ToInt32() = 20) OrElse (m.Msg = &H112 AndAlso (m.WParam.ToInt32() And &HFFF0) = &HF060) Then
+            ' Closing with the X button or Alt+F4 gives the result of the set's escape choice: OK for
+            ' OK, No for YesNo, Abort for AbortRetryIgnore, and Cancel for the other sets. It relies
+            ' on MessageBoxButtons having been recorded by the shared ButtonsSetup.
             If MessageBoxButtons = MessageBoxButtons.OK Then
                 SH_UserDialogResult = DialogResult.OK
             ElseIf MessageBoxButtons = MessageBoxButtons.YesNo Then
@@ -286,8 +286,9 @@ Public Class Custom_MesagBox
         IconKindSetup(MessageBoxIcon.Information)
         ' Set after the buttons and text are in place, since the size depends on both.
         SH_CustomMessageBox.ClientSize = TextLocation()
-        SH_CustomMessageBox.ShowDialog()
         MessageBeep(MF_BYCOMMAND)
+        SH_CustomMessageBox.ShowDialog()
+        SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 
@@ -299,8 +300,9 @@ Public Class Custom_MesagBox
         ButtonsSetup(Windows.Forms.MessageBoxButtons.OK)
         IconKindSetup(MessageBoxIcon.Information)
         SH_CustomMessageBox.ClientSize = TextLocation()
-        SH_CustomMessageBox.ShowDialog()
         MessageBeep(MF_BYCOMMAND)
+        SH_CustomMessageBox.ShowDialog()
+        SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 
@@ -312,8 +314,9 @@ Public Class Custom_MesagBox
         IconKindSetup(MessageBoxIcon.Information)
         ButtonsSetup(SH_MessageBoxButtons)
         SH_CustomMessageBox.ClientSize = TextLocation()
-        SH_CustomMessageBox.ShowDialog()
         MessageBeep(MF_BYCOMMAND)
+        SH_CustomMessageBox.ShowDialog()
+        SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 
@@ -325,8 +328,9 @@ Public Class Custom_MesagBox
         ButtonsSetup(SH_MessageBoxButtons)
         IconKindSetup(SH_MessageBoxIcon)
         SH_CustomMessageBox.ClientSize = TextLocation()
-        SH_CustomMessageBox.ShowDialog()
         MessageBeep(MF_BYCOMMAND)
+        SH_CustomMessageBox.ShowDialog()
+        SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 #End Region

@@ -8,7 +8,7 @@ Imports System.Drawing.Drawing2D
 Namespace 짗
 ''' <summary>
 ''' Vertical fader. The value is derived from the thumb's Top: Top 1 gives Maximum and Top
-''' mUsableHeight gives 0.
+''' mUsableHeight gives Minimum.
 ''' </summary>
 Public Class Fader
 
@@ -61,13 +61,13 @@ Public Class Fader
     End Sub
 
     Private Sub UpdateValueFromSlider()
-        ' Span between the two end positions of Top. It is zero when mUsableHeight is 1.
-        Dim découpage As Integer = mUsableHeight - 1
+        ' Span between the two end positions of Top, at least 1 so a single position gives Minimum.
+        Dim découpage As Integer = Math.Max(1, mUsableHeight - 1)
         With PbSlider
             ' With mUsableHeight 20 and Top 10: 100 * 10 / 19 = 52.6, rounded by CInt to 53.
-            Dim valeurF As Single = CSng(mMaximum * (mUsableHeight - .Top) / découpage)
+            Dim valeurF As Single = CSng(mMinimum + (mMaximum - mMinimum) * (mUsableHeight - .Top) / découpage)
 
-            mValue = CInt(Math.Min(Math.Max(0.0!, valeurF), mMaximum))
+            mValue = CInt(Math.Min(Math.Max(mMinimum, valeurF), mMaximum))
         End With
         ' Raised on every position change, even when the rounded value is unchanged.
         RaiseEvent ValueChanged(Me, New EventArgs())
@@ -104,7 +104,7 @@ Public Class Fader
 
     <Category("BbS_Fader")> _
     <Description("Couleur du trait sur le curseur (Transparent = pas de trait)")> _
-    <DefaultValue(GetType(Color), "Red")> _
+    <DefaultValue(GetType(Color), "DarkGray")> _
     Public Property LineColor() As Color
         Get
             Return Me.mLineColor
@@ -133,14 +133,14 @@ Public Class Fader
 
     <Category("BbS_Fader")> _
     <Description("Valeur courante")> _
-    <DefaultValue(GetType(Integer), "0")> _
+    <DefaultValue(GetType(Integer), "50")> _
     Public Property CurrentValue() As Integer
         Get
             Return Me.mValue
         End Get
         Set(ByVal Value As Integer)
-            ' Clamped to 0..Maximum before it is placed.
-            Dim limité As Integer = Math.Max(0, Math.Min(Value, Me.mMaximum))
+            ' Clamped to Minimum..Maximum before it is placed.
+            Dim limité As Integer = Math.Max(Me.mMinimum, Math.Min(Value, Me.mMaximum))
             Me.mValue = limité
             Dim découpage As Integer = mUsableHeight - 1
             ' Maximum must differ from Minimum, otherwise the divisor is zero.
@@ -234,23 +234,27 @@ Public Class Fader
         graph.Clear(Me.BackColor)
 
         ' Trait central
-        graph.DrawLine(New Pen(mTrackColor, 3), _
+        Dim trackPen As New Pen(mTrackColor, 3)
+        graph.DrawLine(trackPen, _
                        New Point(CInt(Me.Width \ 2) - 1, CInt(1 + PbSlider.Height / 2)), _
                        New Point(CInt(Me.Width \ 2) - 1, CInt(mUsableHeight + PbSlider.Height / 2)))
+        trackPen.Dispose()
 
         ' Dessin de la graduation
 
         Dim pasGraduation As Integer = (mUsableHeight - 1) \ 10
         Dim indépendant As Integer
+        Dim tickPen As New Pen(Me.ForeColor, 1)
 
         ' Eleven ticks. The integer step means they cover 10 * step pixels: step 1 when
         ' mUsableHeight is 20.
         For y As Integer = 0 To 10
             indépendant = CInt(1 + PbSlider.Height / 2 + (pasGraduation * y))
 
-            graph.DrawLine(New Pen(Me.ForeColor, 1), New Point(Me.PbSlider.Left - 3, indépendant), New Point(CInt(Me.Width \ 2) - 1 - 6, indépendant))
-            graph.DrawLine(New Pen(Me.ForeColor, 1), New Point(CInt(Me.Width \ 2) - 1 + 5, indépendant), New Point(Me.PbSlider.Left + Me.PbSlider.Width + 2, indépendant))
+            graph.DrawLine(tickPen, New Point(Me.PbSlider.Left - 3, indépendant), New Point(CInt(Me.Width \ 2) - 1 - 6, indépendant))
+            graph.DrawLine(tickPen, New Point(CInt(Me.Width \ 2) - 1 + 5, indépendant), New Point(Me.PbSlider.Left + Me.PbSlider.Width + 2, indépendant))
         Next y
+        tickPen.Dispose()
 
         Const decalage As Integer = 2
 
@@ -261,10 +265,13 @@ Public Class Fader
             ' Graphics.FromImage needs a non-null image in a non-indexed format.
             If mLineColor <> System.Drawing.Color.Transparent Then
                 Dim ograph As Graphics = Graphics.FromImage(.Image)
-                ograph.DrawLine(New Pen(mLineColor, 3), _
+                Dim linePen As New Pen(mLineColor, 3)
+                ograph.DrawLine(linePen, _
                                New Point(0, CInt(.Height / 2 - decalage)), _
                                New Point(.Width, CInt(.Height / 2 - decalage)))
                 ograph.Flush()
+                linePen.Dispose()
+                ograph.Dispose()
             End If
         End With
 

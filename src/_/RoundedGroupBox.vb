@@ -15,9 +15,10 @@ Public Class RoundedGroupBox
         ' Half the caption height is the y position where the border starts, so the line runs
         ' through the middle of the caption.
         Dim halfH As Integer = labelSize.Height \ 2
-        Dim clipHeight As Integer = e.ClipRectangle.Height
-        Dim clipWidth As Integer = e.ClipRectangle.Width
+        Dim clipHeight As Integer = ClientRectangle.Height
+        Dim clipWidth As Integer = ClientRectangle.Width
         Dim backBrush As New SolidBrush(BackColor)
+        Dim coverPen As New Pen(BackColor, 3), outlinePen As New Pen(ForeColor, 1)
 
         With e.Graphics
             .SmoothingMode = SmoothingMode.AntiAlias
@@ -27,7 +28,7 @@ Public Class RoundedGroupBox
             .FillRectangle(backBrush, New Rectangle(0, 0, clipWidth, labelSize.Height))
 
             ' 罫線を描く
-            .DrawRectangle(New Pen(BackColor, 3), New Rectangle(0, halfH, clipWidth - 2, clipHeight - halfH - 2))
+            .DrawRectangle(coverPen, New Rectangle(0, halfH, clipWidth - 2, clipHeight - halfH - 2))
 
             ' 角の丸い四角を描く
             Dim radius As Integer = 5 ' 角を丸める大きさ
@@ -54,7 +55,7 @@ Public Class RoundedGroupBox
 
             ' The 3-pixel BackColor rectangle drawn earlier covers the base class's square border,
             ' so only this rounded outline stays visible.
-            .DrawPath(New Pen(ForeColor, 1), gp) ' 描画
+            .DrawPath(outlinePen, gp) ' 描画
 
             ' Label
             If Not String.IsNullOrEmpty(Text) Then
@@ -65,6 +66,7 @@ Public Class RoundedGroupBox
                 TextRenderer.DrawText(e.Graphics, Text, Font, New Point(7, -1), ForeColor)
 
             End If
+            backBrush.Dispose() : coverPen.Dispose() : outlinePen.Dispose() : gp.Dispose()
 
         End With
 

@@ -63,7 +63,7 @@ Public Class 쨶
 			Return CInt(levelMax)
 		End Get
 		Set(ByVal NewValue As Integer)
-			levelMax = Math.Max(0, Math.Min(NewValue, CInt(ckValMax)))
+			levelMax = Math.Max(1, Math.Min(NewValue, CInt(ckValMax)))
 			levelStep = ckValMax / levelMax
 			UpdateMask()
 		End Set
@@ -171,7 +171,7 @@ Public Class 쨶
 		'Update
 		DecreaseTimer.Stop()
 		levelValue *= (decreaseRatio / 100)        'Décrémente
-		If levelValue <= levelMin Then levelValue = 0  'Au mini
+		If levelValue <= levelMin Then levelValue = levelMin  'Au mini
 		UpdateMask()
 		DecreaseTimer.Start()
 

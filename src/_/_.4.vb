@@ -32,8 +32,7 @@ Public Class 짆
         End Get
         Set(value As ChannelMode)
             _mode = value
-            ' IsAudible is recomputed only by Solo, SoloOn, Mute, the solo and mute clicks and
-            ' fader changes. Changing the mode alone leaves it as it was.
+            UpdateAudible() ' Master strips are always audible
             UpdateLayout()
         End Set
     End Property
@@ -318,10 +317,10 @@ Public Class 짆
             ' ValueChanged follows.
             _level = value
             Me.Fader.CurrentValue = _level
-            ' DoEvents runs pending messages while the flag is still False, so any fader change
-            ' handled in that window raises no FaderChanged, including one made by the user.
-            Application.DoEvents()
+            ' The flag is raised again before DoEvents runs pending messages, so a fader change
+            ' made by the user in that window still raises FaderChanged.
             _raiseEvents = True
+            Application.DoEvents()
         End Set
         Get
             Return _level
@@ -378,11 +377,12 @@ Public Class 짆
 
 
         ' The fader is set before its handler is attached, so this start value raises no
-        ' FaderChanged and leaves _levelRatio and the value label untouched. _level is copied by
-        ' hand for the same reason.
+        ' FaderChanged. _level is copied by hand for the same reason, and the handler is then run
+        ' once so that _levelRatio and the value label start from this value.
         Me.Fader.CurrentValue = 80
         _level = Me.Fader.CurrentValue
         AddHandler Me.Fader.ValueChanged, AddressOf Fader_ValueChanged
+        Fader_ValueChanged(Me.Fader, EventArgs.Empty)
         ' With the defaults (standard, no solo anywhere, not muted) this leaves the strip audible.
         UpdateAudible()  ' Initialise Solo ok
         ' This is needed even if DisplayA is never set, so that the master buttons start hidden on
@@ -466,12 +466,14 @@ Public Class 짆
         ' The label is painted by hand to draw the instrument name top to bottom, 4 px below its
         ' top edge, over its own back colour.
         by.Clear(CType(o, Label).BackColor)
+        Dim brush As New SolidBrush(DirectCast(o, Label).ForeColor), format As New StringFormat With {.FormatFlags = StringFormatFlags.DirectionVertical}
         by.DrawString(
                  DirectCast(o, Label).Text,
                  DirectCast(o, Label).Font,
-                 New SolidBrush(DirectCast(o, Label).ForeColor),
+                 brush,
                  New PointF(0.0F, 4.0F),
-                 New StringFormat With {.FormatFlags = StringFormatFlags.DirectionVertical})
+                 format)
+        brush.Dispose() : format.Dispose()
     End Sub
 
     Private Sub UpdateLayout()
