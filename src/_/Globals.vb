@@ -2113,6 +2113,7 @@ Namespace 짗
                     ' GDI+ reads the stream for the image's whole life, so the image gets its own copy.
                     Dim copy As New MemoryStream()
                     stream.CopyTo(copy)
+                    copy.Position = 0
                     img = Image.FromStream(copy, False)
                     Return True
                 Catch ex As Exception
