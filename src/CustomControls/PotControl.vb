@@ -18,7 +18,7 @@ Public Class PotControl
     Public Event ValueChanged As ValueChangedHandler
     Private ReadOnly captions As List(Of String) = New List(Of String) From {Localization.StringTable.SureToDeleteExistingExports(), Localization.StringTable.setImage()}
     Private Const MaxAngle As Int32 = 280
-    Private resetValue As Int32 = 80
+    Private resetValue As Int32
     Private lastMousePos As Point
     Public Sub New()
         InitializeComponent()
@@ -29,6 +29,7 @@ Public Class PotControl
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         modeValue = PotMode.Standard
         redrawEnabled = True
+        Me.UpdateResetValue()
     End Sub
     <Category("FensaRex_Pot"), _
      Description("Mode de fonctionnement (Standard ou Balance)"), _
@@ -332,7 +333,7 @@ Public Class PotControl
         MyBase.OnPaint(d)
     End Sub
     ''' <summary>
-    ''' Called from the Mode, Minimum, Maximum and DoubleClickValue setters.
+    ''' Called from the constructor and the Mode, Minimum, Maximum and DoubleClickValue setters.
     ''' </summary>
     Private Sub UpdateResetValue()
         If (modeValue = PotMode.Balance) Then
