@@ -7,25 +7,25 @@ Module Example
         Program.Start()
         Select Case If(args.Length > 0, args(0), "")
             Case "notes"
-                Using screen As New 짗.쨺() : screen.ShowDialog() : End Using
+                Using screen As New App.NotesForm() : screen.ShowDialog() : End Using
             Case "contact"
-                Using screen As New 짗.GoodContact() : screen.ShowDialog() : End Using
+                Using screen As New App.GoodContact() : screen.ShowDialog() : End Using
             Case "settings"
-                Using screen As New 짗.PARAMS() : screen.ShowDialog() : End Using
+                Using screen As New App.PARAMS() : screen.ShowDialog() : End Using
             Case "about"
                 Program.Options.NewVersionAvailable = args.Length > 1 AndAlso args(1) = "new"
                 Using screen As New EvvoBex.AboutForm() : screen.ShowDialog() : End Using
             Case "slice"
-                짗.짠.SliceConfig.Channel = 9
-                짗.짠.SliceConfig.Patch = 24
+                App.SharedState.SliceConfig.Channel = 9
+                App.SharedState.SliceConfig.Patch = 24
                 Using screen As New AppCore.FrmSliceConfig() : screen.ShowDialog() : End Using
             Case "events"
-                짗.짠.StatusText = args(1)
+                App.SharedState.MidiFilePath = args(1)
                 Using screen As New OBSAFEN.FrmView_MIDI_Events() : screen.ShowDialog() : End Using
             Case "strip"
                 Using host As New Form() With {.Text = "strip", .AutoSize = True}
-                    Dim standard As New 짗.짆() With {.Left = 0, .PatchNumber = 0, .Solo = False, .Mute = False, .Level = 100}
-                    Dim master As New 짗.짆() With {.DisplayA = 짗.짆.ChannelMode.Master}
+                    Dim standard As New App.Track() With {.Left = 0, .PatchNumber = 0, .Solo = False, .Mute = False, .Level = 100}
+                    Dim master As New App.Track() With {.DisplayA = App.Track.ChannelMode.Master}
                     master.Left = standard.Right
                     host.Controls.AddRange({standard, master})
                     host.ShowDialog()
@@ -33,6 +33,6 @@ Module Example
             Case Else
                 Console.Error.WriteLine("example notes|contact|settings|about|slice|events FILE|strip")
         End Select
-        짗.Globals.Terminate()
+        App.Globals.Terminate()
     End Sub
 End Module

@@ -17,7 +17,7 @@ Public NotInheritable Class Program
     <STAThread>
     Public Shared Sub Main()
         Start()
-        짗.Globals.Terminate()
+        App.Globals.Terminate()
     End Sub
 
     ''' <summary>
@@ -28,20 +28,20 @@ Public NotInheritable Class Program
     Public Shared Sub Start()
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
-        짗.Globals.Initialize()
+        App.Globals.Initialize()
         Core.PreferencesModule.Instance.Load()
         Styles.Instance.Apply(Core.PreferencesModule.Instance.Theme)
-        짗.CommandLineHandler.HandleArguments()
-        짗.쨃.짗()
+        App.CommandLineHandler.HandleArguments()
+        App.Updater.RecordFirstRun()
         For tag As Integer = 0 To 3
-            짗.짠.Badges(tag) = New Bitmap(40, 16) With {.Tag = tag}
-            짗.짠.DrawBadge(짗.짠.Badges(tag), Styles.Instance.Style_Du_Programme.Fond)
+            App.SharedState.Badges(tag) = New Bitmap(40, 16) With {.Tag = tag}
+            App.SharedState.DrawBadge(App.SharedState.Badges(tag), Styles.Instance.Style_Du_Programme.Fond)
         Next
 
         Options.SplashMode = True
-        짗.LoadingStatus.StartLoading(1000, True, False)
-        If 짗.쨃.쨢() Then 짗.쨃.째()
-        짗.LoadingStatus.CloseLoading()
+        App.LoadingStatus.StartLoading(1000, True, False)
+        If App.Updater.IsUpdateCheckDue() Then App.Updater.CheckForUpdate()
+        App.LoadingStatus.CloseLoading()
         Options.SplashMode = False
     End Sub
 End Class

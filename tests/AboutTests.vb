@@ -13,7 +13,7 @@ Public Class AboutTests
     Public Sub AboutBoxHoldsTheCreditsAndClosesOnOK()
         TestHost.EnsureStarted()
         Dim credits As New RichTextBox()
-        짗.쨐.ShowAbout(credits)
+        App.AppInfo.ShowAbout(credits)
         Using about As New EvvoBex.AboutForm()
             Assert.Equal(credits.Text, about.RtbCredits.Text)
             Assert.Equal(RichTextBoxScrollBars.None, about.RtbCredits.ScrollBars)

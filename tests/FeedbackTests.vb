@@ -8,15 +8,15 @@ Public Class FeedbackTests
     <Fact>
     Public Sub QuitLeavesOneFeedbackFileWithAnswersHeaderAndReport()
         TestHost.EnsureStarted()
-        Dim folder As String = 짗.Globals.SettingsStore.LogFolder
+        Dim folder As String = App.Globals.SettingsStore.LogFolder
         Dim before As String() = Directory.GetFiles(folder)
-        짗.Globals.SettingsStore.WriteSettings(True, False, "other tool", False, True, False, "me@example.org", "too slow")
+        App.Globals.SettingsStore.WriteSettings(True, False, "other tool", False, True, False, "me@example.org", "too slow")
         Dim written As String = Directory.GetFiles(folder).Except(before).Single()
         Try
             Assert.StartsWith(StringTable.짚짨, Path.GetFileName(written))
             Dim lines As String() = File.ReadAllLines(written)
             Assert.Equal(StringTable.짛, lines(0))
-            Assert.Contains(StringTable.짚쨻.PadRight(25) & StringTable.쨋쨗 & 짗.Globals.MachineId, lines)
+            Assert.Contains(StringTable.짚쨻.PadRight(25) & StringTable.쨋쨗 & App.Globals.MachineId, lines)
             Dim answers As Integer = Array.IndexOf(lines, StringTable.짚짖) + 2
             Assert.Equal({StringTable.짚짴.PadRight(25) & StringTable.쨋쨗 & "True",
                           StringTable.짚짒.PadRight(25) & StringTable.쨋쨗 & "False",
@@ -27,7 +27,7 @@ Public Class FeedbackTests
                           StringTable.짟,
                           StringTable.짚쨴 & "me@example.org",
                           StringTable.짚쨛 & "too slow"}, lines.Skip(answers).Take(9))
-            Assert.Contains(StringTable.쨋쨄 & 짗.Globals.AppShortName, lines)
+            Assert.Contains(StringTable.쨋쨄 & App.Globals.AppShortName, lines)
             Assert.Contains("Model Name".PadRight(25) & ": " & Core.PreferencesModule.Instance.OutputDevice, lines)
         Finally
             File.Delete(written)

@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 Imports Localization
-Imports 짗
+Imports App
 
 ''' <summary>
 ''' The library calls no screen starts: recent-items list, session log, usage-statistics writer

@@ -2,7 +2,7 @@ Public Class MessageBoxTests
     ''' <summary>
     ''' Clicks the button of a shown message box whose key (its Tag) is given.
     ''' </summary>
-    Friend Shared Sub Press(box As 짗.Custom_MesagBox, key As String)
+    Friend Shared Sub Press(box As App.Custom_MesagBox, key As String)
         box.PnlFooter.Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)().Single(Function(b) CStr(b.Tag) = key).PerformClick()
     End Sub
 
@@ -21,24 +21,24 @@ Public Class MessageBoxTests
         For Each c In cases
             Dim keys As String = Nothing
             ' The title bar's X arrives as a non-client click on the close box (HTCLOSE = 20).
-            TestHost.WhenShown(Of 짗.Custom_MesagBox)(
+            TestHost.WhenShown(Of App.Custom_MesagBox)(
                 Sub(box)
                     keys = String.Join(",", box.PnlFooter.Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)().Select(Function(b) CStr(b.Tag)))
                     Dim m As Message = Message.Create(box.Handle, &HA1, New IntPtr(20), IntPtr.Zero)
-                    GetType(짗.Custom_MesagBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {m})
+                    GetType(App.Custom_MesagBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {m})
                     box.Close()
                 End Sub)
-            Assert.Equal(c.Item3, 짗.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
+            Assert.Equal(c.Item3, App.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
             Assert.Equal(c.Item2, keys)
-            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) Press(box, c.Item4))
-            Assert.Equal(c.Item5, 짗.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
+            TestHost.WhenShown(Of App.Custom_MesagBox)(Sub(box) Press(box, c.Item4))
+            Assert.Equal(c.Item5, App.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
             ' Alt+F4 (and, under Mono, a window manager's X) arrives as the system command SC_CLOSE.
-            TestHost.WhenShown(Of 짗.Custom_MesagBox)(
+            TestHost.WhenShown(Of App.Custom_MesagBox)(
                 Sub(box)
-                    GetType(짗.Custom_MesagBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {Message.Create(box.Handle, &H112, New IntPtr(&HF060), IntPtr.Zero)})
+                    GetType(App.Custom_MesagBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {Message.Create(box.Handle, &H112, New IntPtr(&HF060), IntPtr.Zero)})
                     box.Close()
                 End Sub)
-            Assert.Equal(c.Item3, 짗.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
+            Assert.Equal(c.Item3, App.Custom_MesagBox.Show("text", "caption", c.Item1, MessageBoxIcon.Question, False))
         Next
     End Sub
 End Class

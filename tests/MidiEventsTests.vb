@@ -8,20 +8,20 @@ Public Class MidiEventsTests
 
     <Fact>
     Public Sub HeaderReaderStopsAfterIdOrReadsBigEndianNumbers()
-        Dim chunk As New 짗.짠.HeaderChunk
+        Dim chunk As New App.SharedState.HeaderChunk
         Dim data As Byte() = Bytes(0, &H4D, &H54, &H68, &H64, 0, 0, 0, 6, 0, 1, 0, 2, 1, &HE0)
         Dim position As Integer = 1
-        Assert.False(짗.짠.ReadHeaderChunk(chunk, data, position))
+        Assert.False(App.SharedState.ReadHeaderChunk(chunk, data, position))
         Assert.Equal(5, position)
         Assert.Equal("MThd", chunk.IdText)
         Assert.Equal(0, chunk.Length)
 
         ' The id compares as text, where NUL characters count for nothing: a chunk that already
         ' holds the expected id, followed by four NUL bytes, passes the comparison.
-        chunk = New 짗.짠.HeaderChunk With {.IdText = StringTable.쨋쨌}
+        chunk = New App.SharedState.HeaderChunk With {.IdText = StringTable.쨋쨌}
         data = Bytes(0, 0, 0, 0, 0, 1, 2, 3, 1, 2, 0, 3, 1, &HE0)
         position = 0
-        Assert.True(짗.짠.ReadHeaderChunk(chunk, data, position))
+        Assert.True(App.SharedState.ReadHeaderChunk(chunk, data, position))
         Assert.Equal(14, position)
         Assert.Equal(&H10203, chunk.Length)
         Assert.Equal({0, 1, 2, 3}, chunk.LengthBytes.Select(Function(b) CInt(b)))
@@ -48,12 +48,12 @@ Public Class MidiEventsTests
         Dim tracks As Byte() = Text.Encoding.ASCII.GetBytes("MTrk").Concat(Bytes(0, 0, 0, track0.Length)).Concat(track0).
             Concat(Text.Encoding.ASCII.GetBytes("MTrk")).Concat(Bytes(0, 0, 0, 8, 0, &HF0, 1, &HF7, 0, &HFF, &H2F, 0)).ToArray()
         IO.File.WriteAllBytes(file, Text.Encoding.ASCII.GetBytes("MThd").Concat(Bytes(0, 0, 0, 6, 0, 1, 0, 2, 1, &HE0)).Concat(tracks).ToArray())
-        짗.짠.StatusText = file
+        App.SharedState.MidiFilePath = file
 
         Dim message As String = "", emptyRows As Integer = -1, enabled As Boolean
-        Dim rows As New List(Of String()), markers As New List(Of 짗.짠.NoteEntry), consumed As Integer = -1
+        Dim rows As New List(Of String()), markers As New List(Of App.SharedState.NoteEntry), consumed As Integer = -1
         Dim jumps As New List(Of Integer), failure As Exception = Nothing
-        TestHost.WhenShown(Of 짗.Custom_MesagBox)(
+        TestHost.WhenShown(Of App.Custom_MesagBox)(
             Sub(box)
                 message = String.Join("|", box.LstText.Items.Cast(Of String)())
                 TestHost.WhenShown(Of OBSAFEN.FrmView_MIDI_Events)(
@@ -68,7 +68,7 @@ Public Class MidiEventsTests
                             decode.Invoke(f, {0})
                             decode.Invoke(f, {1})
                             consumed = CInt(field("Compteur").GetValue(f))
-                            markers.AddRange(CType(field("MarqueursDeNavigation").GetValue(f), List(Of 짗.짠.NoteEntry)))
+                            markers.AddRange(CType(field("MarqueursDeNavigation").GetValue(f), List(Of App.SharedState.NoteEntry)))
                             For Each row As DataGridViewRow In f.DgvMIDI.Rows
                                 If Not row.IsNewRow Then rows.Add(row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)).ToArray())
                             Next

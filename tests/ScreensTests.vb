@@ -2,8 +2,8 @@ Public Class ScreensTests
     <Fact>
     Public Sub NotesShowTheShippedFilePageByPage()
         TestHost.EnsureStarted()
-        Dim viewings As Integer = CInt(짗.Globals.ReadRegistryValue(Localization.StringTable.쨢쨰, 0))
-        Using notes As New 짗.쨺()
+        Dim viewings As Integer = CInt(App.Globals.ReadRegistryValue(Localization.StringTable.쨢쨰, 0))
+        Using notes As New App.NotesForm()
             notes.Show()
             ' The buttons' steps are hidden strings; the test gives them the numbers they stand for.
             notes.BtnDown.Tag = 1 : notes.BtnUp.Tag = -1
@@ -18,25 +18,25 @@ Public Class ScreensTests
             notes.BtnUp.PerformClick()
             Assert.Contains("Second page", notes.TbNotes.Text)
         End Using
-        Assert.Equal(viewings + 1, CInt(짗.Globals.ReadRegistryValue(Localization.StringTable.쨢쨰, 0)))
+        Assert.Equal(viewings + 1, CInt(App.Globals.ReadRegistryValue(Localization.StringTable.쨢쨰, 0)))
     End Sub
 
     <Fact>
     Public Sub ContactSendsTheMessageOrAsksForTheMissingField()
         TestHost.EnsureStarted()
-        Dim folder As String = 짗.Globals.SettingsStore.LogFolder
-        Using contact As New 짗.GoodContact()
+        Dim folder As String = App.Globals.SettingsStore.LogFolder
+        Using contact As New App.GoodContact()
             contact.Show()
             ' An address of spaces counts as empty: Yes keeps the screen and the text.
             contact.TbMessage.Text = "Hello there" : contact.TbMail.Text = "   "
-            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "Yes"))
+            TestHost.WhenShown(Of App.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "Yes"))
             Raise(contact.BtnSend, "OnClick", EventArgs.Empty)
             Assert.False(contact.IsDisposed)
             Assert.Equal("Hello there", contact.TbMessage.Text)
 
             Dim before As String() = Directory.GetFiles(folder)
             contact.TbMail.Text = " user@example.org "
-            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "OK"))
+            TestHost.WhenShown(Of App.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "OK"))
             Raise(contact.BtnSend, "OnClick", EventArgs.Empty)
             Dim sent As String = Directory.GetFiles(folder).Except(before).Single()
             Dim text As String = File.ReadAllText(sent)
@@ -47,9 +47,9 @@ Public Class ScreensTests
             Application.DoEvents()
             Assert.True(contact.IsDisposed)
         End Using
-        Using contact As New 짗.GoodContact()
+        Using contact As New App.GoodContact()
             contact.Show()
-            TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "No"))
+            TestHost.WhenShown(Of App.Custom_MesagBox)(Sub(box) MessageBoxTests.Press(box, "No"))
             Raise(contact.BtnSend, "OnClick", EventArgs.Empty)
             Application.DoEvents()
             Assert.True(contact.IsDisposed)

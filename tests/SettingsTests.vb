@@ -16,9 +16,9 @@ Public Class SettingsTests
         Return Text.Encoding.ASCII.GetString(bytes, start, bytes.Length - start).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    Private Shared Sub ShowSettings(answer As Action(Of 짗.PARAMS))
+    Private Shared Sub ShowSettings(answer As Action(Of App.PARAMS))
         TestHost.WhenShown(answer)
-        Using screen As New 짗.PARAMS() : screen.ShowDialog() : End Using
+        Using screen As New App.PARAMS() : screen.ShowDialog() : End Using
     End Sub
 
     <Fact>
@@ -54,7 +54,7 @@ Public Class SettingsTests
         Finally
             Core.PreferencesModule.Instance = before
             Styles.Instance.Apply(before.Theme)
-            짗.Globals.WriteRegistryValue(Localization.StringTable.짓(), True)
+            App.Globals.WriteRegistryValue(Localization.StringTable.짓(), True)
         End Try
     End Sub
 
@@ -84,7 +84,7 @@ Public Class SettingsTests
 
         ' Opening an unknown port warns, then plays on the mapper.
         Dim warning As String = Nothing
-        TestHost.WhenShown(Of 짗.Custom_MesagBox)(Sub(box)
+        TestHost.WhenShown(Of App.Custom_MesagBox)(Sub(box)
                                                      warning = CStr(box.LstText.Items(0))
                                                      box.Close()
                                                  End Sub)

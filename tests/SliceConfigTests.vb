@@ -8,8 +8,8 @@ Public Class SliceConfigTests
     <Fact>
     Public Sub OkWritesPatchFiltersAndControllersBackAndCancelChangesNothing()
         TestHost.EnsureStarted()
-        Dim saved As SliceConfig_Class = 짗.짠.SliceConfig
-        짗.짠.SliceConfig = New SliceConfig_Class With {.Channel = 9, .Patch = 24}
+        Dim saved As SliceConfig_Class = App.SharedState.SliceConfig
+        App.SharedState.SliceConfig = New SliceConfig_Class With {.Channel = 9, .Patch = 24}
         Try
             Dim title As String = "", category As String = "", instrument As String = ""
             TestHost.WhenShown(Of AppCore.FrmSliceConfig)(
@@ -31,7 +31,7 @@ Public Class SliceConfigTests
             Assert.EndsWith("10", title)
             Assert.Equal(MidiPorts.NoteNames(24), category)
             Assert.Equal(MidiPorts.Instruments(24), instrument)
-            Dim config As SliceConfig_Class = 짗.짠.SliceConfig
+            Dim config As SliceConfig_Class = App.SharedState.SliceConfig
             Assert.Equal(42, config.Patch)
             Assert.False(config.PitchWheelEnabled)
             Assert.True(config.AfterTouchEnabled)
@@ -54,7 +54,7 @@ Public Class SliceConfigTests
             config.LoadDisabledControlList()
             Assert.Equal({1, 64}, config.DisabledControlList)
         Finally
-            짗.짠.SliceConfig = saved
+            App.SharedState.SliceConfig = saved
         End Try
     End Sub
 

@@ -2,31 +2,31 @@ Public Class StartupTests
     <Fact>
     Public Sub StartRecordsMachineAndFirstRunAndMakesTheFolders()
         TestHost.EnsureStarted()
-        Assert.Matches("^[0-9A-F-]{36}$", 짗.Globals.MachineId)
-        Assert.Equal("False", CStr(짗.Globals.ReadRegistryValue(Localization.StringTable.쨻, True)))
-        Assert.True(Directory.Exists(짗.Globals.DocumentsAppFolder))
-        Assert.True(Directory.Exists(짗.Globals.SettingsStore.LogFolder))
-        Assert.True(짗.짠.Badges.All(Function(badge) badge IsNot Nothing))
+        Assert.Matches("^[0-9A-F-]{36}$", App.Globals.MachineId)
+        Assert.Equal("False", CStr(App.Globals.ReadRegistryValue(Localization.StringTable.쨻, True)))
+        Assert.True(Directory.Exists(App.Globals.DocumentsAppFolder))
+        Assert.True(Directory.Exists(App.Globals.SettingsStore.LogFolder))
+        Assert.True(App.SharedState.Badges.All(Function(badge) badge IsNot Nothing))
     End Sub
 
     <Fact>
     Public Sub FirstRunIsRecordedOnceWithItsStatisticsFile()
         TestHost.EnsureStarted()
-        Dim folder As String = 짗.Globals.SettingsStore.LogFolder
-        Dim installFile As String = Directory.GetFiles(folder).SingleOrDefault(Function(f) f.EndsWith(짗.LogCategories.CategoryNames(0) & Localization.StringTable.짘))
+        Dim folder As String = App.Globals.SettingsStore.LogFolder
+        Dim installFile As String = Directory.GetFiles(folder).SingleOrDefault(Function(f) f.EndsWith(App.LogCategories.CategoryNames(0) & Localization.StringTable.짘))
         If installFile IsNot Nothing Then File.Delete(installFile)
-        짗.Globals.WriteRegistryValue(Localization.StringTable.쨻, True)
-        짗.Globals.WriteRegistryValue(Localization.StringTable.짓, False)
-        TestHost.WithoutContext(AddressOf 짗.쨃.짗)
-        Assert.Equal("False", CStr(짗.Globals.ReadRegistryValue(Localization.StringTable.쨻, True)))
-        Assert.Equal("True", CStr(짗.Globals.ReadRegistryValue(Localization.StringTable.짓, False)))
-        Assert.Equal(Date.Today.ToString(Localization.StringTable.짹), CStr(짗.Globals.ReadRegistryValue(Localization.StringTable.짉, "")))
-        Dim written As String() = Directory.GetFiles(folder).Where(Function(f) f.EndsWith(짗.LogCategories.CategoryNames(0) & Localization.StringTable.짘)).ToArray()
+        App.Globals.WriteRegistryValue(Localization.StringTable.쨻, True)
+        App.Globals.WriteRegistryValue(Localization.StringTable.짓, False)
+        TestHost.WithoutContext(AddressOf App.Updater.RecordFirstRun)
+        Assert.Equal("False", CStr(App.Globals.ReadRegistryValue(Localization.StringTable.쨻, True)))
+        Assert.Equal("True", CStr(App.Globals.ReadRegistryValue(Localization.StringTable.짓, False)))
+        Assert.Equal(Date.Today.ToString(Localization.StringTable.짹), CStr(App.Globals.ReadRegistryValue(Localization.StringTable.짉, "")))
+        Dim written As String() = Directory.GetFiles(folder).Where(Function(f) f.EndsWith(App.LogCategories.CategoryNames(0) & Localization.StringTable.짘)).ToArray()
         Assert.Single(written)
         File.Delete(written(0))
         ' Not a first run any more: nothing is recorded again.
-        TestHost.WithoutContext(AddressOf 짗.쨃.짗)
-        Assert.False(Directory.GetFiles(folder).Any(Function(f) f.EndsWith(짗.LogCategories.CategoryNames(0) & Localization.StringTable.짘)))
+        TestHost.WithoutContext(AddressOf App.Updater.RecordFirstRun)
+        Assert.False(Directory.GetFiles(folder).Any(Function(f) f.EndsWith(App.LogCategories.CategoryNames(0) & Localization.StringTable.짘)))
     End Sub
 
     <Fact>
@@ -36,7 +36,7 @@ Public Class StartupTests
         For Each f As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
             File.Copy(f, Path.Combine(copy, Path.GetFileName(f)))
         Next
-        File.Delete(Path.Combine(copy, 짗.쨐.Labels(5)))
+        File.Delete(Path.Combine(copy, App.AppInfo.RequiredFiles(5)))
         Dim start As New ProcessStartInfo("mono", "App.exe") With {.WorkingDirectory = copy, .UseShellExecute = False}
         start.EnvironmentVariables("HOME") = copy
         Using app As Process = Process.Start(start)

@@ -8,8 +8,8 @@ Public Class TrackStripTests
     <Fact>
     Public Sub SoloAndMuteClicksDecideWhichStripsAreAudible()
         TestHost.EnsureStarted()
-        Assert.All(짗.짠.Badges, Sub(badge) Assert.NotNull(badge))
-        Dim a As New 짗.짆(), b As New 짗.짆(), master As New 짗.짆() With {.DisplayA = 짗.짆.ChannelMode.Master}
+        Assert.All(App.SharedState.Badges, Sub(badge) Assert.NotNull(badge))
+        Dim a As New App.Track(), b As New App.Track(), master As New App.Track() With {.DisplayA = App.Track.ChannelMode.Master}
         Dim strips = {a, b, master}
         Dim toggles As Integer
         For Each strip In strips
@@ -22,16 +22,16 @@ Public Class TrackStripTests
         Next
 
         Raise(a.PbSolo, "OnClick", EventArgs.Empty)
-        Assert.Same(짗.짠.Badges(1), a.PbSolo.Image)
+        Assert.Same(App.SharedState.Badges(1), a.PbSolo.Image)
         Assert.Equal({True, False, True}, strips.Select(Function(x) x.IsAudible))
         Raise(a.PbMute, "OnClick", EventArgs.Empty)
-        Assert.Same(짗.짠.Badges(3), a.PbMute.Image)
+        Assert.Same(App.SharedState.Badges(3), a.PbMute.Image)
         Assert.Equal({False, False, True}, strips.Select(Function(x) x.IsAudible))
         Raise(a.PbSolo, "OnClick", EventArgs.Empty)
-        Assert.Same(짗.짠.Badges(0), a.PbSolo.Image)
+        Assert.Same(App.SharedState.Badges(0), a.PbSolo.Image)
         Assert.Equal({False, True, True}, strips.Select(Function(x) x.IsAudible))
         Raise(a.PbMute, "OnClick", EventArgs.Empty)
-        Assert.Same(짗.짠.Badges(2), a.PbMute.Image)
+        Assert.Same(App.SharedState.Badges(2), a.PbMute.Image)
         Assert.True(a.IsAudible)
         Assert.Equal(4, toggles)
     End Sub
@@ -39,7 +39,7 @@ Public Class TrackStripTests
     <Fact>
     Public Sub FaderValueFollowsTheThumbAndBack()
         ' The strip's fader: 195 px high with a 32 px thumb, so Top runs from 1 (127) to 162 (0).
-        Dim fader As 짗.Fader = New 짗.짆().Fader
+        Dim fader As App.Fader = New App.Track().Fader
         For Each value In {0, 64, 127}
             fader.CurrentValue = value
             Assert.Equal(value, fader.CurrentValue)
@@ -62,7 +62,7 @@ Public Class TrackStripTests
         fader.CurrentValue = 64
         Assert.Equal(64, fader.CurrentValue)
         ' Two pixels taller than its thumb, a fader has a single position, and it can be widened.
-        Dim tight As New 짗.Fader()
+        Dim tight As New App.Fader()
         tight.Height = tight.PbSlider.Height + 2
         tight.Width = 40
         Assert.Equal(1, tight.PbSlider.Top)
@@ -102,24 +102,24 @@ Public Class TrackStripTests
     <Fact>
     Public Sub MeterShowsTheLevelScaledByTheFaderAndFallsBack()
         ' Before anyone moves the fader, its start value 80 of 127 scales the meter.
-        Dim fresh As New 짗.짆()
+        Dim fresh As New App.Track()
         fresh.json_Vol(100)
-        Assert.Equal({"63", "63"}, {fresh.VuMeter.쨈.ToString(), fresh.LblFaderValue.Text})
+        Assert.Equal({"63", "63"}, {fresh.VuMeter.Level.ToString(), fresh.LblFaderValue.Text})
         ' A maximum of 0 is kept at 1, so the mask still has a scale.
-        fresh.VuMeter.째 = 0
-        Assert.Equal(1, fresh.VuMeter.째)
-        Dim strip As New 짗.짆() With {.Level = 127}
+        fresh.VuMeter.Maximum = 0
+        Assert.Equal(1, fresh.VuMeter.Maximum)
+        Dim strip As New App.Track() With {.Level = 127}
         strip.json_Vol(100)
-        Assert.Equal(100, strip.VuMeter.쨈)
+        Assert.Equal(100, strip.VuMeter.Level)
         ' One step of the decay timer keeps 85 % (the strip's ratio), then it runs down to 0.
         strip.VuMeter.GetType().GetMethod("DecreaseTimer_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(strip.VuMeter, {Nothing, EventArgs.Empty})
-        Assert.Equal(85, strip.VuMeter.쨈)
-        Assert.True(Pump(Function() strip.VuMeter.쨈 = 0, 5000))
+        Assert.Equal(85, strip.VuMeter.Level)
+        Assert.True(Pump(Function() strip.VuMeter.Level = 0, 5000))
     End Sub
 
     <Fact>
     Public Sub RoundedGroupBoxRepaintsAPartAsTheWholeDrawsIt()
-        Dim box As New 짗.RoundedGroupBox() With {.Size = New Size(200, 100), .Text = "text"}
+        Dim box As New App.RoundedGroupBox() With {.Size = New Size(200, 100), .Text = "text"}
         Dim part As New Rectangle(150, 50, 50, 50)
         Using whole As Bitmap = Paint(box, box.ClientRectangle), corner As Bitmap = Paint(box, part)
             For x As Integer = part.Left To part.Right - 1
@@ -144,7 +144,7 @@ Public Class TrackStripTests
 
     <Fact>
     Public Sub ValuesSetByTheHostRaiseNoEventUserChangesDo()
-        Dim strip As New 짗.짆()
+        Dim strip As New App.Track()
         Dim raised As New List(Of String)
         AddHandler strip.FaderChanged, Sub() raised.Add("fader")
         AddHandler strip.PanChanged, Sub() raised.Add("pan")

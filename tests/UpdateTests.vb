@@ -1,13 +1,13 @@
 Imports Localization
 
 ''' <summary>
-''' The update check at start-up (module 쨃) and the FTP session, against the stand-in server that
+''' The update check at start-up (module Updater) and the FTP session, against the stand-in server that
 ''' tests/run starts on the folder FTP_ROOT. Every case removes what it put there, so the start-up
 ''' of other tests never finds a newer version.
 ''' </summary>
 Public Class UpdateTests
     Private Shared ReadOnly Root As String = Environment.GetEnvironmentVariable("FTP_ROOT")
-    ' The names 쨃.짗 builds from AppName, the string table stand-in's names and the version
+    ' The names Updater.DownloadUpdate builds from AppName, the string table stand-in's names and the version
     ' (GetMachineType gives "" here).
     Private Const VersionFile As String = "App쨑짘"
     Private Shared ReadOnly Current As String = GetType(Program).Assembly.GetName().Version.ToString()
@@ -24,10 +24,10 @@ Public Class UpdateTests
     ''' </summary>
     Private Shared Function Check(lines As String, version As String, showMsg As Boolean, ParamArray answers As String()) As (Result As Boolean, Shown As List(Of String), Update As String, Downloaded As String)
         Dim shown As New List(Of String), done As Boolean, update As String = Nothing
-        Dim logs As String() = Directory.GetFiles(짗.Globals.SettingsStore.LogFolder)
+        Dim logs As String() = Directory.GetFiles(App.Globals.SettingsStore.LogFolder)
         If lines IsNot Nothing Then File.WriteAllText(Path.Combine(Root, VersionFile), lines)
         If version IsNot Nothing Then File.WriteAllText(Path.Combine(Root, Installer(version)), "setup " & version)
-        Dim answer As Action(Of 짗.Custom_MesagBox) =
+        Dim answer As Action(Of App.Custom_MesagBox) =
             Sub(box)
                 If done Then Return
                 shown.Add(String.Join(vbLf, box.LstText.Items.Cast(Of String)()))
@@ -37,12 +37,12 @@ Public Class UpdateTests
             End Sub
         TestHost.WhenShown(answer)
         Try
-            Dim result As Boolean = 짗.쨃.짗(showMsg, update)
+            Dim result As Boolean = App.Updater.DownloadUpdate(showMsg, update)
             Return (result, shown, update, If(File.Exists(update), File.ReadAllText(update), Nothing))
         Finally
             done = True
-            For Each f In Directory.GetFiles(Root).Concat(Directory.GetFiles(짗.Globals.DocumentsAppFolder, Installer("*"))).
-                          Concat(Directory.GetFiles(짗.Globals.SettingsStore.LogFolder).Except(logs))
+            For Each f In Directory.GetFiles(Root).Concat(Directory.GetFiles(App.Globals.DocumentsAppFolder, Installer("*"))).
+                          Concat(Directory.GetFiles(App.Globals.SettingsStore.LogFolder).Except(logs))
                 File.Delete(f)
             Next
         End Try
@@ -53,23 +53,23 @@ Public Class UpdateTests
     End Function
 
     ''' <summary> A session with the program's login on a loopback address where no server listens. </summary>
-    Private Shared Function Down() As 짗.FtpModule.FtpSession
-        Return New 짗.FtpModule.FtpSession With {.HostName = "127.0.0.254", .Id = StringTable.FtpUserId, .Password = StringTable.FtpPassword}
+    Private Shared Function Down() As App.FtpModule.FtpSession
+        Return New App.FtpModule.FtpSession With {.HostName = "127.0.0.254", .Id = StringTable.FtpUserId, .Password = StringTable.FtpPassword}
     End Function
 
     <Fact>
     Public Sub DueCheckOffersNewerVersionAndDownloadsIt()
         TestHost.EnsureStarted()
         Dim today As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-        짗.Globals.WriteRegistryValue(StringTable.질, today)
-        Assert.True(짗.쨃.쨢())
-        Assert.False(짗.쨃.쨢())
-        Assert.Equal(today + 짗.Globals.LaunchCount, CInt(짗.Globals.ReadRegistryValue(StringTable.질, 0)))
+        App.Globals.WriteRegistryValue(StringTable.질, today)
+        Assert.True(App.Updater.IsUpdateCheckDue())
+        Assert.False(App.Updater.IsUpdateCheckDue())
+        Assert.Equal(today + App.Globals.LaunchCount, CInt(App.Globals.ReadRegistryValue(StringTable.질, 0)))
 
         Dim r = Check("99.0.0.1" & vbLf, "99.0.0.1", False, "Yes")
         Assert.True(r.Result)
         Assert.Contains("99.0.0.1", Assert.Single(r.Shown))
-        Assert.Equal(Path.Combine(짗.Globals.DocumentsAppFolder, Installer("99.0.0.1")), r.Update)
+        Assert.Equal(Path.Combine(App.Globals.DocumentsAppFolder, Installer("99.0.0.1")), r.Update)
         Assert.Equal("setup 99.0.0.1", r.Downloaded)
     End Sub
 
@@ -91,18 +91,18 @@ Public Class UpdateTests
         Assert.Equal({question, StringTable.쨢쨶}, r.Shown)
         ' No: nothing is downloaded, the refusal is recorded (once a day: the gate is opened first).
         Dim today As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-        짗.Globals.WriteRegistryValue(StringTable.짚쨍, today - 1)
+        App.Globals.WriteRegistryValue(StringTable.짚쨍, today - 1)
         r = Check("99.0.0.1", "99.0.0.1", False, "No")
         Assert.False(r.Result)
         Assert.Null(r.Downloaded)
-        Assert.Equal(today + 1, CInt(짗.Globals.ReadRegistryValue(StringTable.짚쨍, 0)))
+        Assert.Equal(today + 1, CInt(App.Globals.ReadRegistryValue(StringTable.짚쨍, 0)))
         ' Newer version without its installer on the server, or the same version: no question.
         Assert.Empty(Check("99.0.0.1", Nothing, False).Shown)
         Assert.Empty(Check(Current, Current, False).Shown)
         ' A version of two parts (build and revision 0), followed by a blank line.
         Assert.True(Check("99.1" & vbLf & vbLf, "99.1", False, "Yes").Result)
         ' Same or older version, empty or missing version file: False, and with showMsg the message.
-        Dim upToDate As String = 짗.Globals.AppName & StringTable.짟 & StringTable.쨢짾
+        Dim upToDate As String = App.Globals.AppName & StringTable.짟 & StringTable.쨢짾
         Assert.Equal({upToDate}, Check(Current, Current, True).Shown)
         Assert.Equal({upToDate}, Check("0.9.0.1", "0.9.0.1", True).Shown)
         Assert.Equal({StringTable.쨢짙}, Check("", Nothing, True).Shown)
@@ -111,26 +111,26 @@ Public Class UpdateTests
         Assert.False(r.Result)
         Assert.Equal({StringTable.쨢쨯}, r.Shown)
         ' Server down: no question, no crash.
-        Dim session As 짗.FtpModule.FtpSession = 짗.FtpModule.Session
-        짗.FtpModule.Session = Down()
+        Dim session As App.FtpModule.FtpSession = App.FtpModule.Session
+        App.FtpModule.Session = Down()
         Try
             Assert.Empty(Check("99.0.0.1", "99.0.0.1", False).Shown)
-            Assert.NotEmpty(짗.FtpModule.Session.ErrorMessage)
+            Assert.NotEmpty(App.FtpModule.Session.ErrorMessage)
         Finally
-            짗.FtpModule.Session = session
+            App.FtpModule.Session = session
         End Try
     End Sub
 
     <Fact>
     Public Sub FtpSessionOperations()
         TestHost.EnsureStarted()
-        Dim s As 짗.FtpModule.FtpSession = 짗.FtpModule.Session
-        Dim local As String = Path.Combine(짗.Globals.DocumentsAppFolder, "ftp.txt")
+        Dim s As App.FtpModule.FtpSession = App.FtpModule.Session
+        Dim local As String = Path.Combine(App.Globals.DocumentsAppFolder, "ftp.txt")
         Dim size As Long, modified As Date, names As New List(Of String), files As New List(Of String)
         File.WriteAllText(local, "hello")
         Directory.CreateDirectory(Path.Combine(Root, "dir"))
         Try
-            Assert.True(짗.FtpModule.UpLoad())
+            Assert.True(App.FtpModule.UpLoad())
             Assert.True(s.FtpPutFile("a.txt", local))
             Assert.True(s.FtpFileExists("a.txt"))
             Assert.True(s.FtpGetFileSize("a.txt", size))
@@ -159,7 +159,7 @@ Public Class UpdateTests
                 Assert.False(fails())
                 Assert.NotEmpty(s.ErrorMessage)
             Next
-            Dim down As 짗.FtpModule.FtpSession = UpdateTests.Down()
+            Dim down As App.FtpModule.FtpSession = UpdateTests.Down()
             For Each fails As Func(Of Boolean) In {
                     Function() down.FtpFileExists("b.txt"), Function() down.FtpGetFileSize("b.txt", size),
                     Function() down.FtpGetFileRename("b.txt", "c.txt"), Function() down.FtpFileDelete("b.txt"),

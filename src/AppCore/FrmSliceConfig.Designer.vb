@@ -27,16 +27,16 @@ Partial Class FrmSliceConfig
 	Private Sub InitializeComponent()
         Me.BtnOK = New System.Windows.Forms.Button()
         Me.BtnCancel = New System.Windows.Forms.Button()
-        Me.GbFiltres = New 짗.RoundedGroupBox()
-        Me.GbCommands = New 짗.RoundedGroupBox()
+        Me.GbFiltres = New App.RoundedGroupBox()
+        Me.GbCommands = New App.RoundedGroupBox()
         Me.ChkPitchBendFilter = New System.Windows.Forms.CheckBox()
         Me.ChkPolyAfterTouch = New System.Windows.Forms.CheckBox()
         Me.ChkAfterTouch = New System.Windows.Forms.CheckBox()
-        Me.GbControls = New 짗.RoundedGroupBox()
+        Me.GbControls = New App.RoundedGroupBox()
         Me.LstControls = New System.Windows.Forms.ListBox()
         Me.BtnAll = New System.Windows.Forms.Button()
         Me.BtnNone = New System.Windows.Forms.Button()
-        Me.GbPatch = New 짗.RoundedGroupBox()
+        Me.GbPatch = New App.RoundedGroupBox()
         Me.CbCategory = New System.Windows.Forms.ComboBox()
         Me.LblCategory = New System.Windows.Forms.Label()
         Me.CbInstrument = New System.Windows.Forms.ComboBox()
@@ -279,9 +279,9 @@ Partial Class FrmSliceConfig
 	Friend WithEvents BtnNone As System.Windows.Forms.Button
 	Friend WithEvents BtnAll As System.Windows.Forms.Button
 	Friend WithEvents LstControls As System.Windows.Forms.ListBox
-	Friend WithEvents GbPatch As 짗.RoundedGroupBox
-	Friend WithEvents GbFiltres As 짗.RoundedGroupBox
-	Friend WithEvents GbCommands As 짗.RoundedGroupBox
-	Friend WithEvents GbControls As 짗.RoundedGroupBox
+	Friend WithEvents GbPatch As App.RoundedGroupBox
+	Friend WithEvents GbFiltres As App.RoundedGroupBox
+	Friend WithEvents GbCommands As App.RoundedGroupBox
+	Friend WithEvents GbControls As App.RoundedGroupBox
 End Class
 End Namespace

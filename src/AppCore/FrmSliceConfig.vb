@@ -43,7 +43,7 @@ Public Class FrmSliceConfig
     Private Sub FrmSliceConfig_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.ApplyLanguage()
         Me.ApplyTheme()
-        Dim config As SliceConfig_Class = 짗.짠.SliceConfig
+        Dim config As SliceConfig_Class = App.SharedState.SliceConfig
         Me.CbCategory.Text = EvvoBex.MidiPorts.NoteNames.Item(config.Patch)
         Me.CbInstrument.Items.Clear()
 
@@ -72,15 +72,15 @@ Public Class FrmSliceConfig
 
     Private Sub ApplyLanguage()
         ' Channel is stored 0-based and shown 1-based.
-        Me.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짟, StringTable.쨋짩) + CStr(짗.짠.SliceConfig.Channel + 1)
-        Me.LblCategory.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짰, StringTable.쨋짫)
-        Me.GbFiltres.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짡, StringTable.쨋쨊)
-        Me.GbCommands.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짷, StringTable.쨋쨽)
-        Me.GbControls.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짔, StringTable.쨋짽)
-        Me.BtnAll.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짢, StringTable.쨋쨿)
-        Me.BtnNone.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨚, StringTable.쨋짛)
-        Me.BtnOK.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨙, StringTable.쨮)
-        Me.BtnCancel.Text = If(짗.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨢쨣, StringTable.쨢쨂)
+        Me.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짟, StringTable.쨋짩) + CStr(App.SharedState.SliceConfig.Channel + 1)
+        Me.LblCategory.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짰, StringTable.쨋짫)
+        Me.GbFiltres.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짡, StringTable.쨋쨊)
+        Me.GbCommands.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짷, StringTable.쨋쨽)
+        Me.GbControls.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짔, StringTable.쨋짽)
+        Me.BtnAll.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋짢, StringTable.쨋쨿)
+        Me.BtnNone.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨚, StringTable.쨋짛)
+        Me.BtnOK.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨋쨙, StringTable.쨮)
+        Me.BtnCancel.Text = If(App.Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨢쨣, StringTable.쨢쨂)
     End Sub
 
     Private Sub ApplyTheme()
@@ -108,7 +108,7 @@ Public Class FrmSliceConfig
     Private Sub BtnOKCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnCancel.Click, BtnOK.Click
         ' Cancel leaves the stored config untouched.
         If DirectCast(sender, Button).Name = Me.BtnOK.Name Then
-            Dim config As SliceConfig_Class = 짗.짠.SliceConfig
+            Dim config As SliceConfig_Class = App.SharedState.SliceConfig
             config.Patch = EvvoBex.MidiPorts.Instruments.IndexOf(Me.CbInstrument.Text)
             config.PitchWheelEnabled = Not Me.ChkPitchBendFilter.Checked
             config.PolyAfterTouchEnabled = Not Me.ChkPolyAfterTouch.Checked
@@ -122,7 +122,7 @@ Public Class FrmSliceConfig
 
             If Me.LstControls.SelectedIndices.Count > 0 Then
                 For Each index As Integer In Me.LstControls.SelectedIndices
-                    Dim controlNumber As Integer = CInt(짗.Globals.LeftPart(Me.LstControls.Items(index).ToString, 3))
+                    Dim controlNumber As Integer = CInt(App.Globals.LeftPart(Me.LstControls.Items(index).ToString, 3))
                     config.EnabledControl(controlNumber) = False
                 Next
             End If

@@ -249,7 +249,7 @@ Public Class PotControl
             lineThickness = d
             ' The pointer is drawn as thickness \ 2 lines either side of its angle, so an odd
             ' count keeps it centred. A setting of 4 becomes 5, drawing at i3 - 2 to i3 + 2.
-            If (lineThickness > 0 AndAlso 짗.Globals.IsEven(lineThickness)) Then lineThickness += 1
+            If (lineThickness > 0 AndAlso App.Globals.IsEven(lineThickness)) Then lineThickness += 1
             Me.Invalidate()
         End Set
     End Property
@@ -286,7 +286,7 @@ Public Class PotControl
                     ' The scale starts at 130 and a full value reaches 130 + 280 = 410. One line
                     ' is drawn from the centre for each whole step of x.
                     For x As Int32 = 130 To 130 + i1
-                        .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(짗.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(짗.Globals.SinDeg(x)))
+                        .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(App.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(App.Globals.SinDeg(x)))
                     Next x
                 Case Else
                     Select Case CInt(currentValue)
@@ -297,11 +297,11 @@ Public Class PotControl
                             ' 270 is 130 + 280 / 2, the middle of the sweep. The arc runs from the
                             ' pointer back to it, on whichever side the value sits.
                             For x As Int32 = 130 + i1 To 270
-                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(짗.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(짗.Globals.SinDeg(x)))
+                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(App.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(App.Globals.SinDeg(x)))
                             Next x
                         Case Is > resetValue
                             For x As Int32 = 270 To 130 + i1
-                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(짗.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(짗.Globals.SinDeg(x)))
+                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(App.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(App.Globals.SinDeg(x)))
                             Next x
                     End Select
             End Select
@@ -325,8 +325,8 @@ Public Class PotControl
                 For x As Int32 = i3 - lineThickness \ 2 To i3 + lineThickness \ 2
                     ' The pointer spans lineStart to lineEnd of the radius. At Width 56 that is
                     ' 4.2 to 11.2 pixels from the centre.
-                    .DrawLine(New Pen(lineColor, 2), CSng(i + (i * lineStart) * 짗.Globals.CosDeg(x)), CSng(i + (i * lineStart) * 짗.Globals.SinDeg(x)),
-                             CSng(i + (i * lineEnd) * 짗.Globals.CosDeg(x)), CSng(i + (i * lineEnd) * 짗.Globals.SinDeg(x)))
+                    .DrawLine(New Pen(lineColor, 2), CSng(i + (i * lineStart) * App.Globals.CosDeg(x)), CSng(i + (i * lineStart) * App.Globals.SinDeg(x)),
+                             CSng(i + (i * lineEnd) * App.Globals.CosDeg(x)), CSng(i + (i * lineEnd) * App.Globals.SinDeg(x)))
                 Next x
             End If
         End With
@@ -340,7 +340,7 @@ Public Class PotControl
             Dim i As Int32 = CInt(maxValue - minValue)
             ' Midpoint, rounded up on odd spans. Min 0 and Max 100 give 50, and Min 0 and Max 99
             ' also give 50.
-            resetValue = CInt((If(짗.Globals.IsEven(i), i \ 2, (i + 1) \ 2)) + minValue)
+            resetValue = CInt((If(App.Globals.IsEven(i), i \ 2, (i + 1) \ 2)) + minValue)
         Else
             resetValue = CInt(dblClickValue)
         End If

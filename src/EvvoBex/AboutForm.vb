@@ -12,9 +12,9 @@ Partial Public Class AboutForm
 
         InitializeComponent()
 
-        Me.Text = 짗.Globals.AppName
+        Me.Text = App.Globals.AppName
 
-        Me.BackColor = 짗.Globals.PanelBackColor
+        Me.BackColor = App.Globals.PanelBackColor
 
         With Me.PnlAbout
             .Height = Me.PbLogo.Height
@@ -40,25 +40,25 @@ Partial Public Class AboutForm
         End With
 
         With Me
-            .LblApplicationTitle.ForeColor = 짗.Globals.PrimaryTextColor
-            .LblAuteur.ForeColor = 짗.Globals.PrimaryTextColor
-            .LblDateCompil.ForeColor = 짗.Globals.PrimaryTextColor
-            .LblVersion.ForeColor = 짗.Globals.PrimaryTextColor
+            .LblApplicationTitle.ForeColor = App.Globals.PrimaryTextColor
+            .LblAuteur.ForeColor = App.Globals.PrimaryTextColor
+            .LblDateCompil.ForeColor = App.Globals.PrimaryTextColor
+            .LblVersion.ForeColor = App.Globals.PrimaryTextColor
             With .LblAboutFormInfo
-                .ForeColor = 짗.Globals.PanelBackColor
-                .BackColor = 짗.Globals.PrimaryTextColor
+                .ForeColor = App.Globals.PanelBackColor
+                .BackColor = App.Globals.PrimaryTextColor
             End With
             With .BtnAboutCredits
-                .ForeColor = 짗.Globals.PrimaryTextColor
-                .BackColor = 짗.Globals.PanelBackColor
+                .ForeColor = App.Globals.PrimaryTextColor
+                .BackColor = App.Globals.PanelBackColor
             End With
             With .BtnOK
-                .ForeColor = 짗.Globals.PrimaryTextColor
-                .BackColor = 짗.Globals.PanelBackColor
+                .ForeColor = App.Globals.PrimaryTextColor
+                .BackColor = App.Globals.PanelBackColor
             End With
         End With
 
-        Me.LblApplicationTitle.Text = If(String.IsNullOrEmpty(My.Application.Info.Title), System.IO.Path.GetFileNameWithoutExtension(짗.Globals.AppName), My.Application.Info.Title)
+        Me.LblApplicationTitle.Text = If(String.IsNullOrEmpty(My.Application.Info.Title), System.IO.Path.GetFileNameWithoutExtension(App.Globals.AppName), My.Application.Info.Title)
         Add_cut_text_to_Label(Me.LblApplicationTitle, Me.LblApplicationTitle.Text)
 
         Add_cut_text_to_Label(Me.LblVersion, My.Application.Info.Version.ToString())
@@ -87,8 +87,8 @@ Partial Public Class AboutForm
         ' Point takes integers, so each half-difference is rounded. A 1920-pixel screen and a
         ' 465-pixel form give 727.5, which becomes 728.
         Me.Location = New Point(screenArea.X + (screenArea.Width - Me.Width) / 2, screenArea.Y + (screenArea.Height - Me.Height) / 2)
-        _download = If(짗.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script108, StringTable.Script28)
-        _retour = If(짗.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script115, StringTable.Script76)
+        _download = If(App.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script108, StringTable.Script28)
+        _retour = If(App.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script115, StringTable.Script76)
 
         If Program.Options.SplashMode Then
             Me.Cursor = Cursors.AppStarting
@@ -133,7 +133,7 @@ Partial Public Class AboutForm
         '-----------------------------------------------------------------------------------------
 
         Dim dateFormat _
-            = If(짗.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script116, StringTable.Script30)
+            = If(App.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script116, StringTable.Script30)
         ' The revision number counts days since 1 January 1900, so a revision of 100 shows as 11
         ' April 1900 in the chosen format.
         Add_cut_text_to_Label(Me.LblDateCompil, #1/1/1900#.AddDays(My.Application.Info.Version.Revision).ToString(dateFormat))
@@ -145,7 +145,7 @@ Partial Public Class AboutForm
             ' half a point until the title fits. With a 465-pixel client and a 253-pixel logo, the
             ' limit is 197.
             While .Width > maxWidth
-                .Font = New Drawing.Font(짗.Globals.DefaultFontName, .Font.Size - 0.5F)
+                .Font = New Drawing.Font(App.Globals.DefaultFontName, .Font.Size - 0.5F)
             End While
             .Left = Me.PbLogo.Width + (Me.ClientSize.Width - Me.PbLogo.Width - .Width) / 2 - 5
         End With
@@ -171,7 +171,7 @@ Partial Public Class AboutForm
             .Left = Me.PbLogo.Width + (Me.ClientSize.Width - Me.PbLogo.Width - .Width) / 2
             .BackColor = Color.White
         End With
-        Me.BackColor = 짗.Globals.PanelBackColor
+        Me.BackColor = App.Globals.PanelBackColor
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -179,7 +179,7 @@ Partial Public Class AboutForm
         Dim penWidth As Integer = 4
         ' A pen is drawn centred on the rectangle's edge, so insetting by half its width keeps all
         ' 4 pixels inside the client area.
-        e.Graphics.DrawRectangle(New Pen(짗.Globals.SecondaryTextColor, penWidth), New Rectangle(penWidth \ 2, penWidth \ 2, Me.ClientSize.Width - penWidth, Me.ClientSize.Height - penWidth))
+        e.Graphics.DrawRectangle(New Pen(App.Globals.SecondaryTextColor, penWidth), New Rectangle(penWidth \ 2, penWidth \ 2, Me.ClientSize.Width - penWidth, Me.ClientSize.Height - penWidth))
     End Sub
 
     Private Sub Add_cut_text_to_Label(ByRef label As Label, ByVal text As String)
@@ -216,7 +216,7 @@ Partial Public Class AboutForm
             .BringToFront()
             .Visible = True
             .Clear()
-            짗.쨐.ShowAbout(Me.RtbCredits)
+            App.AppInfo.ShowAbout(Me.RtbCredits)
         End With
 
         With Me

@@ -220,7 +220,7 @@ Public Module PreferencesModule
         Public Sub New()
             Me.UserName = Localization.StringTable.DefaultUserName()
             Me.Theme = Localization.StringTable.DefaultTheme()
-            Me.DataFolder = System.IO.Path.Combine(짗.Globals.DocumentsPath, 짗.Globals.AppName)
+            Me.DataFolder = System.IO.Path.Combine(App.Globals.DocumentsPath, App.Globals.AppName)
             Me.OutputDevice = Localization.StringTable.DefaultOutputDevice()
             Me.CheckUpdates = False
             Me.AutoConnect = False
@@ -245,14 +245,14 @@ Public Module PreferencesModule
 
         Public Sub Load()
             ' CreateSubKey opens the key or creates it, so a first run reads every default below.
-            Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(짗.Globals.RegistryRootPath)
+            Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(App.Globals.RegistryRootPath)
                 ' Missing values fall back to the same defaults the constructor uses, except
                 ' CheckUpdates.
                 Me.UserName = CStr(key.GetValue(Localization.StringTable.UserNameKey(), Localization.StringTable.DefaultUserName())).ToLower()
-                짗.Globals.UiLanguage = Me.UserName.ToLower()
+                App.Globals.UiLanguage = Me.UserName.ToLower()
                 Me.Theme = CStr(key.GetValue(Localization.StringTable.ThemeKey(), Localization.StringTable.DefaultTheme()))
                 Me.OutputDevice = CStr(key.GetValue(Localization.StringTable.OutputDeviceKey(), Localization.StringTable.DefaultOutputDevice()))
-                Me.DataFolder = CStr(key.GetValue(Localization.StringTable.DataFolderKey(), Path.Combine(짗.Globals.DocumentsPath, 짗.Globals.AppName)))
+                Me.DataFolder = CStr(key.GetValue(Localization.StringTable.DataFolderKey(), Path.Combine(App.Globals.DocumentsPath, App.Globals.AppName)))
                 ' An absent value yields True here, while the constructor default is False.
                 Me.CheckUpdates = CBool(key.GetValue(Localization.StringTable.CheckUpdatesKey(), True))
                 Me.AutoConnect = CBool(key.GetValue(Localization.StringTable.AutoConnectKey(), False))
@@ -261,7 +261,7 @@ Public Module PreferencesModule
         End Sub
 
         Public Sub Save()
-            Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(짗.Globals.RegistryRootPath)
+            Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(App.Globals.RegistryRootPath)
                 key.SetValue(Localization.StringTable.UserNameKey(), Me.UserName)
                 key.SetValue(Localization.StringTable.ThemeKey(), Me.Theme)
                 key.SetValue(Localization.StringTable.DataFolderKey(), Me.DataFolder)

@@ -22,11 +22,11 @@ Public Class Feedback
         LblWarning.BackColor = Color.White
 
         'On charge la langue
-        Select Case 짗.Globals.UiLanguage.ToLower
+        Select Case App.Globals.UiLanguage.ToLower
             ' With Option Compare Text, these cases match regardless of letter case; other
             ' languages keep the designer texts.
             Case StringTable.LangFr()
-                LblSorry.Text = StringTable.LblSorryTextFr() & 짗.Globals.AppName
+                LblSorry.Text = StringTable.LblSorryTextFr() & App.Globals.AppName
                 LblQueryReason.Text = StringTable.LblQueryReasonTextFr()
                 ChkNotWhatIExpected.Text = StringTable.ChkNotWhatIExpectedText()
                 ChkPreferAnotherTool.Text = StringTable.ChkPreferAnotherToolTextFr()
@@ -40,7 +40,7 @@ Public Class Feedback
                 BtnQuit.Text = StringTable.BtnQuitText()
 
             Case StringTable.LangEn()
-                LblSorry.Text = StringTable.LblSorryTextEn() & 짗.Globals.AppName
+                LblSorry.Text = StringTable.LblSorryTextEn() & App.Globals.AppName
                 LblQueryReason.Text = StringTable.LblQueryReasonTextEn()
                 ChkNotWhatIExpected.Text = StringTable.ChkNotWhatIExpectedTextEn()
                 ChkPreferAnotherTool.Text = StringTable.ChkPreferAnotherToolTextEn()
@@ -70,18 +70,18 @@ Public Class Feedback
             If ChkNotWhatIExpected.Checked = True OrElse ChkPreferAnotherTool.Checked = True OrElse String.IsNullOrEmpty(TbOtherTool.Text) = False OrElse ChkNotMatchNeeds.Checked = True OrElse ChkTooRich.Checked = True OrElse ChkNotRuns.Checked = True OrElse String.IsNullOrEmpty(TbMail.Text) = False OrElse String.IsNullOrEmpty(TbComment.Text) = False Then
                 'Alors on envoie le feedback
                 Cursor = Cursors.WaitCursor
-                짗.Globals.SettingsStore.WriteSettings(ChkNotWhatIExpected.Checked, ChkPreferAnotherTool.Checked, TbOtherTool.Text, ChkNotMatchNeeds.Checked, ChkTooRich.Checked, ChkNotRuns.Checked, TbMail.Text, TbComment.Text)
+                App.Globals.SettingsStore.WriteSettings(ChkNotWhatIExpected.Checked, ChkPreferAnotherTool.Checked, TbOtherTool.Text, ChkNotMatchNeeds.Checked, ChkTooRich.Checked, ChkNotRuns.Checked, TbMail.Text, TbComment.Text)
                 Cursor = Cursors.Default
 
                 ' End stops the process right after Quit, so nothing after this line runs.
-                짗.Globals.Terminate()
+                App.Globals.Terminate()
                 End
             End If
 
             'Sinon, on affiche un MsgBox d'information
-            If 짗.Custom_MesagBox.Show((If(짗.Globals.UiLanguage.ToLower = StringTable.LangFr(), StringTable.NoImprovementMsgStartFr(), StringTable.NoImprovementMsgStartEn())) & StringTable.NoImprovementMsgSeparator() & (If(짗.Globals.UiLanguage.ToLower = StringTable.LangFr(), StringTable.NoImprovementMsgEndFr(), StringTable.NoImprovementMsgEndEn())), 짗.Globals.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Information, False) = DialogResult.No Then
+            If App.Custom_MesagBox.Show((If(App.Globals.UiLanguage.ToLower = StringTable.LangFr(), StringTable.NoImprovementMsgStartFr(), StringTable.NoImprovementMsgStartEn())) & StringTable.NoImprovementMsgSeparator() & (If(App.Globals.UiLanguage.ToLower = StringTable.LangFr(), StringTable.NoImprovementMsgEndFr(), StringTable.NoImprovementMsgEndEn())), App.Globals.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Information, False) = DialogResult.No Then
                 ' Only a No answer quits; any other answer leaves the form open to be filled in.
-                짗.Globals.Terminate()
+                App.Globals.Terminate()
                 End
             End If
         End If

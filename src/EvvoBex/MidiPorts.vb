@@ -331,9 +331,9 @@ Public Module MidiPorts
                 ' entry is always written.
                 If result <> MMSYSERR_NOERROR Then
                     If Not suppressErrorMsgBox Then
-                        짗.Custom_MesagBox.Show(StringTable.짳짥() & getOutErrorMessage(result), 짗.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                        App.Custom_MesagBox.Show(StringTable.짳짥() & getOutErrorMessage(result), App.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                     End If
-                    짗.Globals.Log.Write(StringTable.짳쨓() & getOutErrorMessage(result), True)
+                    App.Globals.Log.Write(StringTable.짳쨓() & getOutErrorMessage(result), True)
                     Exit Sub
                 End If
                 ' Option Compare Text makes this match case-insensitive, while the List.IndexOf
@@ -345,7 +345,7 @@ Public Module MidiPorts
             Next
             If Not sdone Then
                 If Not suppressErrorMsgBox Then
-                    짗.Custom_MesagBox.Show(If(짗.Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.짳쨧(), StringTable.짳짱()) & midiDevName & StringTable.짟() & If(짗.Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.짳쨌(), StringTable.짳짌()) & StringTable.쨳() & If(짗.Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.짳쨜(), StringTable.짳쨡()), 짗.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
+                    App.Custom_MesagBox.Show(If(App.Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.짳쨧(), StringTable.짳짱()) & midiDevName & StringTable.짟() & If(App.Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.짳쨌(), StringTable.짳짌()) & StringTable.쨳() & If(App.Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.짳쨜(), StringTable.짳쨡()), App.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 End If
                 ' Without a match the For loop leaves lpno at midiOutGetNumDevs(), one past the
                 ' last device, so it is reset to -1 to open the mapper. The caps query below only
@@ -354,9 +354,9 @@ Public Module MidiPorts
                 result = midiOutGetDevCapsA(-1, Caps, Marshal.SizeOf(Caps))
                 If result <> MMSYSERR_NOERROR Then
                     If Not suppressErrorMsgBox Then
-                        짗.Custom_MesagBox.Show(StringTable.짳짮() & getOutErrorMessage(result), 짗.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                        App.Custom_MesagBox.Show(StringTable.짳짮() & getOutErrorMessage(result), App.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                     End If
-                    짗.Globals.Log.Write(StringTable.짳쨐() & getOutErrorMessage(result), True)
+                    App.Globals.Log.Write(StringTable.짳쨐() & getOutErrorMessage(result), True)
                 End If
             End If
             result = midiOutOpen(midiOutHandle, lpno, IntPtr.Zero, IntPtr.Zero, 0)
@@ -367,9 +367,9 @@ Public Module MidiPorts
             If result <> MMSYSERR_NOERROR Then
                 _isMidiOpened = False
                 If Not suppressErrorMsgBox Then
-                    짗.Custom_MesagBox.Show(StringTable.짳짠() & getOutErrorMessage(result), 짗.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                    App.Custom_MesagBox.Show(StringTable.짳짠() & getOutErrorMessage(result), App.Globals.AppName & StringTable.짳쨼(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                 End If
-                짗.Globals.Log.Write(StringTable.짳짡() & getOutErrorMessage(result), True)
+                App.Globals.Log.Write(StringTable.짳짡() & getOutErrorMessage(result), True)
                 Exit Sub
             End If
 
@@ -504,8 +504,8 @@ Public Module MidiPorts
                 For i As Integer = -1 To midioutnum - 1
                     Dim lpno As Long = midiOutGetDevCapsA(i, Caps, Marshal.SizeOf(Caps))
                     If lpno <> MMSYSERR_NOERROR Then
-                        짗.Custom_MesagBox.Show(StringTable.짳쨽() & getOutErrorMessage(lpno), 짗.Globals.AppName & StringTable.짳짽(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
-                        짗.Globals.Log.Write(StringTable.짳짔() & getOutErrorMessage(lpno), True)
+                        App.Custom_MesagBox.Show(StringTable.짳쨽() & getOutErrorMessage(lpno), App.Globals.AppName & StringTable.짳짽(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                        App.Globals.Log.Write(StringTable.짳짔() & getOutErrorMessage(lpno), True)
                         Exit For
                     Else
                         .Add(Caps.ProductName)
@@ -526,13 +526,13 @@ Public Module MidiPorts
                 Try
                     result = midiOutClose(midiOutHandle)
                 Catch ex As Exception
-                    짗.Globals.Log.Write(StringTable.짳쨙() & ex.Message, True)
+                    App.Globals.Log.Write(StringTable.짳쨙() & ex.Message, True)
                 End Try
                 If result <> MMSYSERR_NOERROR Then
                     ' This box appears whatever the caller wants. openMidiOut calls closeMidiOut
                     ' first, so a close failure shows a box even when suppressErrorMsgBox is True.
-                    짗.Custom_MesagBox.Show(StringTable.짳짶() & getOutErrorMessage(result), 짗.Globals.AppName & StringTable.짳쨂(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
-                    짗.Globals.Log.Write(StringTable.짳쨙() & getOutErrorMessage(result), True)
+                    App.Custom_MesagBox.Show(StringTable.짳짶() & getOutErrorMessage(result), App.Globals.AppName & StringTable.짳쨂(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                    App.Globals.Log.Write(StringTable.짳쨙() & getOutErrorMessage(result), True)
                 End If
                 _isMidiOpened = False
             End If

@@ -22,8 +22,8 @@ Partial Public Class FrmView_MIDI_Events
     Private ReadOnly Tonalites(1, 15) As String
 
     ' Nouvelle structure pour suivre les endroits intéressants du fichier MIDI pour une navigation plus facile
-    Private MarqueursDeNavigation As New Generic.List(Of 짗.짠.NoteEntry)
-    Private beg As 짗.짠.NoteEntry ' Marqueur de navigation en cours de construction
+    Private MarqueursDeNavigation As New Generic.List(Of App.SharedState.NoteEntry)
+    Private beg As App.SharedState.NoteEntry ' Marqueur de navigation en cours de construction
     ''' <summary>
     ''' End-of-SysEx byte that closes an F0 block.
     ''' </summary>
@@ -134,13 +134,12 @@ Partial Public Class FrmView_MIDI_Events
 
         InitControles()
 
-        Text = "Evénements MIDI - " & 짗.짠.StatusText
+        Text = "Evénements MIDI - " & App.SharedState.MidiFilePath
 
-        ' StatusText is used as the path of the file to read.
-        fi = My.Computer.FileSystem.GetFileInfo(짗.짠.StatusText)
+        fi = My.Computer.FileSystem.GetFileInfo(App.SharedState.MidiFilePath)
 
         ReDim MIDIdatas(CInt(fi.Length + 1000))
-        MIDIdatas = My.Computer.FileSystem.ReadAllBytes(짗.짠.StatusText)
+        MIDIdatas = My.Computer.FileSystem.ReadAllBytes(App.SharedState.MidiFilePath)
 
         Compteur = 0
         DgvMIDI.Rows.Clear()
@@ -148,8 +147,8 @@ Partial Public Class FrmView_MIDI_Events
         ' Processes pending window messages so the cleared grid is drawn before decoding begins.
         Application.DoEvents()
 
-        Dim PresentationMIDI As New 짗.짠.HeaderChunk
-        Dim LectureValide As Boolean = 짗.짠.ReadHeaderChunk(PresentationMIDI, MIDIdatas, Compteur)
+        Dim PresentationMIDI As New App.SharedState.HeaderChunk
+        Dim LectureValide As Boolean = App.SharedState.ReadHeaderChunk(PresentationMIDI, MIDIdatas, Compteur)
         ' On a failed read the method leaves with an empty grid and no markers, and TriggerInit
         ' stays True. A name of "format incorrect" skips the error report here.
         If LectureValide = False Then
@@ -169,12 +168,12 @@ Partial Public Class FrmView_MIDI_Events
 
         ' Marker 0 spans rows 0 to 4, the five header rows added above. Because its Debut is 0,
         ' the search in Item_Click always finds at least this marker.
-        beg = New 짗.짠.NoteEntry
+        beg = New App.SharedState.NoteEntry
         beg.Note = 0
         beg.Velocity = 4
         beg.Label = "En-tête du fichier"
         ' The list is replaced rather than appended to, so the file header is always entry 0.
-        MarqueursDeNavigation = New Generic.List(Of 짗.짠.NoteEntry) From {beg}
+        MarqueursDeNavigation = New Generic.List(Of App.SharedState.NoteEntry) From {beg}
 
         For intNtrk = 0 To PresentationMIDI.TrackCount - 1 ' pour tous les tracks !!
             ' Each track is preceded by an empty separator row.
@@ -316,14 +315,14 @@ Partial Public Class FrmView_MIDI_Events
     ''' Decodage_des_Meta_Evenements returns True. That is the only way out of the loop.
     ''' </summary>
     Private Sub DecodageDuTrack(intNtrk As Integer)
-        Dim m_GetDeltaTime As 짗.짠.TrackChunk = NewTrackName()
-        Dim m_GetStandardMIDIevent As New 짗.짠.MidiEventEntry
+        Dim m_GetDeltaTime As App.SharedState.TrackChunk = NewTrackName()
+        Dim m_GetStandardMIDIevent As New App.SharedState.MidiEventEntry
         Dim _x1 As Byte = 0
         Dim statutCourant As Byte = 0
 
         With m_GetDeltaTime
             AjoutDgv(.Title, "", "", .IdHex, "", "En-tête de piste", .IdText)
-            beg = New 짗.짠.NoteEntry
+            beg = New App.SharedState.NoteEntry
             ' AllowUserToAddRows keeps its default, so the last grid row is the new-row
             ' placeholder and Count - 2 is the header row just added. Navigation selects Debut +
             ' 2, which skips this row and the length row.
@@ -367,8 +366,8 @@ Partial Public Class FrmView_MIDI_Events
     ''' Reads the 8-byte chunk header: four tag bytes, then a four-byte length. Compteur must be on
     ''' the chunk start, and it is left on the first delta time.
     ''' </summary>
-    Private Function NewTrackName() As 짗.짠.TrackChunk
-        Dim Entete As New 짗.짠.TrackChunk
+    Private Function NewTrackName() As App.SharedState.TrackChunk
+        Dim Entete As New App.SharedState.TrackChunk
         With Entete
             ' X2 gives at least two hex digits, and the padding to six keeps offsets
             ' right-aligned.
@@ -396,8 +395,8 @@ Partial Public Class FrmView_MIDI_Events
     ''' byte follows, so 81 48 gives 1 * 128 + 72 = 200. The loop stops only at a byte whose high
     ''' bit is clear. Compteur is left on the status byte.
     ''' </summary>
-    Private Function Decodage_du_deltatime() As 짗.짠.MidiEventEntry
-        Dim DeltaTime As New 짗.짠.MidiEventEntry
+    Private Function Decodage_du_deltatime() As App.SharedState.MidiEventEntry
+        Dim DeltaTime As New App.SharedState.MidiEventEntry
         With DeltaTime
             .Position = CUInt(Compteur)
             Dim _x5 As Byte
@@ -416,7 +415,7 @@ Partial Public Class FrmView_MIDI_Events
     ''' <summary>
     ''' Compteur is past any status byte on entry, so sAdresse is the offset of the first data byte.
     ''' </summary>
-    Private Sub DecodageDesEvenementsMIDI(ByVal CInfo As 짗.짠.MidiEventEntry, ByVal Statut As Byte, ByVal RunningStatus As Boolean)
+    Private Sub DecodageDesEvenementsMIDI(ByVal CInfo As App.SharedState.MidiEventEntry, ByVal Statut As Byte, ByVal RunningStatus As Boolean)
         Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
         Dim sTime, sEvent, sCh As String
         sTime = CInfo.DeltaTime.ToString()
@@ -498,7 +497,7 @@ Partial Public Class FrmView_MIDI_Events
     ''' <summary>
     ''' Compteur is on the status byte. Each case steps past the status byte and its data bytes.
     ''' </summary>
-    Private Sub Decodage_des_SysEx(ByVal CInfo As 짗.짠.MidiEventEntry)
+    Private Sub Decodage_des_SysEx(ByVal CInfo As App.SharedState.MidiEventEntry)
         Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
         Dim sTime As String = CInfo.DeltaTime & ""
         Dim _x4 As Byte = MIDIdatas(Compteur)
@@ -597,7 +596,7 @@ Partial Public Class FrmView_MIDI_Events
     ''' Compteur est sur l'octet FF. Consomme FF, le type, la longueur (quantité variable, comme le
     ''' delta time) et les données, ajoute une ligne, et renvoie True seulement pour la fin de piste.
     ''' </summary>
-    Private Function Decodage_des_Meta_Evenements(ByVal CInfo As 짗.짠.MidiEventEntry) As Boolean
+    Private Function Decodage_des_Meta_Evenements(ByVal CInfo As App.SharedState.MidiEventEntry) As Boolean
         Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
         Dim sTime As String = CInfo.DeltaTime & ""
         Dim sEvent As String = MIDIdatas(Compteur).ToString("X2") & " "
@@ -670,20 +669,20 @@ Partial Public Class FrmView_MIDI_Events
     ''' Signale l'en-tête illisible avec le chemin du fichier ; la grille et Compteur ne changent pas.
     ''' </summary>
     Private Sub Erreur_Lecture_Entete_MIDI(sMessage As String, SH_BackColor As Boolean)
-        짗.Globals.Log.Write(sMessage & " : " & 짗.짠.StatusText, True)
-        짗.Custom_MesagBox.Show(sMessage & vbNewLine & 짗.짠.StatusText, Text, MessageBoxButtons.OK, MessageBoxIcon.Error, SH_BackColor)
+        App.Globals.Log.Write(sMessage & " : " & App.SharedState.MidiFilePath, True)
+        App.Custom_MesagBox.Show(sMessage & vbNewLine & App.SharedState.MidiFilePath, Text, MessageBoxButtons.OK, MessageBoxIcon.Error, SH_BackColor)
     End Sub
 
 End Class
 
 ''' <summary>
-''' Donne le nom du fichier MIDI en cours (짠.StatusText), avec ou sans son extension.
+''' Donne le nom du fichier MIDI en cours (SharedState.MidiFilePath), avec ou sans son extension.
 ''' </summary>
 Friend NotInheritable Class FileName_Enqueteur
     Public Shared ReadOnly Instance As New FileName_Enqueteur()
 
     Public Function GetFileName(avecExtension As Boolean) As String
-        Return If(avecExtension, IO.Path.GetFileName(짗.짠.StatusText), IO.Path.GetFileNameWithoutExtension(짗.짠.StatusText))
+        Return If(avecExtension, IO.Path.GetFileName(App.SharedState.MidiFilePath), IO.Path.GetFileNameWithoutExtension(App.SharedState.MidiFilePath))
     End Function
 End Class
 End Namespace

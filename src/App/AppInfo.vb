@@ -10,8 +10,8 @@ Imports EvvoBex.IO_Classes
 Imports Localization
 
 
-Namespace 짗
-Module 쨐
+Namespace App
+Module AppInfo
 
     Public Const EnableDiagnostics As Boolean = False
     '======================
@@ -29,7 +29,7 @@ Module 쨐
     ''' Filled once, when the module is first used, so later changes to the string table are not
     ''' seen by this array.
     ''' </summary>
-    Public Labels() As String = {StringTable.쨋짶(), StringTable.쨋쨂(), StringTable.쨋쨣(), StringTable.쨋쨔(), StringTable.쨋짏(), StringTable.쨋쨆(), StringTable.쨋짯(), StringTable.쨋짝(), StringTable.쨋쨏(), StringTable.쨋징(), StringTable.쨋짇(), StringTable.쨋짿(), StringTable.쨋쨬(), StringTable.쨋쨫(), StringTable.쨋쨒(), StringTable.쨋쨕(), StringTable.쨋짤(), StringTable.쨋짬()}
+    Public RequiredFiles() As String = {StringTable.쨋짶(), StringTable.쨋쨂(), StringTable.쨋쨣(), StringTable.쨋쨔(), StringTable.쨋짏(), StringTable.쨋쨆(), StringTable.쨋짯(), StringTable.쨋짝(), StringTable.쨋쨏(), StringTable.쨋징(), StringTable.쨋짇(), StringTable.쨋짿(), StringTable.쨋쨬(), StringTable.쨋쨫(), StringTable.쨋쨒(), StringTable.쨋쨕(), StringTable.쨋짤(), StringTable.쨋짬()}
     Public IsEnabled As Boolean = True
 
     ''' <summary>

@@ -1,5 +1,5 @@
 Imports Localization
-Namespace 짗
+Namespace App
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class GoodContact
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,4 @@
-Namespace 짗
+Namespace App
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Custom_MesagBox
     Inherits System.Windows.Forms.Form

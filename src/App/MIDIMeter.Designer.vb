@@ -1,8 +1,8 @@
 Imports Localization
 
-Namespace 짗
+Namespace App
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class 쨶
+Partial Class MIDIMeter
 	Inherits System.Windows.Forms.UserControl
 
 	'UserControl remplace la méthode Dispose pour nettoyer la liste des composants.
@@ -26,7 +26,7 @@ Partial Class 쨶
 	<System.Diagnostics.DebuggerStepThrough()>
 	Private Sub InitializeComponent()
 		components = New ComponentModel.Container()
-		Dim resources As ComponentModel.ComponentResourceManager = New ComponentModel.ComponentResourceManager(GetType(쨶))
+		Dim resources As ComponentModel.ComponentResourceManager = New ComponentModel.ComponentResourceManager(GetType(MIDIMeter))
 		Me.PbBarGraph = New System.Windows.Forms.PictureBox()
 		Me.PbMask = New System.Windows.Forms.PictureBox()
 		Me.DecreaseTimer = New System.Windows.Forms.Timer(Me.components)

@@ -15,7 +15,7 @@ Imports System.Globalization
 Imports Microsoft.VisualBasic.Devices
 Imports Localization
 
-Namespace 짗
+Namespace App
     Public Module Globals
         ''' <summary>
         ''' Adresse de contact utilisée pour les rapports d'erreurs
@@ -213,7 +213,7 @@ Namespace 짗
             Dim lastError As String
             ' A file present in either directory counts as found, and empty entries are skipped. 쨳
             ' is inserted only between entries, so the list has no leading separator.
-            For Each fileName As String In 쨐.Labels
+            For Each fileName As String In AppInfo.RequiredFiles
                 If Not String.IsNullOrEmpty(fileName) AndAlso Not File.Exists(Path.Combine(InstallDirectory, fileName)) AndAlso Not File.Exists(Path.Combine(ExecutableDirectory, fileName)) Then
                     If Not String.IsNullOrEmpty(missingFiles) Then
                         missingFiles &= StringTable.쨳()
@@ -228,7 +228,7 @@ Namespace 짗
             End If
 
             'Très tôt !!
-            쨐.Initialize()
+            AppInfo.Initialize()
 
             'Affiche la dernière erreur
             lastError = String.Empty
@@ -2731,10 +2731,10 @@ Namespace 짗
                     Write(StringTable.짳짒(), False)
                     ' An empty list, or one whose first entry is empty, counts as no required
                     ' files.
-                    If 쨐.Labels.Count() = 0 OrElse String.IsNullOrEmpty(쨐.Labels(0)) Then
+                    If AppInfo.RequiredFiles.Count() = 0 OrElse String.IsNullOrEmpty(AppInfo.RequiredFiles(0)) Then
                         Write(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짳쨥(), StringTable.짳쨩()), False)
                     Else
-                        For Each fileName As String In 쨐.Labels
+                        For Each fileName As String In AppInfo.RequiredFiles
                             Write(StringTable.짵쨽() & fileName, False)
                             Dim version As String = String.Empty
                             Dim found As Boolean = False

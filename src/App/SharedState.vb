@@ -11,8 +11,8 @@ Imports System.IO.Compression
 Imports EvvoBex.IO_Classes
 Imports Localization
 
-Namespace 짗
-Module 짠
+Namespace App
+Module SharedState
 
     Public Const ChannelMask As Integer = 4095
     Public Const NoneValue As Integer = -1
@@ -38,7 +38,7 @@ Module 짠
     Public MidiOutput As OutputDevice
     Public SliceConfig As New SliceConfig_Class
 
-    Public StatusText As String = String.Empty
+    Public MidiFilePath As String = String.Empty
     Public ExtraNames As New List(Of String) From {StringTable.쨋짓(), StringTable.쨋쨘(), StringTable.쨋짊(), StringTable.쨋쩀()}
     Public Enum PlayMode As Byte
         Stopped = 0

@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
 
-Namespace 짗
+Namespace App
 ''' <summary>
 ''' Draws a rounded outline and caption over the standard GroupBox painting.
 ''' </summary>

@@ -2,7 +2,7 @@ Option Compare Text
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 
-Namespace 짗
+Namespace App
 Public Class Custom_MesagBox
 #Region "Native"
     Private Const MF_BYCOMMAND As UInteger = &H0

@@ -1,4 +1,4 @@
-Namespace 짗
+Namespace App
 ''' <summary>
 ''' Button keys of Custom_MesagBox and their captions. A set lists its keys from the right edge of
 ''' the footer, separated by "," without spaces.

@@ -5,7 +5,7 @@ Imports System.Net.NetworkInformation
 Imports FluentFTP
 Imports Localization
 
-Namespace 짗
+Namespace App
 ''' <summary>
 ''' Holds the one recorder instance the app shares, created when the module is first used.
 ''' </summary>

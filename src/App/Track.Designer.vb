@@ -1,11 +1,11 @@
 Imports System.ComponentModel
 
-Namespace 짗
+Namespace App
 '''<summary>
 '''The user control used to display a track (see ChannelMode enum).
 '''</summary>
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class 짆
+Partial Class Track
     Inherits System.Windows.Forms.UserControl
 
     'UserControl remplace la méthode Dispose pour nettoyer la liste des composants.
@@ -46,7 +46,7 @@ Partial Class 짆
         Me.PotPan = New CustomControls.PotControl()
         Me.PotReverb = New CustomControls.PotControl()
         Me.PotChorus = New CustomControls.PotControl()
-        Me.VuMeter = New 쨶()
+        Me.VuMeter = New MIDIMeter()
         Me.Fader = New Fader()
         Me.PnlMeter.SuspendLayout()
         CType(Me.PbSolo, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -296,14 +296,14 @@ Partial Class 짆
         'VuMeter
         '
         Me.VuMeter.BackColor = System.Drawing.Color.FromArgb(CType(CType(20, Byte), Integer), CType(CType(20, Byte), Integer), CType(CType(20, Byte), Integer))
-        Me.VuMeter.짵 = 85
-        Me.VuMeter.짙 = 60
-        Me.VuMeter.쨈 = 0
-        Me.VuMeter.째 = 127
-        Me.VuMeter.쨯 = 0
+        Me.VuMeter.DecreasePercent = 85
+        Me.VuMeter.DecreaseInterval = 60
+        Me.VuMeter.Level = 0
+        Me.VuMeter.Maximum = 127
+        Me.VuMeter.Minimum = 0
         Me.VuMeter.Location = New System.Drawing.Point(15, 1)
-        Me.VuMeter.쨢 = System.Drawing.Color.Empty
-        Me.VuMeter.짗 = 쨶.LevelScale.Linear
+        Me.VuMeter.MaskBackColor = System.Drawing.Color.Empty
+        Me.VuMeter.ScaleType = MIDIMeter.LevelScale.Linear
         Me.VuMeter.Name = Localization.StringTable.짚짽()
         Me.VuMeter.Size = New System.Drawing.Size(8, 151)
         Me.VuMeter.TabIndex = 1
@@ -372,7 +372,7 @@ Partial Class 짆
     Friend WithEvents BtnMasterResetSolo As System.Windows.Forms.Button
     Friend WithEvents BtnMasterResetMute As System.Windows.Forms.Button
     Friend WithEvents LblFaderValue As System.Windows.Forms.Label
-    Friend WithEvents VuMeter As 쨶
+    Friend WithEvents VuMeter As MIDIMeter
     Friend WithEvents BtnMasterSetMute As System.Windows.Forms.Button
 
 End Class

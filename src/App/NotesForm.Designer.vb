@@ -1,8 +1,8 @@
 Imports Localization
 
-Namespace 짗
+Namespace App
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class 쨺
+Partial Class NotesForm
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -63,7 +63,7 @@ Partial Class 쨺
 		BtnUp.Text = StringTable.쨢짡()
 		BtnUp.UseVisualStyleBackColor = True
 		' 
-		' 쨺
+		' NotesForm
 		' 
 		AutoScaleDimensions = New System.Drawing.SizeF(6F, 13F)
 		AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font

@@ -1,6 +1,6 @@
 Imports Localization
 
-Namespace 짗
+Namespace App
 Module LogCategories
 
     ''' <summary>

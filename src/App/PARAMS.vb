@@ -1,6 +1,6 @@
 Option Compare Text
 
-Namespace 짗
+Namespace App
 Public Class PARAMS
     Private lFirstLoading As Boolean = True
 

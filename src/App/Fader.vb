@@ -5,7 +5,7 @@ Option Compare Binary
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 
-Namespace 짗
+Namespace App
 ''' <summary>
 ''' Vertical fader. The value is derived from the thumb's Top: Top 1 gives Maximum and Top
 ''' mUsableHeight gives Minimum.

@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 
-Namespace 짗
-Public Class 쨶
+Namespace App
+Public Class MIDIMeter
 
 #Region "Constantes et énumérations"
 
@@ -36,7 +36,7 @@ Public Class 쨶
 #Region "Propriétés liées aux champs"
 
 	<Category("MIDIMeter"), Description("Affichage en échelle Lin ou log")>
-	Public Property 짗 As LevelScale
+	Public Property ScaleType As LevelScale
 		Get
 			Return scaleMode
 		End Get
@@ -47,7 +47,7 @@ Public Class 쨶
 	End Property
 
 	<Category("MIDIMeter"), Description("Couleur de fond de PbMask")>
-	Public Property 쨢 As Color
+	Public Property MaskBackColor As Color
 		Get
 			Return maskColor
 		End Get
@@ -58,7 +58,7 @@ Public Class 쨶
 	End Property
 
 	<Category("MIDIMeter"), Description("Level Max [NbLedsMax..65535]")>
-	Public Property 째 As Integer
+	Public Property Maximum As Integer
 		Get
 			Return CInt(levelMax)
 		End Get
@@ -70,7 +70,7 @@ Public Class 쨶
 	End Property
 
 	<Category("MIDIMeter"), Description("Level Min (>= 0)")>
-	Public Property 쨯 As Integer
+	Public Property Minimum As Integer
 		Get
 			Return levelMin
 		End Get
@@ -81,7 +81,7 @@ Public Class 쨶
 	End Property
 
 	<Category("MIDIMeter"), Description("Level affiché [Min..Max]")>
-	Public Property 쨈 As Integer
+	Public Property Level As Integer
 		Get
 			Return CInt(levelValue)
 		End Get
@@ -94,7 +94,7 @@ Public Class 쨶
 	End Property
 
 	<Category("MIDIMeter"), Description("Periode Timer Decrease (10 a 200 mS)")>
-	Public Property 짙 As Integer
+	Public Property DecreaseInterval As Integer
 		Get
 			Return decreasePeriod
 		End Get
@@ -106,7 +106,7 @@ Public Class 쨶
 	End Property
 
 	<Category("MIDIMeter"), Description("Ratio Decrease (70% a 99%)")>
-	Public Property 짵 As Integer
+	Public Property DecreasePercent As Integer
 		Get
 			Return decreaseRatio
 		End Get

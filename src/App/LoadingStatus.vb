@@ -1,4 +1,4 @@
-Namespace 짗
+Namespace App
 ''' <summary>
 ''' Drives a single shared loading window; every call does nothing while Window is Nothing.
 ''' </summary>

@@ -4,14 +4,14 @@ Option Explicit On
 Imports System.IO
 Imports Localization
 
-Namespace 짗
-Friend Module 쨃
+Namespace App
+Friend Module Updater
 
 	Private newVersion As String = String.Empty							' found act
 	Private ReadOnly currentVersion As Long = GetCurrentVersion()		' version
 
 	''' <summary> Dates à appeler de façon globale </summary>
-	Public Sub 짗()
+	Public Sub RecordFirstRun()
 
 		Dim currdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
 
@@ -26,7 +26,7 @@ Friend Module 쨃
 
 	End Sub
 
-	Public Function 쨢() As Boolean
+	Public Function IsUpdateCheckDue() As Boolean
 
 		Dim curdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
 		Dim nextValid As Integer = CInt(Globals.ReadRegistryValue(StringTable.질(), curdate))
@@ -45,7 +45,7 @@ Friend Module 쨃
 	End Function
 
 	''' <summary> Gestion des dates </summary>
-	Public Sub 째()
+	Public Sub CheckForUpdate()
 
 		Dim curdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
 		Dim nextValid As Integer = CInt(Globals.ReadRegistryValue(StringTable.질(), curdate))
@@ -60,7 +60,7 @@ Friend Module 쨃
 		Globals.WriteRegistryValue(StringTable.질(), CInt(DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)) + Globals.LaunchCount)
 
 		Dim updateFile As String = String.Empty
-		If 짗(False, updateFile) Then
+		If DownloadUpdate(False, updateFile) Then
 			Globals.SettingsStore.WriteLog(LogCategory.Trace)
 			Globals.WriteRegistryValue(StringTable.쩀(), CLng(ToLongVersion(newVersion)))
 			System.Diagnostics.Process.Start(updateFile)
@@ -70,7 +70,7 @@ Friend Module 쨃
 
 	End Sub
 
-	Public Function 짗(ByVal showMsg As Boolean, ByRef OutMaj As String) As Boolean
+	Public Function DownloadUpdate(ByVal showMsg As Boolean, ByRef OutMaj As String) As Boolean
 
 		Globals.SettingsStore.WriteLog(LogCategory.DailyStart)
 

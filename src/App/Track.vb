@@ -1,12 +1,12 @@
 Imports System.ComponentModel
 
-Namespace 짗
+Namespace App
 ''' <summary>
 ''' The channel "track" on the Mixer
 ''' - you can define : Tracks displayed or Masters;
 ''' - Display of the level meter
 ''' </summary>
-Public Class 짆
+Public Class Track
     Private ReadOnly trackLabels As New List(Of String) From {Localization.StringTable.짚짶(), Localization.StringTable.짚쨂()} ' Some literals
     Private _mode As ChannelMode = ChannelMode.Standard
     Private _soloOn As Boolean
@@ -148,7 +148,7 @@ Public Class 짆
             ' No SoloToggled is raised here, only the badge and IsAudible are updated.
             _solo = value
             ' Badges 0 and 1 are used as solo off and on, and 2 and 3 as mute off and on.
-            Me.PbSolo.Image = If(_solo, 짠.Badges(1), 짠.Badges(0))
+            Me.PbSolo.Image = If(_solo, SharedState.Badges(1), SharedState.Badges(0))
             UpdateAudible()
         End Set
         Get
@@ -175,7 +175,7 @@ Public Class 짆
     Public Property Mute As Boolean
         Set(value As Boolean)
             _mute = value
-            Me.PbMute.Image = If(_mute, 짠.Badges(3), 짠.Badges(2))
+            Me.PbMute.Image = If(_mute, SharedState.Badges(3), SharedState.Badges(2))
             UpdateAudible() ' Manage IsAudible
         End Set
         Get
@@ -343,10 +343,10 @@ Public Class 짆
                        ' The incoming level is scaled by the fader position. With the fader at 64
                        ' of 127 the ratio is about 0.504, so an input of 100 draws 50 on the
                        ' meter. _levelRatio is only refreshed in Fader_ValueChanged.
-                       Me.VuMeter.쨈 = CInt(o * _levelRatio)
+                       Me.VuMeter.Level = CInt(o * _levelRatio)
                    End Sub
         clearMeter = Sub()
-                         Me.VuMeter.쨈 = 0
+                         Me.VuMeter.Level = 0
                      End Sub
         setFader = Sub(o As Integer)
                        ' The flag is lowered around the assignment so that the value received from
@@ -640,7 +640,7 @@ Public Class 짆
         ' Unlike the Solo setter, a click raises SoloToggled. The setter stays silent so the host
         ' can set state without an echo.
         _solo = Not _solo
-        Me.PbSolo.Image = If(_solo, 짠.Badges(1), 짠.Badges(0))
+        Me.PbSolo.Image = If(_solo, SharedState.Badges(1), SharedState.Badges(0))
 
         UpdateAudible() ' Test si toucher Son
 
@@ -649,7 +649,7 @@ Public Class 짆
 
     Private Sub PbMute_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles PbMute.Click
         _mute = Not _mute
-        Me.PbMute.Image = If(_mute, 짠.Badges(3), 짠.Badges(2))
+        Me.PbMute.Image = If(_mute, SharedState.Badges(3), SharedState.Badges(2))
 
         UpdateAudible() ' Test si toucher Son
 

@@ -1,6 +1,6 @@
 Imports Localization
 
-Namespace 짗
+Namespace App
 Module Logging
     Public Class LogWriter
         Private Const MaxSignals As Integer = Integer.MaxValue
@@ -160,7 +160,7 @@ Module Logging
                         ' PadRight(25) puts each value in a fixed column after its label.
                         wr.WriteLine((StringTable.짚짞.PadRight(25) & StringTable.쨋쨗) & CategoryNames(o))
 
-                        쨐.WriteReport(wr)
+                        AppInfo.WriteReport(wr)
                         wr.Flush()
                         wr.Close()
                     End Using
@@ -209,7 +209,7 @@ Module Logging
                         wr.WriteLine(StringTable.짚쨛 & T2TJeongBo)
                         wr.WriteLine(StringTable.짟)
 
-                        쨐.WriteReport(wr)
+                        AppInfo.WriteReport(wr)
                         wr.Flush()
                         System.Windows.Forms.Application.DoEvents()
                         wr.Close()
@@ -236,7 +236,7 @@ Module Logging
                         wr.WriteLine((StringTable.짚짣.PadRight(25) & StringTable.쨋쨗) & chonggamje)
 
 
-                        쨐.WriteReport(wr)
+                        AppInfo.WriteReport(wr)
                         wr.Flush()
                         wr.Close()
                         System.Windows.Forms.Application.DoEvents()

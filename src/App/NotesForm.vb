@@ -4,8 +4,8 @@ Imports System.Runtime.InteropServices
 Imports Localization
 
 
-Namespace 짗
-Public Class 쨺
+Namespace App
+Public Class NotesForm
 
 #Region "Déclarations"
 

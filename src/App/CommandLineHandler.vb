@@ -1,6 +1,6 @@
 Option Compare Text
 
-Namespace 짗
+Namespace App
 Module CommandLineHandler
     Public Sub HandleArguments()
 

@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 Imports Localization
-Namespace 짗
+Namespace App
 Public Module RecentItems
     Public Current As RecentItemList
 

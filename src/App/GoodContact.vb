@@ -1,6 +1,6 @@
 Option Compare Text
 Imports Localization
-Namespace 짗
+Namespace App
 Public Class GoodContact
 
     Public Sub New()

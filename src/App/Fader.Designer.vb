@@ -1,4 +1,4 @@
-Namespace 짗
+Namespace App
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Fader
     Inherits System.Windows.Forms.UserControl
