@@ -8,9 +8,9 @@ Public Class FeedbackTests
     <Fact>
     Public Sub QuitLeavesOneFeedbackFileWithAnswersHeaderAndReport()
         TestHost.EnsureStarted()
-        Dim folder As String = App.Globals.SettingsStore.LogFolder
+        Dim folder As String = App.Globals.StatsLog.LogFolder
         Dim before As String() = Directory.GetFiles(folder)
-        App.Globals.SettingsStore.WriteSettings(True, False, "other tool", False, True, False, "me@example.org", "too slow")
+        App.Globals.StatsLog.WriteFeedback(True, False, "other tool", False, True, False, "me@example.org", "too slow")
         Dim written As String = Directory.GetFiles(folder).Except(before).Single()
         Try
             Assert.StartsWith(StringTable.짚짨, Path.GetFileName(written))

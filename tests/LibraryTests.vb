@@ -66,7 +66,7 @@ Public Class LibraryTests
         Assert.Contains(StringTable.짳징, lines)
         Assert.Contains(StringTable.짳쨬.PadRight(Globals.LogLabelWidth) & StringTable.짳짿 & folder, lines)
         Assert.Contains(StringTable.짳쨄.PadRight(Globals.LogLabelWidth) & StringTable.짳짿, lines)
-        Assert.Contains(StringTable.짳짘.PadRight(Globals.LogLabelWidth) & StringTable.짳짿 & Globals.SettingsStore.LogFolder, lines)
+        Assert.Contains(StringTable.짳짘.PadRight(Globals.LogLabelWidth) & StringTable.짳짿 & Globals.StatsLog.LogFolder, lines)
         Assert.Equal("first line", lines(lines.Length - 3))
         Assert.StartsWith(StringTable.짎쨈, lines.Last())
         ' The next Write opens a new file; with MaxFiles 1 the older log goes, leaving only this session's.
@@ -83,7 +83,7 @@ Public Class LibraryTests
         Dim blocker As String = NewFolder()
         File.WriteAllText(blocker, "")
         Dim saved As Logger = Globals.Log
-        Dim logs As String() = Directory.GetFiles(Globals.SettingsStore.LogFolder)
+        Dim logs As String() = Directory.GetFiles(Globals.StatsLog.LogFolder)
         Dim shown As New List(Of String)
         ' The folder message, then the line that could not be logged.
         TestHost.WhenShown(Of Custom_MesagBox)(
@@ -98,7 +98,7 @@ Public Class LibraryTests
         Finally
             Globals.Log = saved
         End Try
-        Dim totals As String = Directory.GetFiles(Globals.SettingsStore.LogFolder).Except(logs).Single()
+        Dim totals As String = Directory.GetFiles(Globals.StatsLog.LogFolder).Except(logs).Single()
         Assert.Contains(StringTable.짚짣.PadRight(25) & StringTable.쨋쨗 & "first line", File.ReadAllLines(totals))
         File.Delete(totals)
         Assert.Equal({Globals.AppName}, shown)
@@ -107,7 +107,7 @@ Public Class LibraryTests
     <Fact>
     Public Sub StatisticsFilesLandOncePerCategoryAndTheWorkerSendsNothing()
         TestHost.EnsureStarted()
-        Dim store As LogWriter = Globals.SettingsStore
+        Dim store As LogWriter = Globals.StatsLog
         Dim saved As String = store.LogFolder
         Dim folder As String = NewFolder()
         ' Moving the folder restarts the purge worker on it; the old worker ends.
@@ -136,9 +136,9 @@ Public Class LibraryTests
             store.DebugLogging = False
             store.TraceLogging = False
             ' Switching statistics off and on is logged once each; setting the same state again is not.
-            Globals.SetServiceEnabled(False)
-            Globals.SetServiceEnabled(True)
-            Globals.SetServiceEnabled(True)
+            Globals.SetStatsEnabled(False)
+            Globals.SetStatsEnabled(True)
+            Globals.SetStatsEnabled(True)
             For Each category As LogCategory In [Enum].GetValues(GetType(LogCategory))
                 Assert.Single(categoryFiles(category))
             Next
@@ -147,8 +147,8 @@ Public Class LibraryTests
             ' Each write wakes the worker; its pass lists the folder and finds nothing to send.
             store.HasPendingLogs = True
             store.WriteSession("session line")
-            store.WriteTotals("someone@example.org", "totals line")
-            store.WriteSettings(True, False, "other tool", True, False, True, "mail line", "comment line")
+            store.WriteMessage("someone@example.org", "totals line")
+            store.WriteFeedback(True, False, "other tool", True, False, True, "mail line", "comment line")
             Dim waited As Integer = 0
             While store.HasPendingLogs AndAlso waited < 100
                 Threading.Thread.Sleep(100)

@@ -24,7 +24,7 @@ Public Class ScreensTests
     <Fact>
     Public Sub ContactSendsTheMessageOrAsksForTheMissingField()
         TestHost.EnsureStarted()
-        Dim folder As String = App.Globals.SettingsStore.LogFolder
+        Dim folder As String = App.Globals.StatsLog.LogFolder
         Using contact As New App.GoodContact()
             contact.Show()
             ' An address of spaces counts as empty: Yes keeps the screen and the text.

@@ -5,14 +5,14 @@ Public Class StartupTests
         Assert.Matches("^[0-9A-F-]{36}$", App.Globals.MachineId)
         Assert.Equal("False", CStr(App.Globals.ReadRegistryValue(Localization.StringTable.쨻, True)))
         Assert.True(Directory.Exists(App.Globals.DocumentsAppFolder))
-        Assert.True(Directory.Exists(App.Globals.SettingsStore.LogFolder))
+        Assert.True(Directory.Exists(App.Globals.StatsLog.LogFolder))
         Assert.True(App.SharedState.Badges.All(Function(badge) badge IsNot Nothing))
     End Sub
 
     <Fact>
     Public Sub FirstRunIsRecordedOnceWithItsStatisticsFile()
         TestHost.EnsureStarted()
-        Dim folder As String = App.Globals.SettingsStore.LogFolder
+        Dim folder As String = App.Globals.StatsLog.LogFolder
         Dim installFile As String = Directory.GetFiles(folder).SingleOrDefault(Function(f) f.EndsWith(App.LogCategories.CategoryNames(0) & Localization.StringTable.짘))
         If installFile IsNot Nothing Then File.Delete(installFile)
         App.Globals.WriteRegistryValue(Localization.StringTable.쨻, True)

@@ -24,7 +24,7 @@ Public Class UpdateTests
     ''' </summary>
     Private Shared Function Check(lines As String, version As String, showMsg As Boolean, ParamArray answers As String()) As (Result As Boolean, Shown As List(Of String), Update As String, Downloaded As String)
         Dim shown As New List(Of String), done As Boolean, update As String = Nothing
-        Dim logs As String() = Directory.GetFiles(App.Globals.SettingsStore.LogFolder)
+        Dim logs As String() = Directory.GetFiles(App.Globals.StatsLog.LogFolder)
         If lines IsNot Nothing Then File.WriteAllText(Path.Combine(Root, VersionFile), lines)
         If version IsNot Nothing Then File.WriteAllText(Path.Combine(Root, Installer(version)), "setup " & version)
         Dim answer As Action(Of App.Custom_MesagBox) =
@@ -42,7 +42,7 @@ Public Class UpdateTests
         Finally
             done = True
             For Each f In Directory.GetFiles(Root).Concat(Directory.GetFiles(App.Globals.DocumentsAppFolder, Installer("*"))).
-                          Concat(Directory.GetFiles(App.Globals.SettingsStore.LogFolder).Except(logs))
+                          Concat(Directory.GetFiles(App.Globals.StatsLog.LogFolder).Except(logs))
                 File.Delete(f)
             Next
         End Try
@@ -60,11 +60,11 @@ Public Class UpdateTests
     <Fact>
     Public Sub DueCheckOffersNewerVersionAndDownloadsIt()
         TestHost.EnsureStarted()
-        Dim today As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
+        Dim today As Integer = DateDiff(DateInterval.Day, App.Globals.Epoch, Date.Now)
         App.Globals.WriteRegistryValue(StringTable.질, today)
         Assert.True(App.Updater.IsUpdateCheckDue())
         Assert.False(App.Updater.IsUpdateCheckDue())
-        Assert.Equal(today + App.Globals.LaunchCount, CInt(App.Globals.ReadRegistryValue(StringTable.질, 0)))
+        Assert.Equal(today + App.Globals.UpdateCheckIntervalDays, CInt(App.Globals.ReadRegistryValue(StringTable.질, 0)))
 
         Dim r = Check("99.0.0.1" & vbLf, "99.0.0.1", False, "Yes")
         Assert.True(r.Result)
@@ -90,7 +90,7 @@ Public Class UpdateTests
         Assert.False(r.Result)
         Assert.Equal({question, StringTable.쨢쨶}, r.Shown)
         ' No: nothing is downloaded, the refusal is recorded (once a day: the gate is opened first).
-        Dim today As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
+        Dim today As Integer = DateDiff(DateInterval.Day, App.Globals.Epoch, Date.Now)
         App.Globals.WriteRegistryValue(StringTable.짚쨍, today - 1)
         r = Check("99.0.0.1", "99.0.0.1", False, "No")
         Assert.False(r.Result)
@@ -130,7 +130,7 @@ Public Class UpdateTests
         File.WriteAllText(local, "hello")
         Directory.CreateDirectory(Path.Combine(Root, "dir"))
         Try
-            Assert.True(App.FtpModule.UpLoad())
+            Assert.True(App.FtpModule.IsServerReachable())
             Assert.True(s.FtpPutFile("a.txt", local))
             Assert.True(s.FtpFileExists("a.txt"))
             Assert.True(s.FtpGetFileSize("a.txt", size))

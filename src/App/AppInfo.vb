@@ -20,10 +20,6 @@ Module AppInfo
     Public Const DebugMode As Boolean = False
     Public Const DebugMidi As Boolean = False
     Public Const DebugUi As Boolean = False
-    ''' <summary>
-    ''' WriteReport pads its labels with the literal 25, not with this constant, so changing this
-    ''' alone moves no column there.
-    ''' </summary>
     Public Const PadWidth As Integer = 25
     ''' <summary>
     ''' Filled once, when the module is first used, so later changes to the string table are not
@@ -40,7 +36,7 @@ Module AppInfo
         Globals.PrimaryTextColor = Color.DarkBlue
         Globals.SecondaryTextColor = Color.Aqua
 
-        Globals.StatusText = Globals.GetLongSerial()
+        Globals.LongSerial = Globals.GetLongSerial()
         With Globals.Log
             .MaxFiles = 50
             .ShowLastError = False
@@ -66,12 +62,12 @@ Module AppInfo
 
         ' Labels are padded to 25 so the colons line up: "Model Name" (10 characters) gets 15
         ' trailing spaces.
-        writer.WriteLine("Model Name".PadRight(25) & ": " & Core.PreferencesModule.Instance.OutputDevice)
+        writer.WriteLine("Model Name".PadRight(PadWidth) & ": " & Core.PreferencesModule.Instance.OutputDevice)
         ' If the value is fractional, CInt rounds half to even, so 2.5 prints as 2. A value that
         ' cannot convert throws.
-        writer.WriteLine("Pitch Bend Range".PadRight(25) & ": " & CInt(Globals.ReadRegistryValue("Pitch Bend Range", 0)))
-        writer.WriteLine("Master Tune".PadRight(25) & ": " & CInt(Globals.ReadRegistryValue("Master Tune", 0)))
-        writer.WriteLine("Initial Tempo".PadRight(25) & ": " & CInt(Globals.ReadRegistryValue("Initial Tempo", 0)))
+        writer.WriteLine("Pitch Bend Range".PadRight(PadWidth) & ": " & CInt(Globals.ReadRegistryValue("Pitch Bend Range", 0)))
+        writer.WriteLine("Master Tune".PadRight(PadWidth) & ": " & CInt(Globals.ReadRegistryValue("Master Tune", 0)))
+        writer.WriteLine("Initial Tempo".PadRight(PadWidth) & ": " & CInt(Globals.ReadRegistryValue("Initial Tempo", 0)))
 
         writer.WriteLine(StrDup(t.Length, "="))
     End Sub

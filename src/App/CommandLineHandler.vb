@@ -8,7 +8,7 @@ Module CommandLineHandler
         Dim args As String() = System.Environment.GetCommandLineArgs
 
         '  Ne prend en compte que les arguments et non pas le path
-        If System.Environment.GetCommandLineArgs.Length = 2 Then
+        If args.Length = 2 Then
 
             ' 2e paramètre seulement
             If Not System.String.IsNullOrEmpty(args(1).Trim) Then
@@ -18,7 +18,7 @@ Module CommandLineHandler
                     Globals.WriteRegistryValue(Localization.StringTable.짓(), True)
                     Globals.WriteRegistryValue(Localization.StringTable.쨻(), True)
 
-                    Globals.SettingsStore.WriteLog(LogCategory.Exiting)
+                    Globals.StatsLog.WriteLog(LogCategory.Exiting)
 
                     ' Blocks until the dialog closes.
                     Call My.Forms.Feedback.ShowDialog()

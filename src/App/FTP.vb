@@ -150,9 +150,8 @@ Friend Module RecorderModule
 
             ' Reset then Start makes each recording count from zero, while Pause and Resume only
             ' stop and restart it, so paused time is excluded from the elapsed time.
-            Dim sw As Stopwatch = RecordingTimer
-            sw.Reset()
-            sw.Start()
+            RecordingTimer.Reset()
+            RecordingTimer.Start()
 
         End Sub
 
@@ -1021,27 +1020,21 @@ Public Module FtpModule
     ''' </summary>
     ''' <param name="Caller">呼び出し元のメソッド名(この引数を省略すると、呼び出し元のメソッド名が自動で設定されるため通常は省略して呼び出す)</param>
     ''' <returns>FTP接続可能な場合はTrue</returns>
-    Public Function UpLoad(<System.Runtime.CompilerServices.CallerMemberName> Optional Caller As String = Nothing) As Boolean
+    Public Function IsServerReachable(<System.Runtime.CompilerServices.CallerMemberName> Optional Caller As String = Nothing) As Boolean
 
         ' Only pings StringTable.FtpIpAddress with a 500 ms timeout and never opens an FTP
         ' connection. A host that does not answer ICMP gives False even if FTP works. Any
         ' exception also gives False.
         Dim bFlg As Boolean = True
 
-        Dim msg As String = String.Empty
-
         Try
             '   レスポンスが返ってこなかった時の時間を指定 500 = 0.5秒
             bFlg = My.Computer.Network.Ping(StringTable.FtpIpAddress, 500)
         Catch ex As PingException
 
-            msg = ex.Message
-
             bFlg = False
 
         Catch ex As Exception
-
-            msg = ex.Message
 
             bFlg = False
 

@@ -36,10 +36,10 @@ Namespace App
         Public Const QuoteChar As String = """"
 
         ''' <summary>
-        ''' Stays Nothing until Initialize finishes. Terminate, SetServiceEnabled and
+        ''' Stays Nothing until Initialize finishes. Terminate, SetStatsEnabled and
         ''' the fallback in Logger.Write all dereference it.
         ''' </summary>
-        Friend SettingsStore As LogWriter
+        Friend StatsLog As LogWriter
 
         Private Const SeparatorChars As String = """ &#'{}()[]-\=+,?;.:/!<>£€%¤*§"
 
@@ -90,7 +90,7 @@ Namespace App
         ''' </summary>
         Public MachineId As String = String.Empty
 
-        Public StatusText As String = String.Empty
+        Public LongSerial As String = String.Empty
 
         ''' <summary>
         ''' Environment.SpecialFolder.LocalApplicationData
@@ -191,7 +191,7 @@ Namespace App
 
         Public ExtraArguments As String = String.Empty
 
-        Public LaunchCount As Integer = 1
+        Public UpdateCheckIntervalDays As Integer = 1
 
         Public ShowNotifications As Boolean = True
         Public IsAutoUpdateEnabled As Boolean = True
@@ -265,21 +265,21 @@ Namespace App
                 End
             End If
 
-            ' SettingsStore is assigned only after the LogFolder setter returns. Code reached from inside that
+            ' StatsLog is assigned only after the LogFolder setter returns. Code reached from inside that
             ' call still sees Nothing.
             Dim store As New LogWriter()
             store.LogFolder = Path.Combine(RoamingAppDataPath, StringTable.쨯쩀())
-            SettingsStore = store
-            SettingsStore.StartPurge()
+            StatsLog = store
+            StatsLog.StartPurge()
         End Sub
 
         ''' <summary>
         ''' A la fermeture de l'application
         ''' </summary>
         Public Sub Terminate()
-            ' Needs Initialize to have completed, or SettingsStore is Nothing here.
+            ' Needs Initialize to have completed, or StatsLog is Nothing here.
             ' CheckSingleInstance calls this, so it must also run after Initialize.
-            SettingsStore.StopPurge()
+            StatsLog.StopPurge()
 
             Styles.Instance.Save()
 
@@ -305,17 +305,17 @@ Namespace App
         ''' stored one, and an absent value counts as True. With nothing stored and state False, the
         ''' call writes False and reports Failure.
         ''' </summary>
-        Public Sub SetServiceEnabled(ByVal state As Boolean)
+        Public Sub SetStatsEnabled(ByVal state As Boolean)
             Dim previousValue As Boolean = CBool(ReadRegistryValue(StringTable.짓(), True))
             WriteRegistryValue(StringTable.짓(), state)
-            If state <> previousValue Then SettingsStore.WriteLog(If(state, LogCategory.Warning, LogCategory.Failure))
+            If state <> previousValue Then StatsLog.WriteLog(If(state, LogCategory.Warning, LogCategory.Failure))
         End Sub
 
         ''' <summary>
         ''' Affiche l'aide
         ''' </summary>
         Public Sub ShowHelp()
-            If Not FtpModule.UpLoad(StringTable.쨯쨞()) Then
+            If Not FtpModule.IsServerReachable(StringTable.쨯쨞()) Then
                 MessageBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨠(), StringTable.쩄()), AppName & StringTable.쨦() & If(UiLanguage.ToLower() = StringTable.짫(), StringTable.쨯짪(), StringTable.쨯쨝()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
@@ -1637,7 +1637,6 @@ Namespace App
             Dim result As String = String.Empty
 
             Using sha As SHA1 = SHA1.Create()
-                Dim asciiEncoding As Encoding = Encoding.ASCII
                 Dim data As Byte() = Encoding.UTF8.GetBytes(text)
 
                 Dim hashBytes As Byte() = sha.ComputeHash(data)
@@ -1850,7 +1849,6 @@ Namespace App
         End Function
 
         Public Function RgbToHsl(ByVal red As Integer, ByVal green As Integer, ByVal blue As Integer) As HslColor
-            Dim unused As HslColor = New HslColor()
             Try
                 Dim hue As Double = 0
                 Dim saturation As Double = 0
@@ -2702,7 +2700,6 @@ Namespace App
                     ' The True argument writes a UTF-8 byte order mark. False as the append flag
                     ' replaces any file with the same name.
                     _writer = New StreamWriter(_filePath, False, New UTF8Encoding(True))
-                    Dim applicationInfo As ApplicationServices.AssemblyInfo = My.Application.Info
                     Write(StringTable.짳쨏(), False)
                     Write(StringTable.짳징(), False)
                     Write(StringTable.짳쨏(), False)
@@ -2787,7 +2784,7 @@ Namespace App
                     ' log then shows today.
                     dayCount = CInt(ReadRegistryValue(StringTable.질(), DateDiff(DateInterval.Day, Epoch, DateTime.Now)))
                     Write(StringTable.짳짍().PadRight(LogLabelWidth) & StringTable.짳짿() & CStr(dayCount) & StringTable.짵쨙() & Epoch.AddDays(dayCount).ToString(StringTable.짶()) & StringTable.짵짶(), False)
-                    Write(StringTable.짳짘().PadRight(LogLabelWidth) & StringTable.짳짿() & SettingsStore?.LogFolder, False)
+                    Write(StringTable.짳짘().PadRight(LogLabelWidth) & StringTable.짳짿() & StatsLog?.LogFolder, False)
                     Write(StringTable.짎짗().PadRight(LogLabelWidth) & StringTable.짳짿() & CStr(CBool(ReadRegistryValue(StringTable.짓(), True))), False)
                     If Debugger.IsAttached Then
                         Write(String.Empty, False)
@@ -2823,7 +2820,7 @@ Namespace App
                     Await _writer.WriteLineAsync(line)
                     _writer.Flush()
                 Else
-                    SettingsStore?.WriteTotals(String.Empty, message)
+                    StatsLog?.WriteMessage(String.Empty, message)
                     MessageBox.Show(If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짎쨶(), StringTable.짎쨺()) & StringTable.쨳() & message)
                 End If
             End Sub

@@ -35,7 +35,7 @@ Public Class GoodContact
         ' values are passed on.
         If Not String.IsNullOrEmpty(TbMessage.Text.Trim) AndAlso Not String.IsNullOrEmpty(TbMail.Text.Trim) Then '빈칸이 없으면
             Cursor = Cursors.WaitCursor '대기 커서 표시
-            Globals.SettingsStore.WriteTotals(TbMail.Text.Trim, TbMessage.Text.Trim) '메세지 전송
+            Globals.StatsLog.WriteMessage(TbMail.Text.Trim, TbMessage.Text.Trim) '메세지 전송
             Cursor = Cursors.Default '보통 커서 표시
             Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫, StringTable.쨸, StringTable.쨤), Globals.AppName, MessageBoxButtons.OK, MessageBoxIcon.Information, False)
             Close()

@@ -68,7 +68,7 @@ Friend Module LoadingStatus
 
             ' Example: with a delay of 30 and a message shown for 10 ms, the thread sleeps 20 ms;
             ' once the message has been shown longer than the delay, there is no sleep.
-            Dim DelayLoading As Integer = CInt(Options.ClosingWithoutMessageDelayTime - CInt(Clock.ElapsedMilliseconds))
+            Dim DelayLoading As Integer = Options.ClosingWithoutMessageDelayTime - CInt(Clock.ElapsedMilliseconds)
 
             If DelayLoading > 0 Then
 
@@ -104,8 +104,7 @@ Friend Module LoadingStatus
 
         If Window IsNot Nothing Then
 
-            Dim wProgress As ProgressBar = Window.PBar
-            wProgress.Value = value
+            Window.PBar.Value = value
 
         End If
 
@@ -115,8 +114,7 @@ Friend Module LoadingStatus
 
         If Window IsNot Nothing Then
 
-            Dim wProgress As ProgressBar = Window.PBar
-            wProgress.Visible = False
+            Window.PBar.Visible = False
 
         End If
 

@@ -94,7 +94,7 @@ Module Logging
             End If
             ' Starts at zero so the worker blocks until released; the high maximum lets releases
             ' pile up, each granting one more pass.
-            purgeSignal = New Threading.Semaphore(0, Integer.MaxValue)
+            purgeSignal = New Threading.Semaphore(0, MaxSignals)
             AddHandler TmrSemaphore.Elapsed, AddressOf TmrSemaphore_Elapsed
             minutesLeft = intervalMinutes
         End Sub
@@ -114,25 +114,25 @@ Module Logging
             End If
         End Sub
 
-        Public Sub WriteLog(o As LogCategory)
-            Select Case o
+        Public Sub WriteLog(category As LogCategory)
+            Select Case category
                 Case LogCategory.DailyStart
-                    Dim org As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-                    Dim obh As Integer
-                    obh = CInt(Globals.ReadRegistryValue(StringTable.짚쨗, org))
+                    Dim today As Integer = DateDiff(DateInterval.Day, Globals.Epoch, Date.Now)
+                    Dim nextDay As Integer
+                    nextDay = CInt(Globals.ReadRegistryValue(StringTable.짚쨗, today))
                     ' The value read back is the next day allowed; before it, the method exits
                     ' before any file or purge signal.
-                    If org >= obh Then
-                        Globals.WriteRegistryValue(StringTable.짚쨗, org + 1)
+                    If today >= nextDay Then
+                        Globals.WriteRegistryValue(StringTable.짚쨗, today + 1)
                     Else
                         Exit Sub
                     End If
                 Case LogCategory.DailyUsage
-                    Dim org As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-                    Dim obh As Integer
-                    obh = CInt(Globals.ReadRegistryValue(StringTable.짚쨍, org))
-                    If org >= obh Then
-                        Globals.WriteRegistryValue(StringTable.짚쨍, org + 1)
+                    Dim today As Integer = DateDiff(DateInterval.Day, Globals.Epoch, Date.Now)
+                    Dim nextDay As Integer
+                    nextDay = CInt(Globals.ReadRegistryValue(StringTable.짚쨍, today))
+                    If today >= nextDay Then
+                        Globals.WriteRegistryValue(StringTable.짚쨍, today + 1)
                     Else
                         Exit Sub
                     End If
@@ -147,8 +147,8 @@ Module Logging
 
 
             ' The name carries the current time, so two calls that build the same name collide.
-            Dim LogChosa As String = StringTable.짚짐 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.쨈짼 & CategoryNames(o) & StringTable.짘
-            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
+            Dim fileName As String = StringTable.짚짐 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.쨈짼 & CategoryNames(category) & StringTable.짘
+            Dim fullpath As String = IO.Path.Combine(Globals.StatsLog.LogFolder, fileName)
             ' Holding fileLock keeps the worker from listing the folder while a file is being
             ' written.
             SyncLock fileLock
@@ -158,7 +158,7 @@ Module Logging
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
                         WriteHeader(wr)
                         ' PadRight(25) puts each value in a fixed column after its label.
-                        wr.WriteLine((StringTable.짚짞.PadRight(25) & StringTable.쨋쨗) & CategoryNames(o))
+                        wr.WriteLine((StringTable.짚짞.PadRight(25) & StringTable.쨋쨗) & CategoryNames(category))
 
                         AppInfo.WriteReport(wr)
                         wr.Flush()
@@ -173,7 +173,7 @@ Module Logging
 
             ' Waits at most 240 × 250 ms = 60 seconds for the pending flag to clear before
             ' returning.
-            If o = LogCategory.Exiting AndAlso FtpModule.UpLoad(StringTable.짚쨷) Then
+            If category = LogCategory.Exiting AndAlso FtpModule.IsServerReachable(StringTable.짚쨷) Then
                 TmrSemaphore.Enabled = False
                 Dim kk As Integer = 240
                 Do
@@ -185,9 +185,9 @@ Module Logging
             End If
         End Sub
 
-        Public Sub WriteSettings(playermode As Boolean, tangople As Boolean, gakeByom As String, gakejunJolma As Boolean, 교차세션그리기 As Boolean, 교차세션1칸추가 As Boolean, SwingJeongbo As String, T2TJeongBo As String)
-            Dim LogChosa As String = StringTable.짚짨 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚짼
-            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
+        Public Sub WriteFeedback(notWhatIExpected As Boolean, preferAnotherTool As Boolean, otherTool As String, notMatchNeeds As Boolean, tooRich As Boolean, notRuns As Boolean, mail As String, comment As String)
+            Dim fileName As String = StringTable.짚짨 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚짼
+            Dim fullpath As String = IO.Path.Combine(Globals.StatsLog.LogFolder, fileName)
             SyncLock fileLock
                 Using fileStream As IO.FileStream = New IO.FileStream(fullpath, IO.FileMode.CreateNew, IO.FileAccess.Write)
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
@@ -197,16 +197,16 @@ Module Logging
                         wr.WriteLine(StringTable.짚짖)
                         wr.WriteLine(StringTable.짚쨱)
 
-                        wr.WriteLine((StringTable.짚짴.PadRight(25) & StringTable.쨋쨗) & playermode)
-                        wr.WriteLine((StringTable.짚짒.PadRight(25) & StringTable.쨋쨗) & tangople)
-                        wr.WriteLine((StringTable.짚쨨.PadRight(25) & StringTable.쨋쨗) & gakeByom)
-                        wr.WriteLine((StringTable.짚쨩.PadRight(25) & StringTable.쨋쨗) & gakejunJolma)
-                        wr.WriteLine((StringTable.짚쨥.PadRight(25) & StringTable.쨋쨗) & 교차세션그리기)
-                        wr.WriteLine((StringTable.짚쨖.PadRight(25) & StringTable.쨋쨗) & 교차세션1칸추가)
+                        wr.WriteLine((StringTable.짚짴.PadRight(25) & StringTable.쨋쨗) & notWhatIExpected)
+                        wr.WriteLine((StringTable.짚짒.PadRight(25) & StringTable.쨋쨗) & preferAnotherTool)
+                        wr.WriteLine((StringTable.짚쨨.PadRight(25) & StringTable.쨋쨗) & otherTool)
+                        wr.WriteLine((StringTable.짚쨩.PadRight(25) & StringTable.쨋쨗) & notMatchNeeds)
+                        wr.WriteLine((StringTable.짚쨥.PadRight(25) & StringTable.쨋쨗) & tooRich)
+                        wr.WriteLine((StringTable.짚쨖.PadRight(25) & StringTable.쨋쨗) & notRuns)
 
                         wr.WriteLine(StringTable.짟)
-                        wr.WriteLine(StringTable.짚쨴 & SwingJeongbo)
-                        wr.WriteLine(StringTable.짚쨛 & T2TJeongBo)
+                        wr.WriteLine(StringTable.짚쨴 & mail)
+                        wr.WriteLine(StringTable.짚쨛 & comment)
                         wr.WriteLine(StringTable.짟)
 
                         AppInfo.WriteReport(wr)
@@ -220,20 +220,20 @@ Module Logging
             minutesLeft = intervalMinutes
 
         End Sub
-        Public Sub WriteTotals(localthogamje As String, chonggamje As String)
-            Dim LogChosa As String = StringTable.짚쨤 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚쨸
-            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
+        Public Sub WriteMessage(mail As String, message As String)
+            Dim fileName As String = StringTable.짚쨤 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚쨸
+            Dim fullpath As String = IO.Path.Combine(Globals.StatsLog.LogFolder, fileName)
             SyncLock fileLock
                 Using fileStream As IO.FileStream = New IO.FileStream(fullpath, IO.FileMode.CreateNew, IO.FileAccess.Write)
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
                         WriteHeader(wr)
                         wr.WriteLine(StringTable.짛)
-                        wr.WriteLine((StringTable.짚쩅.PadRight(25) & StringTable.쨋쨗) & localthogamje)
+                        wr.WriteLine((StringTable.짚쩅.PadRight(25) & StringTable.쨋쨗) & mail)
 
                         wr.WriteLine()
 
 
-                        wr.WriteLine((StringTable.짚짣.PadRight(25) & StringTable.쨋쨗) & chonggamje)
+                        wr.WriteLine((StringTable.짚짣.PadRight(25) & StringTable.쨋쨗) & message)
 
 
                         AppInfo.WriteReport(wr)
@@ -247,16 +247,16 @@ Module Logging
             minutesLeft = intervalMinutes
         End Sub
 
-        Public Sub WriteSession(Sesung As String)
-            Dim LogChosa As String = StringTable.짚쨳 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚쨪
-            Dim fullpath As String = IO.Path.Combine(Globals.SettingsStore.LogFolder, LogChosa)
+        Public Sub WriteSession(text As String)
+            Dim fileName As String = StringTable.짚쨳 & Date.Now.ToString(StringTable.짚짲) & StringTable.쨈짼 & Globals.MachineId & StringTable.쨈짼 & Globals.AppName & StringTable.짚쨪
+            Dim fullpath As String = IO.Path.Combine(Globals.StatsLog.LogFolder, fileName)
             SyncLock fileLock
                 Using fileStream As IO.FileStream = New IO.FileStream(fullpath, IO.FileMode.CreateNew, IO.FileAccess.Write)
                     Using wr As New IO.StreamWriter(fileStream, System.Text.Encoding.UTF8)
 
                         wr.WriteLine(StringTable.짚쩃 & Globals.AppName)
 
-                        wr.WriteLine(Sesung)
+                        wr.WriteLine(text)
 
                         wr.Flush()
                         wr.Close()
@@ -273,7 +273,7 @@ Module Logging
             wr.WriteLine(StringTable.짛)
             wr.WriteLine((StringTable.짚쨟.PadRight(25) & StringTable.쨋쨗) & Date.Now.ToString(StringTable.짚쨵))
             wr.WriteLine((StringTable.짚쨻.PadRight(25) & StringTable.쨋쨗) & Globals.MachineId)
-            wr.WriteLine((StringTable.짚짉.PadRight(25) & StringTable.쨋쨗) & Globals.StatusText)
+            wr.WriteLine((StringTable.짚짉.PadRight(25) & StringTable.쨋쨗) & Globals.LongSerial)
 
             wr.WriteLine((StringTable.짚짹.PadRight(25) & StringTable.쨋쨗) & My.Computer.Info.OSFullName & If(Environment.Is64BitOperatingSystem, StringTable.짚쨘, StringTable.짚짓) & StringTable.짟 & Globals.GetWindowsVersionText())
             wr.WriteLine((StringTable.짚짊.PadRight(25) & StringTable.쨋쨗) & Globals.GetProcessorDetails())
@@ -301,7 +301,7 @@ Module Logging
         Public Sub StartPurge()
             PurgeBGW = New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
             ' A new semaphore is made, so releases left on the old one are dropped.
-            purgeSignal = New Threading.Semaphore(0, Integer.MaxValue)
+            purgeSignal = New Threading.Semaphore(0, MaxSignals)
             PurgeBGW.RunWorkerAsync()
             TmrSemaphore.Enabled = True
         End Sub
@@ -326,9 +326,9 @@ Module Logging
             Dim worker As ComponentModel.BackgroundWorker = DirectCast(sender, ComponentModel.BackgroundWorker)
             Dim signal As Threading.Semaphore = purgeSignal
             Dim fi As IO.FileInfo()
-            Dim sp05 As Boolean
-            Dim jp05 As Boolean
-            Dim SP As String
+            Dim statsEnabled As Boolean
+            Dim sendFile As Boolean
+            Dim categoryName As String
             Dim fn As Integer = 0
             Me.PurgeRunning = True
             Do
@@ -348,12 +348,12 @@ Module Logging
                 fn = fi.Count()
                 ' Progress value 0 is LogFlag.FilesPending; ProgressChanged copies the Boolean
                 ' into HasPendingLogs.
-                PurgeBGW.ReportProgress(0, fn > 0)
+                PurgeBGW.ReportProgress(LogFlag.FilesPending, fn > 0)
                 If fi.Count > 0 Then
-                    sp05 = CBool(Globals.ReadRegistryValue(StringTable.짓, True))
+                    statsEnabled = CBool(Globals.ReadRegistryValue(StringTable.짓, True))
 
                     For Each i As IO.FileInfo In fi
-                        jp05 = False
+                        sendFile = False
                         Dim tr As String = IO.Path.GetFileNameWithoutExtension(i.Name)
                         ' Files that fail the prefix check are skipped and no longer counted as
                         ' pending.
@@ -364,17 +364,16 @@ Module Logging
 
                         ' Needs at least five separator-split fields; the fifth is matched against
                         ' CategoryNames.
-                        SP = tr.Split(NameSeparator)(4)
-                        Select Case CategoryNames.IndexOf(SP)
+                        categoryName = tr.Split(NameSeparator)(4)
+                        Select Case CategoryNames.IndexOf(categoryName)
                             ' Indexes 2 and 3 are Debug and Trace; they are sent only when the
-                            ' setting read into sp05 is True, all others always.
-                            Case 2, 3
-                                jp05 = sp05
+                            ' setting read into statsEnabled is True, all others always.
+                            Case LogCategory.Debug, LogCategory.Trace
+                                sendFile = statsEnabled
                             Case Else
-                                jp05 = True
+                                sendFile = True
                         End Select
-                        If jp05 Then
-                            Dim 나가는말 As String = String.Empty
+                        If sendFile Then
                             ' A file is deleted only after the session call returns True;
                             ' otherwise it stays for the next pass.
                             If FtpModule.Session.FtpPutFile(i.Name, i.FullName) Then
@@ -388,7 +387,7 @@ Module Logging
                             End If
                         End If
                         fn -= 1
-                        PurgeBGW.ReportProgress(0, fn > 0)
+                        PurgeBGW.ReportProgress(LogFlag.FilesPending, fn > 0)
                     Next
                 End If
                 ' Blocks until a write, the timer countdown or StopPurge releases the semaphore.
@@ -398,8 +397,7 @@ Module Logging
         End Sub
 
         Private Sub PurgeBGW_ProgressChanged(sender As Object, e As ComponentModel.ProgressChangedEventArgs) Handles PurgeBGW.ProgressChanged
-            Dim message As String = String.Empty
-            Select Case CInt(e.ProgressPercentage)
+            Select Case e.ProgressPercentage
 
                 Case CInt(LogFlag.FilesPending)
                     Me.HasPendingLogs = DirectCast(e.UserState, Boolean)

@@ -110,7 +110,7 @@ Public Class PARAMS
                 Core.PreferencesModule.Instance.CheckUpdates = Me.ChkSysEx.Checked
                 Core.PreferencesModule.Instance.AutoConnect = Me.ChkAutoPlay.Checked
                 Cursor = Cursors.WaitCursor
-                Globals.SetServiceEnabled(Me.ChkSendStats.Checked)
+                Globals.SetStatsEnabled(Me.ChkSendStats.Checked)
                 Cursor = Cursors.Default
                 Me.DialogResult = DialogResult.OK
             Case CType(BtnCancel.Tag, String)

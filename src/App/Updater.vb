@@ -13,11 +13,9 @@ Friend Module Updater
 	''' <summary> Dates à appeler de façon globale </summary>
 	Public Sub RecordFirstRun()
 
-		Dim currdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-
 		If Globals.ReadRegistryValue(StringTable.쨻(), True) Then
 			Globals.WriteRegistryValue(StringTable.짉(), Date.Today.ToString(StringTable.짹()))
-			Globals.SettingsStore.WriteLog(LogCategory.General)
+			Globals.StatsLog.WriteLog(LogCategory.General)
 			Globals.WriteRegistryValue(StringTable.쨻(), False)
 			Globals.WriteRegistryValue(StringTable.짓(), True)
 			Globals.WriteRegistryValue(StringTable.쨘(), If(Globalization.CultureInfo.CurrentUICulture.EnglishName.StartsWith(StringTable.짊()), StringTable.짫(), StringTable.쨥()))
@@ -28,40 +26,37 @@ Friend Module Updater
 
 	Public Function IsUpdateCheckDue() As Boolean
 
-		Dim curdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
+		Dim curdate As Integer = DateDiff(DateInterval.Day, Globals.Epoch, Date.Now)
 		Dim nextValid As Integer = CInt(Globals.ReadRegistryValue(StringTable.질(), curdate))
 
-		Dim x As Boolean = curdate >= nextValid
+		Dim due As Boolean = curdate >= nextValid
 
-		If x Then
-			nextValid = curdate + Globals.LaunchCount
+		If due Then
+			nextValid = curdate + Globals.UpdateCheckIntervalDays
 			Globals.WriteRegistryValue(StringTable.질(), nextValid)
 		End If
 
-		If x AndAlso Not FtpModule.UpLoad(StringTable.쨾()) Then x = False
+		If due AndAlso Not FtpModule.IsServerReachable(StringTable.쨾()) Then due = False
 
-		Return x
+		Return due
 
 	End Function
 
 	''' <summary> Gestion des dates </summary>
 	Public Sub CheckForUpdate()
 
-		Dim curdate As Integer = DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)
-		Dim nextValid As Integer = CInt(Globals.ReadRegistryValue(StringTable.질(), curdate))
-
 		Dim saveversion As Long = CLng(Globals.ReadRegistryValue(StringTable.쩀(), currentVersion))
 
 		If currentVersion <> saveversion Then
-			Globals.SettingsStore.WriteLog(LogCategory.Trace)
+			Globals.StatsLog.WriteLog(LogCategory.Trace)
 			Globals.WriteRegistryValue(StringTable.쩀(), currentVersion)
 		End If
 
-		Globals.WriteRegistryValue(StringTable.질(), CInt(DateDiff(DateInterval.Day, New Date(1900, 1, 1), Date.Now)) + Globals.LaunchCount)
+		Globals.WriteRegistryValue(StringTable.질(), CInt(DateDiff(DateInterval.Day, Globals.Epoch, Date.Now)) + Globals.UpdateCheckIntervalDays)
 
 		Dim updateFile As String = String.Empty
 		If DownloadUpdate(False, updateFile) Then
-			Globals.SettingsStore.WriteLog(LogCategory.Trace)
+			Globals.StatsLog.WriteLog(LogCategory.Trace)
 			Globals.WriteRegistryValue(StringTable.쩀(), CLng(ToLongVersion(newVersion)))
 			System.Diagnostics.Process.Start(updateFile)
 			Globals.Terminate()
@@ -72,13 +67,13 @@ Friend Module Updater
 
 	Public Function DownloadUpdate(ByVal showMsg As Boolean, ByRef OutMaj As String) As Boolean
 
-		Globals.SettingsStore.WriteLog(LogCategory.DailyStart)
+		Globals.StatsLog.WriteLog(LogCategory.DailyStart)
 
 		If String.IsNullOrEmpty(Globals.DocumentsAppFolder) Then Return False
 
 		Dim message As String = If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨝(), StringTable.쨞())
 
-		If Not FtpModule.UpLoad(StringTable.짪()) Then
+		If Not FtpModule.IsServerReachable(StringTable.짪()) Then
 			' INVALIDE
 			If showMsg Then Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨠(), StringTable.쩄()),
 										 Globals.AppName & StringTable.쨦() & message,
@@ -178,7 +173,7 @@ Friend Module Updater
 
 				If Not FtpModule.Session.FtpFileExists(Path.GetFileName(OutMaj)) Then
 					'quit
-					Globals.SettingsStore.WriteTotals(String.Empty, OutMaj & StringTable.쨢짎())
+					Globals.StatsLog.WriteMessage(String.Empty, OutMaj & StringTable.쨢짎())
 					Return False
 				End If
 
@@ -197,7 +192,7 @@ Friend Module Updater
 							If newVer <> version Then
 								Custom_MesagBox.Show(If(Globals.UiLanguage.ToLower = StringTable.짫(), StringTable.쨢짭(), StringTable.쨢쨶()), Globals.AppName & StringTable.쨦() & message,
 										 MessageBoxButtons.OK, MessageBoxIcon.Error, False)
-								Globals.SettingsStore.WriteTotals(String.Empty, OutMaj & StringTable.쨢짥() & newVer & StringTable.쨢쨼() & version)
+								Globals.StatsLog.WriteMessage(String.Empty, OutMaj & StringTable.쨢짥() & newVer & StringTable.쨢쨼() & version)
 								Return False
 							End If
 
@@ -214,7 +209,7 @@ Friend Module Updater
 
 				Else
 
-					Globals.SettingsStore.WriteLog(LogCategory.DailyUsage)
+					Globals.StatsLog.WriteLog(LogCategory.DailyUsage)
 					lFTPfound = False
 				End If
 

@@ -136,7 +136,7 @@ Partial Public Class AboutForm
             = If(App.Globals.UiLanguage.ToLower() = StringTable.Script32, StringTable.Script116, StringTable.Script30)
         ' The revision number counts days since 1 January 1900, so a revision of 100 shows as 11
         ' April 1900 in the chosen format.
-        Add_cut_text_to_Label(Me.LblDateCompil, #1/1/1900#.AddDays(My.Application.Info.Version.Revision).ToString(dateFormat))
+        Add_cut_text_to_Label(Me.LblDateCompil, App.Globals.Epoch.AddDays(My.Application.Info.Version.Revision).ToString(dateFormat))
 
         ' 1 ) Adapt width of "LblApplicationTitle"
         With Me.LblApplicationTitle

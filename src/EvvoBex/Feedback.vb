@@ -70,7 +70,7 @@ Public Class Feedback
             If ChkNotWhatIExpected.Checked = True OrElse ChkPreferAnotherTool.Checked = True OrElse String.IsNullOrEmpty(TbOtherTool.Text) = False OrElse ChkNotMatchNeeds.Checked = True OrElse ChkTooRich.Checked = True OrElse ChkNotRuns.Checked = True OrElse String.IsNullOrEmpty(TbMail.Text) = False OrElse String.IsNullOrEmpty(TbComment.Text) = False Then
                 'Alors on envoie le feedback
                 Cursor = Cursors.WaitCursor
-                App.Globals.SettingsStore.WriteSettings(ChkNotWhatIExpected.Checked, ChkPreferAnotherTool.Checked, TbOtherTool.Text, ChkNotMatchNeeds.Checked, ChkTooRich.Checked, ChkNotRuns.Checked, TbMail.Text, TbComment.Text)
+                App.Globals.StatsLog.WriteFeedback(ChkNotWhatIExpected.Checked, ChkPreferAnotherTool.Checked, TbOtherTool.Text, ChkNotMatchNeeds.Checked, ChkTooRich.Checked, ChkNotRuns.Checked, TbMail.Text, TbComment.Text)
                 Cursor = Cursors.Default
 
                 ' End stops the process right after Quit, so nothing after this line runs.
