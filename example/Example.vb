@@ -25,7 +25,7 @@ Module Example
             Case "strip"
                 Using host As New Form() With {.Text = "strip", .AutoSize = True}
                     Dim standard As New App.Track() With {.Left = 0, .PatchNumber = 0, .Solo = False, .Mute = False, .Level = 100}
-                    Dim master As New App.Track() With {.DisplayA = App.Track.ChannelMode.Master}
+                    Dim master As New App.Track() With {.Mode = App.Track.ChannelMode.Master}
                     master.Left = standard.Right
                     host.Controls.AddRange({standard, master})
                     host.ShowDialog()

@@ -9,7 +9,7 @@ Public Class TrackStripTests
     Public Sub SoloAndMuteClicksDecideWhichStripsAreAudible()
         TestHost.EnsureStarted()
         Assert.All(App.SharedState.Badges, Sub(badge) Assert.NotNull(badge))
-        Dim a As New App.Track(), b As New App.Track(), master As New App.Track() With {.DisplayA = App.Track.ChannelMode.Master}
+        Dim a As New App.Track(), b As New App.Track(), master As New App.Track() With {.Mode = App.Track.ChannelMode.Master}
         Dim strips = {a, b, master}
         Dim toggles As Integer
         For Each strip In strips

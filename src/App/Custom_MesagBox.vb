@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 Namespace App
 Public Class Custom_MesagBox
 #Region "Native"
-    Private Const MF_BYCOMMAND As UInteger = &H0
+    Private Const MB_OK As UInteger = &H0
 
     <DllImport("user32.dll", EntryPoint:="MessageBeep", CharSet:=CharSet.Auto)>
     Private Shared Function MessageBeep(ByVal uType As UInteger) As Boolean
@@ -20,7 +20,7 @@ Public Class Custom_MesagBox
     ''' </summary>
     Private Shared SH_CustomMessageBox As Custom_MesagBox
     Private ReadOnly SH_ButtonsPanel As New FlowLayoutPanel
-    Private Shared SH_BackColor As Boolean = False
+    Private Shared SH_GenericFont As Boolean = False
     Private Shared MessageBoxButtons As MessageBoxButtons
     Private SH_ButtonList As List(Of Button) = New List(Of Button)
     Private SH_DialogResult As Windows.Forms.DialogResult
@@ -42,7 +42,7 @@ Public Class Custom_MesagBox
 
         With LstText
             ' 10 px margin, icon width, 10 px gap: 48 with the 28 px icon.
-            .Top = 10 : .Left = 10 + PbIcon.Width + 10
+            .Top = SH_Margin : .Left = SH_Margin + PbIcon.Width + SH_Margin
             .Font = MyBase.Font
             .HorizontalScrollbar = True
         End With
@@ -108,14 +108,14 @@ Public Class Custom_MesagBox
         ' Requires SH_CustomMessageBox to have been created by Show first.
         With SH_CustomMessageBox.LstText
             ' This flag only switches the list font to My.Resources.Fonts.Generic.
-            If SH_BackColor = True Then
+            If SH_GenericFont = True Then
                 .Font = New Drawing.Font(My.Resources.Fonts.Generic, Globals.BaseFontSize)
             End If
             .Items.Clear() : Dim SH_TextWidthTotal As New SizeF(0.0F, 0.0F) : Dim SH_FormWidthTotal As Integer = 0
             If String.IsNullOrEmpty(SH_String) Then
                 ' Empty or null text still gets a one-row list, 319 px wide, so the layout below
                 ' stays valid.
-                .Size = New Size(Math.Min(Math.Max(SH_FormWidthTotal, 300), MaximumTextBoxWidth) + 19, .ItemHeight * Math.Min(1, 15))
+                .Size = New Size(Math.Min(Math.Max(SH_FormWidthTotal, 300), MaximumTextBoxWidth) + 19, .ItemHeight)
                 Exit Sub
             End If
             Dim SH_Graphics As Drawing.Graphics = .CreateGraphics()
@@ -123,14 +123,14 @@ Public Class Custom_MesagBox
                 ' Trailing spaces are removed so they do not widen the measured text.
                 SH_String = SH_String.TrimEnd()
                 .Items.Add(SH_String) : SH_TextWidthTotal = SH_Graphics.MeasureString(SH_String, .Font)
-                SH_FormWidthTotal = Math.Max(CType(SH_FormWidthTotal, Single), SH_TextWidthTotal.Width)
+                SH_FormWidthTotal = Math.Max(SH_FormWidthTotal, SH_TextWidthTotal.Width)
             Else
                 ' Only CR LF pairs split lines, and each line becomes one list item.
                 Dim SH_Split() As String = SH_String.Split(New String() {vbNewLine}, StringSplitOptions.None)
                 For Each SH_Item As String In SH_Split
                     SH_Item = SH_Item.TrimEnd()
                     .Items.Add(SH_Item) : SH_TextWidthTotal = SH_Graphics.MeasureString(SH_Item, .Font)
-                    SH_FormWidthTotal = Math.Max(CType(SH_FormWidthTotal, Single), SH_TextWidthTotal.Width)
+                    SH_FormWidthTotal = Math.Max(SH_FormWidthTotal, SH_TextWidthTotal.Width)
                 Next
             End If
             Dim SH_ItemCount As Integer = .Items.Count
@@ -141,7 +141,7 @@ Public Class Custom_MesagBox
 
     Private Shared Function TextLocation() As Size
         With SH_CustomMessageBox
-            .PbIcon.Top = 10 : .PbIcon.Left = 10 : .LstText.Top = 10
+            .PbIcon.Top = SH_Margin : .PbIcon.Left = SH_Margin : .LstText.Top = SH_Margin
             If .LstText.Height < .PbIcon.Height Then
                 ' Centres the shorter of icon and list against the other. Example: a 13 px list
                 ' beside the 28 px icon moves down by 8 (7.5 rounded to even) to Top 18.
@@ -151,7 +151,7 @@ Public Class Custom_MesagBox
             End If
             ' Width covers whichever is wider, list plus margin or footer. Height is the 10 px
             ' margins around the list plus the footer.
-            Dim SH_Size As New Size(.LstText.Left + Math.Max(.LstText.Width + 10, .PnlFooter.Width), 10 + .LstText.Height + 10 + .PnlFooter.Height)
+            Dim SH_Size As New Size(.LstText.Left + Math.Max(.LstText.Width + SH_Margin, .PnlFooter.Width), SH_Margin + .LstText.Height + SH_Margin + .PnlFooter.Height)
             ' Overrides the designer's Manual position so ShowDialog centres the form on screen.
             .StartPosition = FormStartPosition.CenterScreen
             Return SH_Size
@@ -276,8 +276,8 @@ Public Class Custom_MesagBox
 #End Region
 
 #Region "DialogResult"
-    Public Shared Function Show(ByVal SH_Text As String, Optional ByVal SH_BackColor As Boolean = False) As DialogResult
-        Custom_MesagBox.SH_BackColor = SH_BackColor
+    Public Shared Function Show(ByVal SH_Text As String, Optional ByVal SH_GenericFont As Boolean = False) As DialogResult
+        Custom_MesagBox.SH_GenericFont = SH_GenericFont
         SH_CustomMessageBox = New Custom_MesagBox
         ' TextSetup must run before TextLocation, because the layout uses the list size it sets.
         TextSetup(SH_Text)
@@ -286,49 +286,49 @@ Public Class Custom_MesagBox
         IconKindSetup(MessageBoxIcon.Information)
         ' Set after the buttons and text are in place, since the size depends on both.
         SH_CustomMessageBox.ClientSize = TextLocation()
-        MessageBeep(MF_BYCOMMAND)
+        MessageBeep(MB_OK)
         SH_CustomMessageBox.ShowDialog()
         SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 
-    Public Shared Function Show(ByVal SH_Text As String, ByVal SH_Caption As String, Optional ByVal SH_BackColor As Boolean = False) As DialogResult
-        Custom_MesagBox.SH_BackColor = SH_BackColor
+    Public Shared Function Show(ByVal SH_Text As String, ByVal SH_Caption As String, Optional ByVal SH_GenericFont As Boolean = False) As DialogResult
+        Custom_MesagBox.SH_GenericFont = SH_GenericFont
         SH_CustomMessageBox = New Custom_MesagBox
         TextSetup(SH_Text)
         SH_CustomMessageBox.Text = SH_Caption
         ButtonsSetup(Windows.Forms.MessageBoxButtons.OK)
         IconKindSetup(MessageBoxIcon.Information)
         SH_CustomMessageBox.ClientSize = TextLocation()
-        MessageBeep(MF_BYCOMMAND)
+        MessageBeep(MB_OK)
         SH_CustomMessageBox.ShowDialog()
         SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 
-    Public Shared Function Show(ByVal SH_Text As String, ByVal SH_Caption As String, ByVal SH_MessageBoxButtons As MessageBoxButtons, Optional ByVal SH_BackColor As Boolean = False) As DialogResult
-        Custom_MesagBox.SH_BackColor = SH_BackColor
+    Public Shared Function Show(ByVal SH_Text As String, ByVal SH_Caption As String, ByVal SH_MessageBoxButtons As MessageBoxButtons, Optional ByVal SH_GenericFont As Boolean = False) As DialogResult
+        Custom_MesagBox.SH_GenericFont = SH_GenericFont
         SH_CustomMessageBox = New Custom_MesagBox
         TextSetup(SH_Text)
         SH_CustomMessageBox.Text = SH_Caption
         IconKindSetup(MessageBoxIcon.Information)
         ButtonsSetup(SH_MessageBoxButtons)
         SH_CustomMessageBox.ClientSize = TextLocation()
-        MessageBeep(MF_BYCOMMAND)
+        MessageBeep(MB_OK)
         SH_CustomMessageBox.ShowDialog()
         SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult
     End Function
 
-    Public Shared Function Show(ByVal SH_Text As String, ByVal SH_Caption As String, ByVal SH_MessageBoxButtons As MessageBoxButtons, ByVal SH_MessageBoxIcon As MessageBoxIcon, Optional ByVal SH_BackColor As Boolean = False) As DialogResult
-        Custom_MesagBox.SH_BackColor = SH_BackColor
+    Public Shared Function Show(ByVal SH_Text As String, ByVal SH_Caption As String, ByVal SH_MessageBoxButtons As MessageBoxButtons, ByVal SH_MessageBoxIcon As MessageBoxIcon, Optional ByVal SH_GenericFont As Boolean = False) As DialogResult
+        Custom_MesagBox.SH_GenericFont = SH_GenericFont
         SH_CustomMessageBox = New Custom_MesagBox
         TextSetup(SH_Text)
         SH_CustomMessageBox.Text = SH_Caption
         ButtonsSetup(SH_MessageBoxButtons)
         IconKindSetup(SH_MessageBoxIcon)
         SH_CustomMessageBox.ClientSize = TextLocation()
-        MessageBeep(MF_BYCOMMAND)
+        MessageBeep(MB_OK)
         SH_CustomMessageBox.ShowDialog()
         SH_CustomMessageBox.Dispose()
         Return SH_UserDialogResult

@@ -236,23 +236,23 @@ Public Class Fader
         ' Trait central
         Dim trackPen As New Pen(mTrackColor, 3)
         graph.DrawLine(trackPen, _
-                       New Point(CInt(Me.Width \ 2) - 1, CInt(1 + PbSlider.Height / 2)), _
-                       New Point(CInt(Me.Width \ 2) - 1, CInt(mUsableHeight + PbSlider.Height / 2)))
+                       New Point(Me.Width \ 2 - 1, CInt(1 + PbSlider.Height / 2)), _
+                       New Point(Me.Width \ 2 - 1, CInt(mUsableHeight + PbSlider.Height / 2)))
         trackPen.Dispose()
 
         ' Dessin de la graduation
 
         Dim pasGraduation As Integer = (mUsableHeight - 1) \ 10
-        Dim indépendant As Integer
+        Dim tickY As Integer
         Dim tickPen As New Pen(Me.ForeColor, 1)
 
         ' Eleven ticks. The integer step means they cover 10 * step pixels: step 1 when
         ' mUsableHeight is 20.
         For y As Integer = 0 To 10
-            indépendant = CInt(1 + PbSlider.Height / 2 + (pasGraduation * y))
+            tickY = CInt(1 + PbSlider.Height / 2 + (pasGraduation * y))
 
-            graph.DrawLine(tickPen, New Point(Me.PbSlider.Left - 3, indépendant), New Point(CInt(Me.Width \ 2) - 1 - 6, indépendant))
-            graph.DrawLine(tickPen, New Point(CInt(Me.Width \ 2) - 1 + 5, indépendant), New Point(Me.PbSlider.Left + Me.PbSlider.Width + 2, indépendant))
+            graph.DrawLine(tickPen, New Point(Me.PbSlider.Left - 3, tickY), New Point(Me.Width \ 2 - 1 - 6, tickY))
+            graph.DrawLine(tickPen, New Point(Me.Width \ 2 - 1 + 5, tickY), New Point(Me.PbSlider.Left + Me.PbSlider.Width + 2, tickY))
         Next y
         tickPen.Dispose()
 
@@ -295,7 +295,7 @@ Public Class Fader
         actuel = MousePosition
         If actuel.Y = mLastPoint.Y Then Exit Sub
 
-        Dim courant As Integer = Math.Min(Math.Max(1, PbSlider.Top + (actuel.Y - mLastPoint.Y)), mUsableHeight)
+        Dim courant As Integer = Math.Min(Math.Max(MinimumTop, PbSlider.Top + (actuel.Y - mLastPoint.Y)), mUsableHeight)
 
         If courant = PbSlider.Top Then Exit Sub
         mLastPoint = actuel
@@ -306,7 +306,7 @@ Public Class Fader
         If mWheelEnabled = False Then Exit Sub
 
         ' A positive Delta lowers Top, which raises the value.
-        Dim courant As Integer = Math.Min(Math.Max(1, PbSlider.Top + If(e.Delta > 0, -mWheelIncrement, mWheelIncrement)), mUsableHeight)
+        Dim courant As Integer = Math.Min(Math.Max(MinimumTop, PbSlider.Top + If(e.Delta > 0, -mWheelIncrement, mWheelIncrement)), mUsableHeight)
         If courant = PbSlider.Top Then Exit Sub
         PbSlider.Top = courant
     End Sub

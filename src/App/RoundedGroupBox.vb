@@ -15,8 +15,8 @@ Public Class RoundedGroupBox
         ' Half the caption height is the y position where the border starts, so the line runs
         ' through the middle of the caption.
         Dim halfH As Integer = labelSize.Height \ 2
-        Dim clipHeight As Integer = ClientRectangle.Height
-        Dim clipWidth As Integer = ClientRectangle.Width
+        Dim clientHeight As Integer = ClientRectangle.Height
+        Dim clientWidth As Integer = ClientRectangle.Width
         Dim backBrush As New SolidBrush(BackColor)
         Dim coverPen As New Pen(BackColor, 3), outlinePen As New Pen(ForeColor, 1)
 
@@ -25,18 +25,18 @@ Public Class RoundedGroupBox
             .CompositingQuality = CompositingQuality.HighQuality
 
             ' Label
-            .FillRectangle(backBrush, New Rectangle(0, 0, clipWidth, labelSize.Height))
+            .FillRectangle(backBrush, New Rectangle(0, 0, clientWidth, labelSize.Height))
 
             ' 罫線を描く
-            .DrawRectangle(coverPen, New Rectangle(0, halfH, clipWidth - 2, clipHeight - halfH - 2))
+            .DrawRectangle(coverPen, New Rectangle(0, halfH, clientWidth - 2, clientHeight - halfH - 2))
 
             ' 角の丸い四角を描く
             Dim radius As Integer = 5 ' 角を丸める大きさ
             Dim gp As New GraphicsPath
 
-            ' With clipWidth 200, rect spans x 0 to 198, so the right-hand arcs start at 198 - 10
+            ' With clientWidth 200, rect spans x 0 to 198, so the right-hand arcs start at 198 - 10
             ' = 188.
-            Dim rect As New Rectangle(0, halfH, clipWidth - 2, clipHeight - halfH - 1)
+            Dim rect As New Rectangle(0, halfH, clientWidth - 2, clientHeight - halfH - 1)
             Dim r2 As Integer = 2 * radius
             ' Each corner arc sits in a square of side 2 × radius = 10. The arcs are added
             ' clockwise from the top-left (180°, 270°, 0°, 90°), and CloseFigure joins them with

@@ -26,7 +26,7 @@ Public Class Track
 
     <Category("Track"),
    Description("Mode de fonctionnement de la tranche (Standard ou Master)")>
-    Public Property DisplayA() As ChannelMode
+    Public Property Mode() As ChannelMode
         Get
             Return _mode
         End Get
@@ -385,7 +385,7 @@ Public Class Track
         Fader_ValueChanged(Me.Fader, EventArgs.Empty)
         ' With the defaults (standard, no solo anywhere, not muted) this leaves the strip audible.
         UpdateAudible()  ' Initialise Solo ok
-        ' This is needed even if DisplayA is never set, so that the master buttons start hidden on
+        ' This is needed even if Mode is never set, so that the master buttons start hidden on
         ' a standard strip.
         UpdateLayout()  ' Set Visibility Track or Master
 
@@ -452,24 +452,24 @@ Public Class Track
         End If
     End Sub
 
-    Private Sub LblInstV_Paint(ByVal o As Object, ByVal [as] As PaintEventArgs) Handles LblInstV.Paint
+    Private Sub LblInstV_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles LblInstV.Paint
         ' The label is hidden on master strips, so nothing is drawn then.
         If Me.LblInstV.Visible = False Then
             Return
         End If
 
-        Dim by = [as].Graphics
-        by.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        by.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        by.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-        by.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
+        Dim g = e.Graphics
+        g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+        g.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
+        g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+        g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
         ' The label is painted by hand to draw the instrument name top to bottom, 4 px below its
         ' top edge, over its own back colour.
-        by.Clear(CType(o, Label).BackColor)
-        Dim brush As New SolidBrush(DirectCast(o, Label).ForeColor), format As New StringFormat With {.FormatFlags = StringFormatFlags.DirectionVertical}
-        by.DrawString(
-                 DirectCast(o, Label).Text,
-                 DirectCast(o, Label).Font,
+        g.Clear(CType(sender, Label).BackColor)
+        Dim brush As New SolidBrush(DirectCast(sender, Label).ForeColor), format As New StringFormat With {.FormatFlags = StringFormatFlags.DirectionVertical}
+        g.DrawString(
+                 DirectCast(sender, Label).Text,
+                 DirectCast(sender, Label).Font,
                  brush,
                  New PointF(0.0F, 4.0F),
                  format)
@@ -561,7 +561,7 @@ Public Class Track
     ''' The strip colour is pushed down to the child controls, since the designer gave them their
     ''' own colours.
     ''' </summary>
-    Private Sub Track_BackColorChanged(ByVal o As Object, ByVal [as] As EventArgs) Handles Me.BackColorChanged
+    Private Sub Track_BackColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.BackColorChanged
         Me.LblChorus.BackColor = BackColor
         Me.PotChorus.BackColor = BackColor
         Me.LblReverb.BackColor = BackColor
@@ -573,7 +573,7 @@ Public Class Track
         LblName.BackColor = BackColor
     End Sub
 
-    Private Sub Track_ForeColorChanged(ByVal o As Object, ByVal [as] As EventArgs) Handles Me.ForeColorChanged
+    Private Sub Track_ForeColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ForeColorChanged
         Me.LblChorus.ForeColor = ForeColor
         Me.LblReverb.ForeColor = ForeColor
         Me.LblPan.ForeColor = ForeColor
@@ -591,7 +591,7 @@ Public Class Track
 
     End Sub
 
-    Private Sub Fader_ValueChanged(ByVal o As Object, ByVal [as] As EventArgs)
+    Private Sub Fader_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
         _level = Me.Fader.CurrentValue
         ' "/" is floating division in VB, so 64 / 127 gives about 0.504 rather than 0.
         _levelRatio = CSng(Me.Fader.CurrentValue / Me.Fader.Maximum)
@@ -602,41 +602,41 @@ Public Class Track
         UpdateAudible() ' Manage IsAudible
 
         If _raiseEvents Then
-            RaiseEvent FaderChanged(Me, [as])
+            RaiseEvent FaderChanged(Me, e)
         End If
 
     End Sub
 
-    Private Sub LblInstV_DoubleClick(ByVal o As Object, ByVal [as] As EventArgs) Handles LblInstV.DoubleClick
+    Private Sub LblInstV_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles LblInstV.DoubleClick
         ' CInt of an empty Tag gives 0, so an untagged label raises the event. Only a Tag of 9
         ' suppresses it.
         If CInt(Me.LblInstV.Tag) <> 9 Then
-            RaiseEvent InstrumentDoubleClick(Me, [as])
+            RaiseEvent InstrumentDoubleClick(Me, e)
         End If
 
     End Sub
 
-    Private Sub PotChorus_ValueChanged(ByVal o As Object, ByVal [as] As EventArgs)
+    Private Sub PotChorus_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
         If _raiseEvents Then
-            RaiseEvent ChorusChanged(Me, [as])
+            RaiseEvent ChorusChanged(Me, e)
         End If
     End Sub
 
-    Private Sub PotReverb_ValueChanged(ByVal o As Object, ByVal [as] As EventArgs)
+    Private Sub PotReverb_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
         If _raiseEvents Then
-            RaiseEvent ReverbChanged(Me, [as])
+            RaiseEvent ReverbChanged(Me, e)
         End If
     End Sub
 
-    Private Sub PotPan_ValueChanged(ByVal o As Object, ByVal [as] As EventArgs)
+    Private Sub PotPan_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
         If _raiseEvents Then
-            RaiseEvent PanChanged(Me, [as])
+            RaiseEvent PanChanged(Me, e)
         End If
 
     End Sub
 
     'Changement de l'état Solo
-    Private Sub PbSolo_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles PbSolo.Click
+    Private Sub PbSolo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PbSolo.Click
         ' Unlike the Solo setter, a click raises SoloToggled. The setter stays silent so the host
         ' can set state without an echo.
         _solo = Not _solo
@@ -644,73 +644,73 @@ Public Class Track
 
         UpdateAudible() ' Test si toucher Son
 
-        RaiseEvent SoloToggled(Me, [as])
+        RaiseEvent SoloToggled(Me, e)
     End Sub
 
-    Private Sub PbMute_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles PbMute.Click
+    Private Sub PbMute_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PbMute.Click
         _mute = Not _mute
         Me.PbMute.Image = If(_mute, SharedState.Badges(3), SharedState.Badges(2))
 
         UpdateAudible() ' Test si toucher Son
 
-        RaiseEvent MuteToggled(Me, [as])
+        RaiseEvent MuteToggled(Me, e)
 
     End Sub
 
-    Private Sub BtnMasterResetChorus_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles BtnMasterResetChorus.Click
-        RaiseEvent MasterResetChorus(Me, [as])
+    Private Sub BtnMasterResetChorus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMasterResetChorus.Click
+        RaiseEvent MasterResetChorus(Me, e)
     End Sub
 
-    Private Sub BtnMasterResetReverb_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles BtnMasterResetReverb.Click
-        RaiseEvent MasterResetReverb(Me, [as])
+    Private Sub BtnMasterResetReverb_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMasterResetReverb.Click
+        RaiseEvent MasterResetReverb(Me, e)
     End Sub
 
-    Private Sub BtnMasterResetPan_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles BtnMasterResetPan.Click
-        RaiseEvent MasterResetPan(Me, [as])
+    Private Sub BtnMasterResetPan_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMasterResetPan.Click
+        RaiseEvent MasterResetPan(Me, e)
     End Sub
 
-    Private Sub BtnMasterResetSolo_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles BtnMasterResetSolo.Click
-        RaiseEvent MasterResetSolo(Me, [as])
+    Private Sub BtnMasterResetSolo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMasterResetSolo.Click
+        RaiseEvent MasterResetSolo(Me, e)
     End Sub
 
-    Private Sub BtnMasterResetMute_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles BtnMasterResetMute.Click
-        RaiseEvent MasterResetMute(Me, [as])
+    Private Sub BtnMasterResetMute_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMasterResetMute.Click
+        RaiseEvent MasterResetMute(Me, e)
     End Sub
 
-    Private Sub BtnMasterSetMute_Click(ByVal o As Object, ByVal [as] As EventArgs) Handles BtnMasterSetMute.Click
-        RaiseEvent MasterSetMute(Me, [as])
+    Private Sub BtnMasterSetMute_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMasterSetMute.Click
+        RaiseEvent MasterSetMute(Me, e)
     End Sub
 
     Public Event InstrumentDoubleClick As ValueDoubleClickHandler
-    Public Event ChorusChanged As SoloClickHandler
-    Public Event ReverbChanged As MuteClickHandler
-    Public Event PanChanged As NameClickHandler
+    Public Event ChorusChanged As ChorusChangedHandler
+    Public Event ReverbChanged As ReverbChangedHandler
+    Public Event PanChanged As PanChangedHandler
     Public Event SoloToggled As SoloToggledHandler
     Public Event MuteToggled As MuteToggledHandler
     Public Event FaderChanged As FaderChangedHandler
-    Public Event MasterResetMute As ResetPanHandler
-    Public Event MasterSetMute As ResetMuteHandler
+    Public Event MasterResetMute As ResetMuteHandler
+    Public Event MasterSetMute As SetMuteHandler
     Public Event MasterResetSolo As ResetSoloHandler
-    Public Event MasterResetPan As ResetChorusHandler
-    Public Event MasterResetChorus As ResetReverbHandler
-    Public Event MasterResetReverb As ResetFaderHandler
+    Public Event MasterResetPan As ResetPanHandler
+    Public Event MasterResetChorus As ResetChorusHandler
+    Public Event MasterResetReverb As ResetReverbHandler
 
     Public Delegate Sub ResetPanHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub ValueDoubleClickHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub MuteToggledHandler(ByVal sender As Object, ByVal e As EventArgs)
-    Public Delegate Sub NameClickHandler(ByVal sender As Object, ByVal e As EventArgs)
+    Public Delegate Sub PanChangedHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub ResetChorusHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub FaderChangedHandler(ByVal sender As Object, ByVal e As EventArgs)
-    Public Delegate Sub SoloClickHandler(ByVal sender As Object, ByVal e As EventArgs)
+    Public Delegate Sub ChorusChangedHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub MeterHandler(ByVal value As Integer)
     Public Delegate Sub ResetSoloHandler(ByVal sender As Object, ByVal e As EventArgs)
-    Public Delegate Sub MuteClickHandler(ByVal sender As Object, ByVal e As EventArgs)
+    Public Delegate Sub ReverbChangedHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub ResetReverbHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub FaderSetHandler(ByVal value As Integer)
     Public Delegate Sub SoloToggledHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub NameHandler(ByVal text As String)
     Public Delegate Sub ClearMeterHandler()
-    Public Delegate Sub ResetFaderHandler(ByVal sender As Object, ByVal e As EventArgs)
+    Public Delegate Sub SetMuteHandler(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub ResetMuteHandler(ByVal sender As Object, ByVal e As EventArgs)
 
 End Class

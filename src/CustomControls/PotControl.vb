@@ -84,7 +84,7 @@ Public Class PotControl
         End Get
         Set(ByVal d As Int32)
             ' Minimum is kept within 0 to Maximum.
-            minValue = Math.Max(0.0F, Math.Min(CSng(d), maxValue))
+            minValue = Math.Max(0.0F, Math.Min(d, maxValue))
             Me.UpdateResetValue()
             Me.Invalidate()
         End Set
@@ -99,7 +99,7 @@ Public Class PotControl
         Set(ByVal d As Int32)
             ' The upper bound reuses MaxAngle, so Maximum can never exceed 280 and can never drop
             ' below Minimum.
-            maxValue = Math.Min(MaxAngle, Math.Max(CSng(d), minValue))
+            maxValue = Math.Min(MaxAngle, Math.Max(d, minValue))
             Me.UpdateResetValue()
             Me.Invalidate()
         End Set
@@ -267,7 +267,7 @@ Public Class PotControl
         End Set
     End Property
     Private lineColor As Color = Color.Black
-    Protected Overrides Sub OnPaint(ByVal d As PaintEventArgs)
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         ' With AutoRedraw off nothing is painted, not even the background, and the Paint event is
         ' not raised.
         If (Not AutoRedraw) Then Return
@@ -278,7 +278,7 @@ Public Class PotControl
         ' 100 = 224. It is skipped at the minimum or when Minimum equals Maximum, so the arc is
         ' then 0.
         If (currentValue <> minValue AndAlso maxValue <> minValue) Then i1 = MaxAngle * (currentValue - minValue) / (maxValue - minValue)
-        With d.Graphics
+        With e.Graphics
             .SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             .Clear(Me.BackColor)
             Select Case modeValue
@@ -330,7 +330,7 @@ Public Class PotControl
                 Next x
             End If
         End With
-        MyBase.OnPaint(d)
+        MyBase.OnPaint(e)
     End Sub
     ''' <summary>
     ''' Called from the constructor and the Mode, Minimum, Maximum and DoubleClickValue setters.
@@ -354,7 +354,7 @@ Public Class PotControl
             currentValue = resetValue
         End If
     End Sub
-    Private Sub Pot_SizeChanged(ByVal i As Object, ByVal d As EventArgs) Handles MyBase.SizeChanged
+    Private Sub Pot_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.SizeChanged
         ' Rounds both sides down to even and then forces a square. This keeps Width \ 2 the exact
         ' centre that OnPaint uses for both axes.
         Me.Size = New Size((Me.Size.Width \ 2) * 2, (Me.Size.Height \ 2) * 2)
@@ -362,50 +362,50 @@ Public Class PotControl
         Me.Height = Me.Width
         Me.Invalidate()
     End Sub
-    Private Sub Pot_ColorChanged(ByVal i As Object, ByVal d As EventArgs) Handles MyBase.BackColorChanged, MyBase.ForeColorChanged
+    Private Sub Pot_ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.BackColorChanged, MyBase.ForeColorChanged
         Me.Invalidate()
     End Sub
-    Private Sub Pot_MouseWheel(ByVal i As Object, ByVal d As MouseEventArgs) Handles MyBase.MouseWheel
+    Private Sub Pot_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseWheel
         If (wheelAllowed) Then
             ' Only the sign of Delta is used, so each wheel event moves by exactly one WheelStep.
-            Dim i0 As Single = If(d.Delta > 0, Math.Min(currentValue + wheelIncrement, maxValue), Math.Max(currentValue - wheelIncrement, minValue))
+            Dim i0 As Single = If(e.Delta > 0, Math.Min(currentValue + wheelIncrement, maxValue), Math.Max(currentValue - wheelIncrement, minValue))
             If (i0 <> currentValue) Then Me.Value = i0
         End If
     End Sub
-    Private Sub Pot_MouseMove(ByVal i As Object, ByVal d As MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub Pot_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseMove
         ' Dragging changes the value only while the button is held and the cursor is over the
         ' control.
-        If (hovered AndAlso New Point(d.X, d.Y) <> lastMousePos AndAlso pressed) Then
+        If (hovered AndAlso New Point(e.X, e.Y) <> lastMousePos AndAlso pressed) Then
             ' Moving up raises the value. Ten pixels up with MoveStep 1 adds 10.
-            Dim i0 As Single = currentValue - ((d.Y - lastMousePos.Y) * moveIncrement)
+            Dim i0 As Single = currentValue - ((e.Y - lastMousePos.Y) * moveIncrement)
             If (i0 > maxValue) Then i0 = maxValue
             If (i0 < minValue) Then i0 = minValue
             ' The reference point moves after every applied step, so each event uses only the new
             ' movement.
-            lastMousePos = New Point(d.X, d.Y)
+            lastMousePos = New Point(e.X, e.Y)
             If (i0 <> currentValue) Then Me.Value = i0
         End If
     End Sub
-    Private Sub Pot_MouseEnter(ByVal i As Object, ByVal d As EventArgs) Handles MyBase.MouseEnter
+    Private Sub Pot_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.MouseEnter
         hovered = True
-        RaiseEvent HoverStateChanged(Me, d)
+        RaiseEvent HoverStateChanged(Me, e)
     End Sub
-    Private Sub Pot_MouseLeave(ByVal i As Object, ByVal d As EventArgs) Handles MyBase.MouseLeave
+    Private Sub Pot_MouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.MouseLeave
         hovered = False
-        RaiseEvent HoverStateChanged(Me, d)
+        RaiseEvent HoverStateChanged(Me, e)
     End Sub
-    Private Sub Pot_MouseDown(ByVal i As Object, ByVal d As MouseEventArgs) Handles MyBase.MouseDown
-        lastMousePos = New Point(d.X, d.Y)
+    Private Sub Pot_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseDown
+        lastMousePos = New Point(e.X, e.Y)
         pressed = True
-        RaiseEvent MousePressed(Me, d)
+        RaiseEvent MousePressed(Me, e)
     End Sub
-    Private Sub Pot_MouseUp(ByVal i As Object, ByVal d As MouseEventArgs) Handles MyBase.MouseUp
+    Private Sub Pot_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseUp
         pressed = False
         ' MousePressed is raised again with IsMouseDown already False, before MouseReleased.
-        RaiseEvent MousePressed(Me, d)
-        RaiseEvent MouseReleased(Me, d)
+        RaiseEvent MousePressed(Me, e)
+        RaiseEvent MouseReleased(Me, e)
     End Sub
-    Private Sub Pot_DoubleClick(ByVal i As Object, ByVal d As EventArgs) Handles MyBase.DoubleClick
+    Private Sub Pot_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.DoubleClick
         ' In Balance mode this is the midpoint. Otherwise it is DoubleClickValue rounded to an
         ' integer.
         Me.Value = resetValue

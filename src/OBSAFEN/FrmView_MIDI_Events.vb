@@ -668,9 +668,9 @@ Partial Public Class FrmView_MIDI_Events
     ''' <summary>
     ''' Signale l'en-tête illisible avec le chemin du fichier ; la grille et Compteur ne changent pas.
     ''' </summary>
-    Private Sub Erreur_Lecture_Entete_MIDI(sMessage As String, SH_BackColor As Boolean)
+    Private Sub Erreur_Lecture_Entete_MIDI(sMessage As String, SH_GenericFont As Boolean)
         App.Globals.Log.Write(sMessage & " : " & App.SharedState.MidiFilePath, True)
-        App.Custom_MesagBox.Show(sMessage & vbNewLine & App.SharedState.MidiFilePath, Text, MessageBoxButtons.OK, MessageBoxIcon.Error, SH_BackColor)
+        App.Custom_MesagBox.Show(sMessage & vbNewLine & App.SharedState.MidiFilePath, Text, MessageBoxButtons.OK, MessageBoxIcon.Error, SH_GenericFont)
     End Sub
 
 End Class
