@@ -29,7 +29,7 @@ Public Class SliceConfigTests
             Using screen As New AppCore.FrmSliceConfig() : screen.ShowDialog() : End Using
 
             Assert.EndsWith("10", title)
-            Assert.Equal(MidiPorts.NoteNames(24), category)
+            Assert.Equal(MidiPorts.InstrumentCategories(24), category)
             Assert.Equal(MidiPorts.Instruments(24), instrument)
             Dim config As SliceConfig_Class = App.SharedState.SliceConfig
             Assert.Equal(42, config.Patch)

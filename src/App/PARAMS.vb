@@ -17,7 +17,7 @@ Public Class PARAMS
         lFirstLoading = True
 
         ChargerLangue()
-        AfficherTexte()
+        AppliquerTheme()
 
         RdbFR.Checked = False
         RdbEN.Checked = False
@@ -88,7 +88,7 @@ Public Class PARAMS
 
     End Sub
 
-    Private Sub AfficherTexte()
+    Private Sub AppliquerTheme()
         Styles.Instance.Apply(Core.PreferencesModule.Instance.Theme)
 
         Call Styles.Instance.Apply(Me, True, "Parameters")
@@ -124,13 +124,13 @@ Public Class PARAMS
     ''' <summary>
     ''' Checking the radio raises CheckedChanged, which reloads the captions in the new language.
     ''' </summary>
-    Private Sub RdbFR_Click(sender As Object, e As EventArgs) Handles PbFR.Click
+    Private Sub PbFR_Click(sender As Object, e As EventArgs) Handles PbFR.Click
         Core.PreferencesModule.Instance.UserName = "FR"
         Globals.UiLanguage = Core.PreferencesModule.Instance.UserName
         RdbFR.Checked = True
     End Sub
 
-    Private Sub RdbEN_Click(sender As Object, e As EventArgs) Handles PbEN.Click
+    Private Sub PbEN_Click(sender As Object, e As EventArgs) Handles PbEN.Click
         Core.PreferencesModule.Instance.UserName = "EN"
         Globals.UiLanguage = Core.PreferencesModule.Instance.UserName
         RdbEN.Checked = True
@@ -162,7 +162,7 @@ Public Class PARAMS
     Private Sub CbTheme_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CbTheme.SelectedIndexChanged
         If lFirstLoading = False Then
             Core.PreferencesModule.Instance.Theme = Me.CbTheme.Text
-            AfficherTexte()
+            AppliquerTheme()
         End If
     End Sub
 

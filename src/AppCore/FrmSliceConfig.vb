@@ -8,7 +8,7 @@ Public Class FrmSliceConfig
     ''' These controller numbers never appear in the list, so OK never disables them and they always
     ''' end up enabled after its reset.
     ''' </summary>
-    Private excludedControls As List(Of Byte) = New List(Of Byte) From {7, 10, 91, 93}
+    Private excludedControls As List(Of Byte) = New List(Of Byte) From {EvvoBex.MidiPorts.ControllerVolume, EvvoBex.MidiPorts.ControllerPan, EvvoBex.MidiPorts.ControllerReverb, EvvoBex.MidiPorts.ControllerChorus}
     ''' <summary>
     ''' Maps each list position to its controller number; positions shift after every skipped
     ''' number, so controller 8 sits at position 7.
@@ -21,12 +21,11 @@ Public Class FrmSliceConfig
 
         For i As Integer = 0 To 15
             ' Every eighth entry names a category: 16 categories of 8 cover entries 0 to 127.
-            Me.CbCategory.Items.Add(EvvoBex.MidiPorts.NoteNames.Item(i * 8))
+            Me.CbCategory.Items.Add(EvvoBex.MidiPorts.InstrumentCategories.Item(i * 8))
         Next
 
         Me.listedControls = New List(Of Integer)
-        Dim list As ListBox = Me.LstControls
-        list.BeginUpdate()
+        Me.LstControls.BeginUpdate()
         Me.LstControls.Items.Clear()
 
         For i As Integer = 0 To EvvoBex.MidiPorts.ControllerNames.Count - 1
@@ -37,20 +36,20 @@ Public Class FrmSliceConfig
                 Me.listedControls.Add(i)
             End If
         Next
-        list.EndUpdate()
+        Me.LstControls.EndUpdate()
     End Sub
 
     Private Sub FrmSliceConfig_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.ApplyLanguage()
         Me.ApplyTheme()
         Dim config As SliceConfig_Class = App.SharedState.SliceConfig
-        Me.CbCategory.Text = EvvoBex.MidiPorts.NoteNames.Item(config.Patch)
+        Me.CbCategory.Text = EvvoBex.MidiPorts.InstrumentCategories.Item(config.Patch)
         Me.CbInstrument.Items.Clear()
 
         For i As Integer = 0 To 7
-            ' A category's position in NoteNames is also its first instrument, so the category at
+            ' A category's position in the list is also its first instrument, so the category at
             ' 24 lists instruments 24 to 31.
-            Me.CbInstrument.Items.Add(EvvoBex.MidiPorts.Instruments.Item(EvvoBex.MidiPorts.NoteNames.IndexOf(Me.CbCategory.Text) + i))
+            Me.CbInstrument.Items.Add(EvvoBex.MidiPorts.Instruments.Item(EvvoBex.MidiPorts.InstrumentCategories.IndexOf(Me.CbCategory.Text) + i))
         Next
 
         Me.CbInstrument.Text = EvvoBex.MidiPorts.Instruments.Item(config.Patch)
@@ -84,15 +83,14 @@ Public Class FrmSliceConfig
     End Sub
 
     Private Sub ApplyTheme()
-        Dim styler As Styles.Styler = Styles.Instance
-        styler.Apply(Me, True, StringTable.짾질)
+        Styles.Instance.Apply(Me, True, StringTable.짾질)
     End Sub
 
     Private Sub CbCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CbCategory.SelectedIndexChanged
         Me.CbInstrument.Items.Clear()
 
         For i As Integer = 0 To 7
-            Me.CbInstrument.Items.Add(EvvoBex.MidiPorts.Instruments.Item(EvvoBex.MidiPorts.NoteNames.IndexOf(Me.CbCategory.Text) + i))
+            Me.CbInstrument.Items.Add(EvvoBex.MidiPorts.Instruments.Item(EvvoBex.MidiPorts.InstrumentCategories.IndexOf(Me.CbCategory.Text) + i))
         Next
 
         Me.CbInstrument.Text = CStr(Me.CbInstrument.Items(0))

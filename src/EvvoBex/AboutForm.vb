@@ -68,7 +68,7 @@ Partial Public Class AboutForm
         Add_cut_text_to_Label(Me.LblAuteur, StringTable.Script6)
 
         ' In splash mode the credits box is not prepared.
-        If Not Program.Options.SplashMode Then Initialize_Progressbar()
+        If Not Program.Options.SplashMode Then Initialize_Credits()
     End Sub
 
     Private Sub Central_about(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -205,7 +205,7 @@ Partial Public Class AboutForm
 
 
     Friend WithEvents RefreshCreditsTimer As New Timer
-    Private Sub Initialize_Progressbar()
+    Private Sub Initialize_Credits()
         With Me.RtbCredits
             .Parent = Me.PnlCredits
             ' Scrolling starts with the text's top at mid-panel.
@@ -227,7 +227,7 @@ Partial Public Class AboutForm
         End With
     End Sub
 
-    Private Sub rtbAbout_ContentsResized(ByVal sender As Object, ByVal e As ContentsResizedEventArgs) Handles RtbCredits.ContentsResized
+    Private Sub RtbCredits_ContentsResized(ByVal sender As Object, ByVal e As ContentsResizedEventArgs) Handles RtbCredits.ContentsResized
 
         Me.RtbCredits.Height = e.NewRectangle.Height
     End Sub
@@ -250,7 +250,7 @@ Partial Public Class AboutForm
         End Select
     End Sub
 
-    Private Sub tmrAbout_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshCreditsTimer.Tick
+    Private Sub RefreshCreditsTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshCreditsTimer.Tick
         With Me.RtbCredits
             .Top -= 1
             ' Top falls by exactly one pixel per tick, so it reaches the end value. For a
@@ -262,7 +262,7 @@ Partial Public Class AboutForm
     End Sub
 
     ' ------------------------------------------MANAGEMENT FOR STOP SCROLLING------------------------
-    Private Sub rtbAbout_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RtbCredits.MouseDown
+    Private Sub RtbCredits_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RtbCredits.MouseDown
         ' Each click pauses or resumes the scrolling.
         Me.RefreshCreditsTimer.Enabled = Not Me.RefreshCreditsTimer.Enabled
     End Sub

@@ -8,7 +8,7 @@ Public Class Feedback
     ''' Clicks on the Quit button are ignored while this is True; it becomes False only at the end
     ''' of Load.
     ''' </summary>
-    Private enableEvents As Boolean = True
+    Private isLoading As Boolean = True
 
     Public Sub New()
         InitializeComponent()
@@ -17,7 +17,7 @@ Public Class Feedback
     Private Sub Feedback_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Styles.Instance.Apply(Me, True, StringTable.FeedbackControlsKey())
 
-        ' Set after SetControls, so these colours are the last applied.
+        ' Set after Styles.Instance.Apply, so these colours are the last applied.
         LblWarning.ForeColor = Color.Red
         LblWarning.BackColor = Color.White
 
@@ -56,15 +56,12 @@ Public Class Feedback
         End Select
 
         'On active les événements
-        enableEvents = False
+        isLoading = False
     End Sub
 
-    ''' <summary>
-    ''' Despite its name, this handles the Quit button's click, not the form's closing.
-    ''' </summary>
-    Private Sub Me_Closing(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnQuit.Click
+    Private Sub BtnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnQuit.Click
         'Si on a au moins coché une case....
-        If enableEvents = False Then
+        If isLoading = False Then
             ' Any checked box or any non-empty text counts as feedback; text made only of spaces
             ' counts too.
             If ChkNotWhatIExpected.Checked = True OrElse ChkPreferAnotherTool.Checked = True OrElse String.IsNullOrEmpty(TbOtherTool.Text) = False OrElse ChkNotMatchNeeds.Checked = True OrElse ChkTooRich.Checked = True OrElse ChkNotRuns.Checked = True OrElse String.IsNullOrEmpty(TbMail.Text) = False OrElse String.IsNullOrEmpty(TbComment.Text) = False Then

@@ -84,9 +84,9 @@ Public Module MidiPorts
         StringTable.째쨙(), StringTable.째짶(), StringTable.째쨂(), StringTable.째쨣(), StringTable.째쨔(), StringTable.째짏(), StringTable.째쨆(), StringTable.째짯()}
 
     ''' <summary>
-    ''' Holds 128 entries, one per key number 0–127. Each name repeats over eight consecutive keys.
+    ''' Holds 128 entries, one per program number 0–127. Each category repeats over its eight programs.
     ''' </summary>
-    Public NoteNames As New List(Of String) From {
+    Public InstrumentCategories As New List(Of String) From {
         StringTable.째짝(), StringTable.째짝(), StringTable.째짝(), StringTable.째짝(), StringTable.째짝(), StringTable.째짝(), StringTable.째짝(), StringTable.째짝(),
         StringTable.째쨏(), StringTable.째쨏(), StringTable.째쨏(), StringTable.째쨏(), StringTable.째쨏(), StringTable.째쨏(), StringTable.째쨏(), StringTable.째쨏(),
         StringTable.째징(), StringTable.째징(), StringTable.째징(), StringTable.째징(), StringTable.째징(), StringTable.째징(), StringTable.째징(), StringTable.째징(),
@@ -264,16 +264,14 @@ Public Module MidiPorts
             ' bytes must be 0–127, since a set top bit marks a status byte in MIDI. Example:
             ' controller 7, value 100, channel 2 gives 178 + 1792 + 6553600 = 6555570 (&H6407B2).
             Dim message = 176 + channel + ctrlNumber * &H100 + ctrlValue * &H10000
-            Dim result As Long = -1
-            result = midiOutShortMsg(midiOutHandle, message)
+            midiOutShortMsg(midiOutHandle, message)
 
         End Sub
         Public Sub setPanValue(ByVal panValue As Byte, ByVal channel As Byte)
 
             ' Same packing as setControlValue, with controller 10 (ControllerPan) fixed.
-            Dim message = 176 + channel + 10 * 256 + panValue * &H10000
-            Dim result As Long = -1
-            result = midiOutShortMsg(midiOutHandle, message)
+            Dim message = 176 + channel + ControllerPan * 256 + panValue * &H10000
+            midiOutShortMsg(midiOutHandle, message)
 
         End Sub
 
@@ -282,8 +280,7 @@ Public Module MidiPorts
             ' Program change (&HC0) carries one data byte, and the third byte stays zero. Example:
             ' program 5 on channel 0 gives 192 + 1280 = 1472.
             Dim message = 192 + channel + progChangeValue * &H100
-            Dim result As Long = -1
-            result = midiOutShortMsg(midiOutHandle, message)
+            midiOutShortMsg(midiOutHandle, message)
 
         End Sub
 
@@ -292,8 +289,7 @@ Public Module MidiPorts
             ' Example: key 60, velocity 100, channel 0 gives 144 + 15360 + 6553600 = 6569104
             ' (&H643C90).
             Dim message = NoteOnStatus + channel + key * &H100 + velocity * &H10000
-            Dim result As Long = -1
-            result = midiOutShortMsg(midiOutHandle, message)
+            midiOutShortMsg(midiOutHandle, message)
 
         End Sub
         Public Sub setNoteOff(ByVal key As Byte, ByVal channel As Byte)
@@ -301,8 +297,7 @@ Public Module MidiPorts
             ' Velocity is left at zero. MIDI treats a note-on with velocity 0 as note-off, so no
             ' separate &H80 status is needed.
             Dim message = NoteOnStatus + channel + key * &H100
-            Dim result As Long = -1
-            result = midiOutShortMsg(midiOutHandle, message)
+            midiOutShortMsg(midiOutHandle, message)
 
         End Sub
 
@@ -311,7 +306,7 @@ Public Module MidiPorts
             ' Sends controller 123 (ControllerAllNotesOff) with value 0 to each of the 16
             ' channels.
             For i As Byte = 0 To 15
-                setControlValue(CByte(123), CByte(0), i)
+                setControlValue(ControllerAllNotesOff, 0, i)
             Next
 
         End Sub
@@ -411,13 +406,13 @@ Public Module MidiPorts
             ' IndexOf turns the instrument name into its position in Instruments, and that
             ' position is sent as the program number.
             setProgramChange(CByte(Instruments.IndexOf(StringTable.쨢짝())), 0)
-            setControlValue(7, 127, 0)
+            setControlValue(ControllerVolume, 127, 0)
             setNoteOn(60, 100, 0)
             ' Blocks the calling thread for 800 ms while the note sounds. On the UI thread, the
             ' window stops responding for that time.
             System.Threading.Thread.Sleep(800)
             ' Controller 123 ends the note, so no note-off is sent for key 60.
-            setControlValue(123, 0, 0)
+            setControlValue(ControllerAllNotesOff, 0, 0)
             closeMidiOut()
 
         End Sub
@@ -502,10 +497,10 @@ Public Module MidiPorts
                 ' device IDs: entry 0 is device -1 and entry n is device n-1. The first failing
                 ' query stops the loop, and only the names gathered so far are returned.
                 For i As Integer = -1 To midioutnum - 1
-                    Dim lpno As Long = midiOutGetDevCapsA(i, Caps, Marshal.SizeOf(Caps))
-                    If lpno <> MMSYSERR_NOERROR Then
-                        App.Custom_MesagBox.Show(StringTable.짳쨽() & getOutErrorMessage(lpno), App.Globals.AppName & StringTable.짳짽(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
-                        App.Globals.Log.Write(StringTable.짳짔() & getOutErrorMessage(lpno), True)
+                    Dim result As Long = midiOutGetDevCapsA(i, Caps, Marshal.SizeOf(Caps))
+                    If result <> MMSYSERR_NOERROR Then
+                        App.Custom_MesagBox.Show(StringTable.짳쨽() & getOutErrorMessage(result), App.Globals.AppName & StringTable.짳짽(), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                        App.Globals.Log.Write(StringTable.짳짔() & getOutErrorMessage(result), True)
                         Exit For
                     Else
                         .Add(Caps.ProductName)
