@@ -51,7 +51,7 @@ Public Class MidiEventsTests
         App.SharedState.MidiFilePath = file
 
         Dim message As String = "", emptyRows As Integer = -1, enabled As Boolean
-        Dim rows As New List(Of String()), markers As New List(Of App.SharedState.NoteEntry), consumed As Integer = -1
+        Dim rows As New List(Of String()), markers As New List(Of App.SharedState.NavigationMarker), consumed As Integer = -1
         Dim jumps As New List(Of Integer), failure As Exception = Nothing
         TestHost.WhenShown(Of App.Custom_MesagBox)(
             Sub(box)
@@ -68,7 +68,7 @@ Public Class MidiEventsTests
                             decode.Invoke(f, {0})
                             decode.Invoke(f, {1})
                             consumed = CInt(field("Compteur").GetValue(f))
-                            markers.AddRange(CType(field("MarqueursDeNavigation").GetValue(f), List(Of App.SharedState.NoteEntry)))
+                            markers.AddRange(CType(field("MarqueursDeNavigation").GetValue(f), List(Of App.SharedState.NavigationMarker)))
                             For Each row As DataGridViewRow In f.DgvMIDI.Rows
                                 If Not row.IsNewRow Then rows.Add(row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)).ToArray())
                             Next
@@ -116,7 +116,7 @@ Public Class MidiEventsTests
         Assert.Equal({"    3A", "MTrk"}, {rows(11)(0), rows(11)(6)})
         Assert.Equal("SysEx", rows(13)(5))
         Assert.Equal("Fin de piste", rows(14)(5))
-        Assert.Equal({"0:10:Piste 0", "11:14:Piste 1"}, markers.Select(Function(m) m.Note & ":" & m.Velocity & ":" & m.Label))
+        Assert.Equal({"0:10:Piste 0", "11:14:Piste 1"}, markers.Select(Function(m) m.Debut & ":" & m.Fin & ":" & m.Label))
         Assert.Equal({10, 11, 0, 9, 13}, jumps)
     End Sub
 

@@ -69,9 +69,9 @@ Module SharedState
             ' Under Option Compare Text this comparison already ignores case.
             If .IdText.ToUpper() <> StringTable.쨋쨌() Then Return False
 
-            ' Key holds the offset of the length field, formatted and left-padded to six
+            ' LengthOffset holds the offset of the length field, formatted and left-padded to six
             ' characters. The other Offset fields below work the same way.
-            .Key = position.ToString(StringTable.쨈쨖()).PadLeft(6)
+            .LengthOffset = position.ToString(StringTable.쨈쨖()).PadLeft(6)
             For i As Integer = 0 To 3
                 .LengthBytes(i) = data(position)
                 .LengthHex &= data(position).ToString(StringTable.쨈쨖()) & StringTable.짟()
@@ -174,14 +174,14 @@ Module SharedState
         g.Dispose()
     End Sub
 
-    Public Class NoteEntry
-        Public Property Note As Integer
-        Public Property Velocity As Integer
+    Public Class NavigationMarker
+        Public Property Debut As Integer
+        Public Property Fin As Integer
         Public Property Label As String
 
         Public Sub New()
-            Note = 0
-            Velocity = 0
+            Debut = 0
+            Fin = 0
             Label = String.Empty
         End Sub
     End Class
@@ -191,10 +191,10 @@ Module SharedState
     ''' rather than assigning.
     ''' </summary>
     Public Class HeaderChunk
-        Public Property Title As String
+        Public Property IdOffset As String
         Public Property IdHex As String
         Public Property IdText As String
-        Public Property Key As String
+        Public Property LengthOffset As String
         Public Property LengthHex As String
         Public Property LengthBytes As Byte()
         Public Property Length As Integer
@@ -209,10 +209,10 @@ Module SharedState
         Public Property Division As UInt16
 
         Public Sub New()
-            Title = StringTable.쨈짪()
+            IdOffset = StringTable.쨈짪()
             IdHex = String.Empty
             IdText = String.Empty
-            Key = String.Empty
+            LengthOffset = String.Empty
             LengthHex = String.Empty
             ' Four bytes, one for each byte of the big-endian length.
             LengthBytes = New Byte(3) {}
@@ -234,20 +234,20 @@ Module SharedState
     End Class
 
     Public Class TrackChunk
-        Public Property Title As String
+        Public Property IdOffset As String
         Public Property IdHex As String
         Public Property IdText As String
-        Public Property Offset As String
-        Public Property Code As String
+        Public Property LengthOffset As String
+        Public Property LengthHex As String
         Public Property LengthBytes As Byte()
         Public Property Length As Integer
 
         Public Sub New()
-            Title = String.Empty
+            IdOffset = String.Empty
             IdHex = String.Empty
             IdText = String.Empty
-            Offset = String.Empty
-            Code = String.Empty
+            LengthOffset = String.Empty
+            LengthHex = String.Empty
             LengthBytes = New Byte(3) {}
             For i As Integer = 0 To LengthBytes.Length - 1
                 LengthBytes(i) = 0
@@ -262,7 +262,7 @@ Module SharedState
     Public Class MidiEventEntry
         Public Property DeltaTime As UInt32
         Public Property Data As Byte()
-        Public Property Status As Byte
+        Public Property DataLength As Byte
         Public Property Text As String
         Public Property Position As UInt32
         Public Property Comment As String
@@ -272,7 +272,7 @@ Module SharedState
             For i As Integer = 0 To UBound(Data)
                 Data(i) = 0
             Next
-            Status = 0
+            DataLength = 0
             Text = StringTable.짛()
             Position = 0
             Comment = StringTable.짛()

@@ -11,7 +11,7 @@ Partial Public Class FrmView_MIDI_Events
     Private MIDIdatas() As Byte
     Private Compteur As Integer
     Private ReadOnly AgrandissementFenetre As Single = 0.0F
-    Private MouseDirection As Byte
+    Private NoteNamesRow As Byte
     ''' <summary>
     ''' Row 0 holds sharp names and row 1 flat names, each indexed by note Mod 12.
     ''' </summary>
@@ -22,12 +22,12 @@ Partial Public Class FrmView_MIDI_Events
     Private ReadOnly Tonalites(1, 15) As String
 
     ' Nouvelle structure pour suivre les endroits intéressants du fichier MIDI pour une navigation plus facile
-    Private MarqueursDeNavigation As New Generic.List(Of App.SharedState.NoteEntry)
-    Private beg As App.SharedState.NoteEntry ' Marqueur de navigation en cours de construction
+    Private MarqueursDeNavigation As New Generic.List(Of App.SharedState.NavigationMarker)
+    Private beg As App.SharedState.NavigationMarker ' Marqueur de navigation en cours de construction
     ''' <summary>
     ''' End-of-SysEx byte that closes an F0 block.
     ''' </summary>
-    Private Const MIDIDUMPDATA As Byte = &HF7
+    Private Const END_OF_SYSEX As Byte = &HF7
 
     Public Sub New()
         InitializeComponent()
@@ -47,7 +47,7 @@ Partial Public Class FrmView_MIDI_Events
             .Columns("Description").Width = 220
             .Columns("Value").Width = 350
             ' Dock is None, so the Anchor set in the designer keeps the width in step with the
-            ' form, and Form1_Resize sets the height.
+            ' form, and FrmView_MIDI_Events_Resize sets the height.
             .Width = ClientSize.Width
             .RowHeadersVisible = False
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect
@@ -62,7 +62,7 @@ Partial Public Class FrmView_MIDI_Events
             .Visible = True
         End With
 
-        MouseDirection = 0
+        NoteNamesRow = 0
 
         NomsDesNotes(0, 0) = "C"
         NomsDesNotes(0, 1) = "C#"
@@ -159,8 +159,8 @@ Partial Public Class FrmView_MIDI_Events
             Exit Sub
         End If
         With PresentationMIDI
-            AjoutDgv(.Title, "", "", .IdHex, "", "En-tête du fichier", .IdText)
-            AjoutDgv(.Key, "", "", .LengthHex, "", "Longueur", .Length & " octets")
+            AjoutDgv(.IdOffset, "", "", .IdHex, "", "En-tête du fichier", .IdText)
+            AjoutDgv(.LengthOffset, "", "", .LengthHex, "", "Longueur", .Length & " octets")
             AjoutDgv(.FormatOffset, "", "", .FormatHex, "", "Format MIDI", .Format & "")
             AjoutDgv(.TrackCountOffset, "", "", .TrackCountHex, "", "Nombre de pistes", .TrackCount & "")
             AjoutDgv(.DivisionOffset, "", "", .DivisionHex, "", "Division", .Division & "")
@@ -168,12 +168,12 @@ Partial Public Class FrmView_MIDI_Events
 
         ' Marker 0 spans rows 0 to 4, the five header rows added above. Because its Debut is 0,
         ' the search in Item_Click always finds at least this marker.
-        beg = New App.SharedState.NoteEntry
-        beg.Note = 0
-        beg.Velocity = 4
+        beg = New App.SharedState.NavigationMarker
+        beg.Debut = 0
+        beg.Fin = 4
         beg.Label = "En-tête du fichier"
         ' The list is replaced rather than appended to, so the file header is always entry 0.
-        MarqueursDeNavigation = New Generic.List(Of App.SharedState.NoteEntry) From {beg}
+        MarqueursDeNavigation = New Generic.List(Of App.SharedState.NavigationMarker) From {beg}
 
         For intNtrk = 0 To PresentationMIDI.TrackCount - 1 ' pour tous les tracks !!
             ' Each track is preceded by an empty separator row.
@@ -197,7 +197,7 @@ Partial Public Class FrmView_MIDI_Events
 
     End Sub
 
-    Private Sub Form1_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
+    Private Sub FrmView_MIDI_Events_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         ' The height follows the form, leaving 8 pixels of margin.
         DgvMIDI.Height = Me.ClientSize.Height - 8
     End Sub
@@ -244,7 +244,7 @@ Partial Public Class FrmView_MIDI_Events
         ' Finds the last marker whose start row is at or above the first visible row, which is the
         ' section at the top of the view.
         For k = MarqueursDeNavigation.Count - 1 To 0 Step -1
-            If DgvMIDI.FirstDisplayedScrollingRowIndex >= MarqueursDeNavigation(k).Note Then
+            If DgvMIDI.FirstDisplayedScrollingRowIndex >= MarqueursDeNavigation(k).Debut Then
                 Exit For
             End If
         Next
@@ -254,18 +254,18 @@ Partial Public Class FrmView_MIDI_Events
                 DgvMIDI.Rows(0).Selected = True
 
             Case CType(MENU_Goto_BegTrack.Tag, String)
-                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Note
+                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Debut
                 ' Marker 0 is the file header, whose first row is row 0. Tracks select Debut + 2,
                 ' their first event row.
                 If k = 0 Then
                     DgvMIDI.Rows(0).Selected = True
                 Else
-                    DgvMIDI.Rows(MarqueursDeNavigation(k).Note + 2).Selected = True
+                    DgvMIDI.Rows(MarqueursDeNavigation(k).Debut + 2).Selected = True
                 End If
 
             Case CType(MENU_Goto_EndTrack.Tag, String)
-                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Velocity
-                DgvMIDI.Rows(MarqueursDeNavigation(k).Velocity).Selected = True
+                DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Fin
+                DgvMIDI.Rows(MarqueursDeNavigation(k).Fin).Selected = True
 
             Case CType(MENU_Goto_NextTrack.Tag, String)
 
@@ -273,8 +273,8 @@ Partial Public Class FrmView_MIDI_Events
                 If k < MarqueursDeNavigation.Count - 1 Then
 
                     k += 1
-                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Note
-                    DgvMIDI.Rows(MarqueursDeNavigation(k).Note + 2).Selected = True
+                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Debut
+                    DgvMIDI.Rows(MarqueursDeNavigation(k).Debut + 2).Selected = True
                 Else
                     Exit Sub
                 End If
@@ -298,11 +298,11 @@ Partial Public Class FrmView_MIDI_Events
             For k = 0 To MarqueursDeNavigation.Count - 1
                 If MarqueursDeNavigation(k).Label = CType(sender, ToolStripComboBox).Text Then
                     MENU_Goto.HideDropDown()
-                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Note
+                    DgvMIDI.FirstDisplayedScrollingRowIndex = MarqueursDeNavigation(k).Debut
                     If k = 0 Then
                         DgvMIDI.Rows(0).Selected = True
                     Else
-                        DgvMIDI.Rows(MarqueursDeNavigation(k).Note + 2).Selected = True
+                        DgvMIDI.Rows(MarqueursDeNavigation(k).Debut + 2).Selected = True
                     End If
                     Exit For
                 End If
@@ -315,42 +315,42 @@ Partial Public Class FrmView_MIDI_Events
     ''' Decodage_des_Meta_Evenements returns True. That is the only way out of the loop.
     ''' </summary>
     Private Sub DecodageDuTrack(intNtrk As Integer)
-        Dim m_GetDeltaTime As App.SharedState.TrackChunk = NewTrackName()
+        Dim trackHeader As App.SharedState.TrackChunk = ReadTrackHeader()
         Dim m_GetStandardMIDIevent As New App.SharedState.MidiEventEntry
-        Dim _x1 As Byte = 0
+        Dim octet As Byte = 0
         Dim statutCourant As Byte = 0
 
-        With m_GetDeltaTime
-            AjoutDgv(.Title, "", "", .IdHex, "", "En-tête de piste", .IdText)
-            beg = New App.SharedState.NoteEntry
+        With trackHeader
+            AjoutDgv(.IdOffset, "", "", .IdHex, "", "En-tête de piste", .IdText)
+            beg = New App.SharedState.NavigationMarker
             ' AllowUserToAddRows keeps its default, so the last grid row is the new-row
             ' placeholder and Count - 2 is the header row just added. Navigation selects Debut +
             ' 2, which skips this row and the length row.
-            beg.Note = DgvMIDI.Rows.Count - 2
+            beg.Debut = DgvMIDI.Rows.Count - 2
             beg.Label = "Piste " & intNtrk
             MarqueursDeNavigation.Add(beg)
-            AjoutDgv(.Offset, "", "", .Code, "", "Longueur", .Length & " octets")
+            AjoutDgv(.LengthOffset, "", "", .LengthHex, "", "Longueur", .Length & " octets")
         End With
 
         While True 'pour chacun des Events Midi !
 
             m_GetStandardMIDIevent = Decodage_du_deltatime()
 
-            _x1 = MIDIdatas(Compteur)
+            octet = MIDIdatas(Compteur)
 
             ' 128 to 239 is a channel status byte and is stepped over here. 255 starts a meta
             ' event. 240 to 247 starts a SysEx. Any other byte is kept in place as running-status
             ' data.
-            Select Case _x1
+            Select Case octet
                 Case 128 To 239
                     Compteur += 1
-                    statutCourant = _x1
-                    DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, _x1, False)
+                    statutCourant = octet
+                    DecodageDesEvenementsMIDI(m_GetStandardMIDIevent, octet, False)
                 Case 255
                     If Decodage_des_Meta_Evenements(m_GetStandardMIDIevent) Then
                         ' The track's end marker is the last row added, using the same Count - 2
                         ' rule as its start.
-                        beg.Velocity = DgvMIDI.Rows.Count - 2
+                        beg.Fin = DgvMIDI.Rows.Count - 2
                         Exit Sub
                     End If
                 Case 240 To 247
@@ -366,20 +366,20 @@ Partial Public Class FrmView_MIDI_Events
     ''' Reads the 8-byte chunk header: four tag bytes, then a four-byte length. Compteur must be on
     ''' the chunk start, and it is left on the first delta time.
     ''' </summary>
-    Private Function NewTrackName() As App.SharedState.TrackChunk
+    Private Function ReadTrackHeader() As App.SharedState.TrackChunk
         Dim Entete As New App.SharedState.TrackChunk
         With Entete
             ' X2 gives at least two hex digits, and the padding to six keeps offsets
             ' right-aligned.
-            .Title = Compteur.ToString("X2").PadLeft(6)
+            .IdOffset = Compteur.ToString("X2").PadLeft(6)
             For i = 0 To 3
                 .IdHex = .IdHex & MIDIdatas(Compteur).ToString("X2") & " "
                 .IdText = .IdText & Chr(MIDIdatas(Compteur))
                 Compteur += 1
             Next
-            .Offset = Compteur.ToString("X2").PadLeft(6)
+            .LengthOffset = Compteur.ToString("X2").PadLeft(6)
             For j = 0 To 3
-                .Code = .Code & MIDIdatas(Compteur).ToString("X2") & " "
+                .LengthHex = .LengthHex & MIDIdatas(Compteur).ToString("X2") & " "
                 .LengthBytes(j) = MIDIdatas(Compteur)
                 ' The track length is big-endian. Byte j is weighted by 256 ^ (3 - j), so 00 00 01
                 ' 2C gives 300.
@@ -399,15 +399,15 @@ Partial Public Class FrmView_MIDI_Events
         Dim DeltaTime As New App.SharedState.MidiEventEntry
         With DeltaTime
             .Position = CUInt(Compteur)
-            Dim _x5 As Byte
+            Dim octet As Byte
             Do
-                _x5 = MIDIdatas(Compteur)
-                .DeltaTime = CUInt(.DeltaTime * 128 + (_x5 And 127))
-                .Data(.Status) = _x5
-                .Text = .Text & _x5.ToString("X2") & " "
+                octet = MIDIdatas(Compteur)
+                .DeltaTime = CUInt(.DeltaTime * 128 + (octet And 127))
+                .Data(.DataLength) = octet
+                .Text = .Text & octet.ToString("X2") & " "
                 Compteur += 1
-                .Status = CByte(.Status + 1)
-            Loop While (_x5 And 128) <> 0
+                .DataLength = CByte(.DataLength + 1)
+            Loop While (octet And 128) <> 0
         End With
         Return DeltaTime
     End Function
@@ -433,7 +433,7 @@ Partial Public Class FrmView_MIDI_Events
                 sEvent = sEvent & velocite.ToString("X2") & " "
                 Compteur += 1
                 ' note Mod 12 picks the name and Int(note / 12) the octave, so 60 gives "C5".
-                Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(MouseDirection, note Mod 12) & Int(note / 12) & ")").PadRight(5)
+                Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(NoteNamesRow, note Mod 12) & Int(note / 12) & ")").PadRight(5)
                 sValue = sValue & " Vélocité " & velocite
                 AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Note Off", sValue)
 
@@ -444,7 +444,7 @@ Partial Public Class FrmView_MIDI_Events
                 Dim velocite As Byte = MIDIdatas(Compteur)
                 sEvent = sEvent & velocite.ToString("X2") & " "
                 Compteur += 1
-                Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(MouseDirection, note Mod 12) & Int(note / 12) & ")").PadRight(5)
+                Dim sValue As String = "Note " & note & " (" & (NomsDesNotes(NoteNamesRow, note Mod 12) & Int(note / 12) & ")").PadRight(5)
                 ' A Note On with velocity 0 acts as a Note Off and is labelled that way.
                 sValue = sValue & " Vélocité " & velocite.ToString().PadRight(4) & If(velocite = 0, "(Note Off)", "")
                 AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Note On", sValue)
@@ -456,7 +456,7 @@ Partial Public Class FrmView_MIDI_Events
                 Dim pression As Byte = MIDIdatas(Compteur)
                 sEvent = sEvent & pression.ToString("X2") & " "
                 Compteur += 1
-                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Aftertouch polyphonique", NomsDesNotes(MouseDirection, note Mod 12) & " " & Int(note / 12) & " : " & pression)
+                AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, sCh, "Aftertouch polyphonique", NomsDesNotes(NoteNamesRow, note Mod 12) & " " & Int(note / 12) & " : " & pression)
 
             Case 176 To 191 ' Control Change
                 Dim controleur As Byte = MIDIdatas(Compteur)
@@ -500,12 +500,12 @@ Partial Public Class FrmView_MIDI_Events
     Private Sub Decodage_des_SysEx(ByVal CInfo As App.SharedState.MidiEventEntry)
         Dim sAdresse As String = Compteur.ToString("X2").PadLeft(6)
         Dim sTime As String = CInfo.DeltaTime & ""
-        Dim _x4 As Byte = MIDIdatas(Compteur)
-        Dim sEvent As String = _x4.ToString("X2") & " "
+        Dim statut As Byte = MIDIdatas(Compteur)
+        Dim sEvent As String = statut.ToString("X2") & " "
         Compteur += 1
         Dim sDescr As String = ""
 
-        Select Case _x4
+        Select Case statut
             Case &HF0 ' SYSEX n'importe lequel
                 sDescr = "SysEx"
                 ' Copies bytes up to and including the first F7. Input without an F7 reads past
@@ -513,7 +513,7 @@ Partial Public Class FrmView_MIDI_Events
                 Do
                     sEvent = sEvent & MIDIdatas(Compteur).ToString("X2") & " "
                     Compteur += 1
-                Loop While MIDIdatas(Compteur - 1) <> MIDIDUMPDATA
+                Loop While MIDIdatas(Compteur - 1) <> END_OF_SYSEX
                 AjoutDgv(sAdresse, CInfo.Text, sTime, sEvent, "", sDescr, "")
 
             Case &HF1
@@ -605,13 +605,13 @@ Partial Public Class FrmView_MIDI_Events
         sEvent &= typeMeta.ToString("X2") & " "
         Compteur += 1
         Dim longueur As Integer = 0
-        Dim _x6 As Byte
+        Dim octet As Byte
         Do
-            _x6 = MIDIdatas(Compteur)
-            longueur = longueur * 128 + (_x6 And 127)
-            sEvent &= _x6.ToString("X2") & " "
+            octet = MIDIdatas(Compteur)
+            longueur = longueur * 128 + (octet And 127)
+            sEvent &= octet.ToString("X2") & " "
             Compteur += 1
-        Loop While (_x6 And 128) <> 0
+        Loop While (octet And 128) <> 0
         Dim donnees(longueur - 1) As Byte
         Dim sTexte As String = ""
         For i = 0 To longueur - 1
@@ -651,7 +651,7 @@ Partial Public Class FrmView_MIDI_Events
             Case &H59
                 Dim altérations As Integer = If(donnees(0) > 127, donnees(0) - 256, donnees(0))
                 ' Les bémols (sf < 0) sont aux index 9 à 15 ; les noms de notes suivent en bémols.
-                MouseDirection = CByte(If(altérations < 0, 1, 0))
+                NoteNamesRow = CByte(If(altérations < 0, 1, 0))
                 sDescr = "Tonalité"
                 sValue = Tonalites(donnees(1), If(altérations >= 0, altérations, 8 - altérations))
             Case &H7F
