@@ -40,7 +40,7 @@ Friend Module RecorderModule
         ''' <summary>
         ''' メモリストリームに録音データを書き込む WaveFileWriter
         ''' </summary>
-        Private StreamWriter As NAudio.Wave.WaveFileWriter
+        Private WaveWriter As NAudio.Wave.WaveFileWriter
 
         ''' <summary>
         ''' 録音データを書き込むストリーム
@@ -50,7 +50,7 @@ Friend Module RecorderModule
         ''' <summary>
         ''' ハードウェア非依存のオーディオ出力
         ''' </summary>
-        Private WasapiOut As NAudio.Wave.WaveOutEvent
+        Private SilentOutput As NAudio.Wave.WaveOutEvent
 
         ''' <summary>
         ''' 録音データの書き込み中にDataAvailable イベントにより録音データが通知されるため
@@ -160,14 +160,14 @@ Friend Module RecorderModule
         ''' </summary>
         Public Sub PauseRecording()
 
-            ' Capture keeps running while paused; CaptureCompletion drops buffers while this flag
+            ' Capture keeps running while paused; LoopbackCapture_DataAvailable drops buffers while this flag
             ' is set, so paused audio is discarded rather than queued.
             _IsPausing = True
             RecordingTimer.Stop()
 
             ' The silent output started in InitializeCapture is paused with the recording and
             ' played again by ResumeRecording.
-            WasapiOut.Pause()
+            SilentOutput.Pause()
 
         End Sub
 
@@ -179,7 +179,7 @@ Friend Module RecorderModule
             _IsPausing = False
             RecordingTimer.Start()
 
-            WasapiOut.Play()
+            SilentOutput.Play()
 
         End Sub
 
@@ -210,7 +210,7 @@ Friend Module RecorderModule
                 Loop While LoopbackCapture IsNot Nothing AndAlso LoopbackCapture.CaptureState <> NAudio.CoreAudioApi.CaptureState.Stopped
 
                 ' The silent output is stopped only when a capture object existed.
-                WasapiOut.Stop()
+                SilentOutput.Stop()
 
             End If
 
@@ -222,15 +222,15 @@ Friend Module RecorderModule
         ''' <param name="filePath">録音内容の保存先ファイルパス</param>
         Public Function SaveTo(filePath As String) As Boolean
 
-            ' Cleared first so that a True return leaves ExtraArguments empty; every False return
+            ' Cleared first so that a True return leaves SaveErrorMessage empty; every False return
             ' fills it with the reason for the caller to show.
-            ExtraArguments = String.Empty
+            SaveErrorMessage = String.Empty
 
             If String.IsNullOrEmpty(filePath) Then
 
                 ' The second half of the message is chosen by comparing the lower-cased UI
                 ' language with StringTable.English.
-                ExtraArguments = StringTable.StartUpMessageSavingFilePathEmpty & If(UiLanguage.ToLower() = StringTable.English, StringTable.ToolStripRecordingSaveAsHelp, StringTable.SelectSaveLocationFirst)
+                SaveErrorMessage = StringTable.StartUpMessageSavingFilePathEmpty & If(UiLanguage.ToLower() = StringTable.English, StringTable.ToolStripRecordingSaveAsHelp, StringTable.SelectSaveLocationFirst)
 
                 Return False
 
@@ -268,7 +268,7 @@ Friend Module RecorderModule
 
                     Catch ex As Exception
 
-                        ExtraArguments = StringTable.StartUpMessageSavingFileWriteFailed & ex.Message
+                        SaveErrorMessage = StringTable.StartUpMessageSavingFileWriteFailed & ex.Message
 
                         Return False
 
@@ -286,7 +286,7 @@ Friend Module RecorderModule
 
                     Catch ex As Exception
 
-                        ExtraArguments = StringTable.StartUpMessageSavingFileEncodingFailed & ex.Message
+                        SaveErrorMessage = StringTable.StartUpMessageSavingFileEncodingFailed & ex.Message
 
                         Return False
 
@@ -296,7 +296,7 @@ Friend Module RecorderModule
                 ' file-type message.
                 Case Else
 
-                    ExtraArguments = StringTable.StartUpMessageSavingFilePathEmpty & If(UiLanguage.ToLower() = StringTable.English, StringTable.ToolStripRecordingSaveAsFileTypeHelp, StringTable.SelectSavingFileTypeCorrectly)
+                    SaveErrorMessage = StringTable.StartUpMessageSavingFilePathEmpty & If(UiLanguage.ToLower() = StringTable.English, StringTable.ToolStripRecordingSaveAsFileTypeHelp, StringTable.SelectSavingFileTypeCorrectly)
 
                     Return False
 
@@ -320,22 +320,22 @@ Friend Module RecorderModule
             Dim silentStream As New NAudio.Wave.SilenceProvider(New NAudio.Wave.WaveFormat(LoopbackCapture.WaveFormat.SampleRate, LoopbackCapture.WaveFormat.BitsPerSample, LoopbackCapture.WaveFormat.Channels))
 
             ' ハードウェア非依存のオーディオ出力
-            WasapiOut?.Dispose()
-            WasapiOut = New NAudio.Wave.WaveOutEvent()
+            SilentOutput?.Dispose()
+            SilentOutput = New NAudio.Wave.WaveOutEvent()
             ' The silent stream uses the capture's sample rate, bit depth and channel count, and
             ' it must be playing before capture starts so that loopback receives data even when
             ' nothing else is audible.
-            WasapiOut.Init(silentStream)
-            WasapiOut.Play()
+            SilentOutput.Init(silentStream)
+            SilentOutput.Play()
 
             ' メモリストリームに録音データを書き込む WaveFileWriter
             AudioStream = New MemoryStream(4096)
             ' The writer puts the WAV header into AudioStream using the capture's own format, so
             ' the saved file matches what the device delivered.
-            StreamWriter = New NAudio.Wave.WaveFileWriter(AudioStream, LoopbackCapture.WaveFormat)
+            WaveWriter = New NAudio.Wave.WaveFileWriter(AudioStream, LoopbackCapture.WaveFormat)
 
             ' 録音データを受け取るイベント
-            AddHandler LoopbackCapture.DataAvailable, AddressOf CaptureCompletion
+            AddHandler LoopbackCapture.DataAvailable, AddressOf LoopbackCapture_DataAvailable
 
             ' 録音終了通知イベント
             AddHandler LoopbackCapture.RecordingStopped, AddressOf StoppedAction
@@ -345,11 +345,11 @@ Friend Module RecorderModule
         ''' <summary>
         ''' 録音データを書き込む
         ''' </summary>
-        Private Sub CaptureCompletion(sender As Object, e As NAudio.Wave.WaveInEventArgs)
+        Private Sub LoopbackCapture_DataAvailable(sender As Object, e As NAudio.Wave.WaveInEventArgs)
 
-            ' Buffers are dropped while paused, and also after StoppedAction has set StreamWriter
+            ' Buffers are dropped while paused, and also after StoppedAction has set WaveWriter
             ' to Nothing.
-            If Not _IsPausing AndAlso StreamWriter IsNot Nothing Then
+            If Not _IsPausing AndAlso WaveWriter IsNot Nothing Then
 
                 ' 録音データの書き込み中に停止処理で writer を破棄した時に例外が発生する。
                 ' それを防ぐために writer の Write を try catch することもできるが、データ喪失の恐れがある。
@@ -357,7 +357,7 @@ Friend Module RecorderModule
                 SyncLock LockObject
                     ' Only e.BytesRecorded bytes are valid, and the buffer can be longer than
                     ' that.
-                    StreamWriter.Write(e.Buffer, 0, e.BytesRecorded)
+                    WaveWriter.Write(e.Buffer, 0, e.BytesRecorded)
                 End SyncLock
 
             End If
@@ -370,7 +370,7 @@ Friend Module RecorderModule
         Private Sub StoppedAction(sender As Object, e As NAudio.Wave.StoppedEventArgs)
 
             ' 録音終了通知イベント
-            RemoveHandler LoopbackCapture.DataAvailable, AddressOf CaptureCompletion
+            RemoveHandler LoopbackCapture.DataAvailable, AddressOf LoopbackCapture_DataAvailable
             ' Both handlers are detached before the capture is disposed, so the old capture holds
             ' no reference to this recorder once the next InitializeCapture creates a new one.
             RemoveHandler LoopbackCapture.RecordingStopped, AddressOf StoppedAction
@@ -380,7 +380,7 @@ Friend Module RecorderModule
             LoopbackCapture = Nothing
 
             ' 書き込んだ内容をストリームへ繁栄
-            StreamWriter.Flush()
+            WaveWriter.Flush()
             ' WaveFileWriter.Flush also rewrites the header sizes, so the bytes copied out below
             ' form a valid WAV file up to the last sample written.
             AudioStream.Flush()
@@ -402,11 +402,11 @@ Friend Module RecorderModule
             End SyncLock
 
             ' メモリストリーム破棄
-            StreamWriter.Close()
-            ' StreamWriter set to Nothing makes any late DataAvailable call skip writing instead
+            WaveWriter.Close()
+            ' WaveWriter set to Nothing makes any late DataAvailable call skip writing instead
             ' of touching a disposed writer.
-            StreamWriter.Dispose()
-            StreamWriter = Nothing
+            WaveWriter.Dispose()
+            WaveWriter = Nothing
             AudioStream.Close()
             AudioStream.Dispose()
             AudioStream = Nothing

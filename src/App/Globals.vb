@@ -189,7 +189,7 @@ Namespace App
         ''' </summary>
         Public WorkingAreaSize As Size = New Size(My.Computer.Screen.WorkingArea.Width, My.Computer.Screen.WorkingArea.Height)
 
-        Public ExtraArguments As String = String.Empty
+        Public SaveErrorMessage As String = String.Empty
 
         Public UpdateCheckIntervalDays As Integer = 1
 
@@ -981,7 +981,7 @@ Namespace App
             ' The settings file is read as UTF-8 but rewritten below in code page 1252
             ' (Windows-1252). Characters in message outside that code page do not survive.
             Dim settingsPath As String = Path.Combine(folderPath, StringTable.쨈쨗())
-            Dim defaultEncoding As Encoding
+            Dim ansiEncoding As Encoding
 
             'On recherche l'icône associée au répertoire
             If File.Exists(settingsPath) Then
@@ -1046,8 +1046,8 @@ Namespace App
             ' the folder is left without one.
             If folderIcon IsNot Nothing OrElse Not String.IsNullOrEmpty(message) Then
                 'Recrée le fichier : on ajoute une icône au répertoire et/ou une info-bulle
-                defaultEncoding = Encoding.GetEncoding(1252)
-                Using writer As StreamWriter = New StreamWriter(settingsPath, False, defaultEncoding)
+                ansiEncoding = Encoding.GetEncoding(1252)
+                Using writer As StreamWriter = New StreamWriter(settingsPath, False, ansiEncoding)
                     writer.WriteLine(StringTable.쨈짲())
                     If folderIcon IsNot Nothing Then
                         writer.WriteLine(StringTable.쨈쨍() & Path.GetFileName(iconFile))
@@ -2670,7 +2670,7 @@ Namespace App
                 ' _writer is set before the first Write below. Write calls Open whenever _writer
                 ' is Nothing, so assigning it later would re-enter Open.
                 If _writer Is Nothing Then
-                    ' A stand-in writer takes EnsureDirectory's own log line, which would re-enter Open.
+                    ' A null writer takes EnsureDirectory's own log line, which would re-enter Open.
                     _writer = New StreamWriter(Stream.Null)
                     Dim created As Boolean = EnsureDirectory(_folder, _useFolderIcon, If(UiLanguage.ToLower() = StringTable.짫(), StringTable.짳쨆(), StringTable.짳짏()) & StringTable.짟() & AppName)
                     _writer = Nothing

@@ -336,24 +336,24 @@ Public Class Track
         '  Cet appel est requis par le concepteur. 
         InitializeComponent()
 
-        setInstrument = Sub(o As String)
-                            Me.LblInstV.Text = o
+        setInstrument = Sub(text As String)
+                            Me.LblInstV.Text = text
                         End Sub
-        setMeter = Sub(o As Integer)
+        setMeter = Sub(level As Integer)
                        ' The incoming level is scaled by the fader position. With the fader at 64
                        ' of 127 the ratio is about 0.504, so an input of 100 draws 50 on the
                        ' meter. _levelRatio is only refreshed in Fader_ValueChanged.
-                       Me.VuMeter.Level = CInt(o * _levelRatio)
+                       Me.VuMeter.Level = CInt(level * _levelRatio)
                    End Sub
         clearMeter = Sub()
                          Me.VuMeter.Level = 0
                      End Sub
-        setFader = Sub(o As Integer)
+        setFader = Sub(level As Integer)
                        ' The flag is lowered around the assignment so that the value received from
                        ' outside is not raised back as FaderChanged. This only holds if the fader
                        ' raises ValueChanged during the assignment.
                        _raiseEvents = False
-                       Me.Fader.CurrentValue = o
+                       Me.Fader.CurrentValue = level
                        _raiseEvents = True
                    End Sub
 
@@ -395,15 +395,15 @@ Public Class Track
     ''' <summary>
     ''' Set the instrument label from any thread
     ''' </summary>
-    ''' <param name="o"></param>
+    ''' <param name="text"></param>
     ''' <remarks></remarks>
-    Public Sub json_Label(ByVal o As String)
+    Public Sub json_Label(ByVal text As String)
         If Me.InvokeRequired Then
             ' BeginInvoke queues the call on the UI thread without waiting, so the label may
             ' change after this method returns.
-            Me.BeginInvoke(setInstrument, New Object() {o})
+            Me.BeginInvoke(setInstrument, New Object() {text})
         Else
-            setInstrument.Invoke(o)
+            setInstrument.Invoke(text)
         End If
     End Sub
 
@@ -411,14 +411,14 @@ Public Class Track
     ''' <summary>
     ''' Draw Value Vu meter 
     ''' </summary>
-    ''' <param name="o">Value</param>
+    ''' <param name="level">Value</param>
     ''' <remarks></remarks>
-    Public Sub json_Vol(ByVal o As Integer)
+    Public Sub json_Vol(ByVal level As Integer)
 
         If Me.InvokeRequired Then
-            Me.BeginInvoke(setMeter, New Object() {o})
+            Me.BeginInvoke(setMeter, New Object() {level})
         Else
-            setMeter.Invoke(o)
+            setMeter.Invoke(level)
         End If
 
     End Sub
@@ -442,13 +442,13 @@ Public Class Track
     ''' Load Fader with value readed
     ''' Latch Flag for avoid Event when receipt Value
     ''' </summary>
-    ''' <param name="o"></param>
+    ''' <param name="level"></param>
     ''' <remarks>.</remarks>
-    Public Sub json_Level(ByVal o As Integer)
+    Public Sub json_Level(ByVal level As Integer)
         If Me.InvokeRequired Then
-            Me.BeginInvoke(setFader, New Object() {o})
+            Me.BeginInvoke(setFader, New Object() {level})
         Else
-            setFader.Invoke(o)
+            setFader.Invoke(level)
         End If
     End Sub
 
@@ -477,26 +477,26 @@ Public Class Track
     End Sub
 
     Private Sub UpdateLayout()
-        Dim by As Boolean = (_mode = ChannelMode.Standard)
+        Dim isStandard As Boolean = (_mode = ChannelMode.Standard)
 
-        Me.PnlMeter.Visible = by ' Meter
-        Me.LblInstV.Visible = by ' Instrument
-        Me.PotChorus.Visible = by ' Chorus
-        Me.LblChorus.Visible = by ' Chorus Title 
-        Me.PotReverb.Visible = by ' Reverb
-        Me.LblReverb.Visible = by ' Reverb Title
-        Me.PotPan.Visible = by ' Pan
-        Me.LblPan.Visible = by ' Pan Title
-        Me.PbMute.Visible = by ' Mute
-        Me.PbSolo.Visible = by ' Solo
+        Me.PnlMeter.Visible = isStandard ' Meter
+        Me.LblInstV.Visible = isStandard ' Instrument
+        Me.PotChorus.Visible = isStandard ' Chorus
+        Me.LblChorus.Visible = isStandard ' Chorus Title 
+        Me.PotReverb.Visible = isStandard ' Reverb
+        Me.LblReverb.Visible = isStandard ' Reverb Title
+        Me.PotPan.Visible = isStandard ' Pan
+        Me.LblPan.Visible = isStandard ' Pan Title
+        Me.PbMute.Visible = isStandard ' Mute
+        Me.PbSolo.Visible = isStandard ' Solo
 
         ' Master buttons
-        Me.BtnMasterResetChorus.Visible = Not by
-        Me.BtnMasterResetReverb.Visible = Not by
-        Me.BtnMasterResetPan.Visible = Not by
-        Me.BtnMasterResetSolo.Visible = Not by
-        Me.BtnMasterResetMute.Visible = Not by
-        Me.BtnMasterSetMute.Visible = Not by
+        Me.BtnMasterResetChorus.Visible = Not isStandard
+        Me.BtnMasterResetReverb.Visible = Not isStandard
+        Me.BtnMasterResetPan.Visible = Not isStandard
+        Me.BtnMasterResetSolo.Visible = Not isStandard
+        Me.BtnMasterResetMute.Visible = Not isStandard
+        Me.BtnMasterSetMute.Visible = Not isStandard
         Select Case _mode
 
             Case ChannelMode.Standard
@@ -527,7 +527,7 @@ Public Class Track
                 Me.BtnMasterResetPan.Left = (Me.Width - Me.BtnMasterResetChorus.Width) \ 2
                 Me.BtnMasterResetSolo.Left = (Me.Width - Me.BtnMasterResetChorus.Width) \ 2
 
-                ' The two mute buttons sit side by side under the solo reset. At 20 px each,
+                ' The two mute buttons sit side isStandard side under the solo reset. At 20 px each,
                 ' set-mute starts at 5 + 20 = 25.
                 Me.BtnMasterResetMute.Left = Me.BtnMasterResetSolo.Left
                 Me.BtnMasterSetMute.Size = Me.BtnMasterResetMute.Size

@@ -38,8 +38,8 @@ Public Class PotControl
         Get
             Return modeValue
         End Get
-        Set(ByVal d As PotMode)
-            modeValue = d
+        Set(ByVal value As PotMode)
+            modeValue = value
             Me.UpdateResetValue()
             Me.Invalidate()
         End Set
@@ -52,8 +52,8 @@ Public Class PotControl
         Get
             Return redrawEnabled
         End Get
-        Set(ByVal d As Boolean)
-            redrawEnabled = d
+        Set(ByVal value As Boolean)
+            redrawEnabled = value
             If (redrawEnabled) Then Me.Invalidate()
         End Set
     End Property
@@ -65,9 +65,9 @@ Public Class PotControl
         Get
             Return currentValue
         End Get
-        Set(ByVal d As Single)
+        Set(ByVal value As Single)
             ' Kept within Minimum to Maximum. ValueChanged is raised even when the value is unchanged.
-            currentValue = Math.Max(minValue, Math.Min(d, maxValue))
+            currentValue = Math.Max(minValue, Math.Min(value, maxValue))
             Me.Invalidate()
             RaiseEvent ValueChanged(Me, New EventArgs)
         End Set
@@ -82,9 +82,9 @@ Public Class PotControl
         Get
             Return CInt(minValue)
         End Get
-        Set(ByVal d As Int32)
+        Set(ByVal value As Int32)
             ' Minimum is kept within 0 to Maximum.
-            minValue = Math.Max(0.0F, Math.Min(d, maxValue))
+            minValue = Math.Max(0.0F, Math.Min(value, maxValue))
             Me.UpdateResetValue()
             Me.Invalidate()
         End Set
@@ -96,10 +96,10 @@ Public Class PotControl
         Get
             Return CInt(maxValue)
         End Get
-        Set(ByVal d As Int32)
+        Set(ByVal value As Int32)
             ' The upper bound reuses MaxAngle, so Maximum can never exceed 280 and can never drop
             ' below Minimum.
-            maxValue = Math.Min(MaxAngle, Math.Max(d, minValue))
+            maxValue = Math.Min(MaxAngle, Math.Max(value, minValue))
             Me.UpdateResetValue()
             Me.Invalidate()
         End Set
@@ -111,8 +111,8 @@ Public Class PotControl
         Get
             Return dblClickValue
         End Get
-        Set(ByVal d As Single)
-            dblClickValue = d
+        Set(ByVal value As Single)
+            dblClickValue = value
             ' In Standard mode CInt rounds to the nearest even integer on halves, so 2.5 gives 2.
             Me.UpdateResetValue()
         End Set
@@ -128,8 +128,8 @@ Public Class PotControl
         Get
             Return wheelIncrement
         End Get
-        Set(ByVal d As Int32)
-            wheelIncrement = d
+        Set(ByVal value As Int32)
+            wheelIncrement = value
         End Set
     End Property
     Private wheelIncrement As Int32 = 1
@@ -140,8 +140,8 @@ Public Class PotControl
         Get
             Return moveIncrement
         End Get
-        Set(ByVal d As Single)
-            moveIncrement = d
+        Set(ByVal value As Single)
+            moveIncrement = value
         End Set
     End Property
     Private moveIncrement As Single = 1
@@ -152,8 +152,8 @@ Public Class PotControl
         Get
             Return wheelAllowed
         End Get
-        Set(ByVal d As Boolean)
-            wheelAllowed = d
+        Set(ByVal value As Boolean)
+            wheelAllowed = value
         End Set
     End Property
     Private wheelAllowed As Boolean = True
@@ -180,8 +180,8 @@ Public Class PotControl
         Get
             Return sectorWidth
         End Get
-        Set(ByVal d As Single)
-            sectorWidth = d
+        Set(ByVal value As Single)
+            sectorWidth = value
             Me.Invalidate()
         End Set
     End Property
@@ -193,8 +193,8 @@ Public Class PotControl
         Get
             Return ringSize
         End Get
-        Set(ByVal d As Single)
-            ringSize = d
+        Set(ByVal value As Single)
+            ringSize = value
             Me.Invalidate()
         End Set
     End Property
@@ -206,8 +206,8 @@ Public Class PotControl
         Get
             Return capSize
         End Get
-        Set(ByVal d As Single)
-            capSize = d
+        Set(ByVal value As Single)
+            capSize = value
             Me.Invalidate()
         End Set
     End Property
@@ -219,8 +219,8 @@ Public Class PotControl
         Get
             Return lineStart
         End Get
-        Set(ByVal d As Single)
-            lineStart = d
+        Set(ByVal value As Single)
+            lineStart = value
             Me.Invalidate()
         End Set
     End Property
@@ -232,8 +232,8 @@ Public Class PotControl
         Get
             Return lineEnd
         End Get
-        Set(ByVal d As Single)
-            lineEnd = d
+        Set(ByVal value As Single)
+            lineEnd = value
             Me.Invalidate()
         End Set
     End Property
@@ -245,10 +245,10 @@ Public Class PotControl
         Get
             Return lineThickness
         End Get
-        Set(ByVal d As Int32)
-            lineThickness = d
+        Set(ByVal value As Int32)
+            lineThickness = value
             ' The pointer is drawn as thickness \ 2 lines either side of its angle, so an odd
-            ' count keeps it centred. A setting of 4 becomes 5, drawing at i3 - 2 to i3 + 2.
+            ' count keeps it centred. A setting of 4 becomes 5, drawing at pointerAngle ± 2.
             If (lineThickness > 0 AndAlso App.Globals.IsEven(lineThickness)) Then lineThickness += 1
             Me.Invalidate()
         End Set
@@ -261,8 +261,8 @@ Public Class PotControl
         Get
             Return lineColor
         End Get
-        Set(ByVal d As Color)
-            lineColor = d
+        Set(ByVal value As Color)
+            lineColor = value
             Me.Invalidate()
         End Set
     End Property
@@ -271,13 +271,13 @@ Public Class PotControl
         ' With AutoRedraw off nothing is painted, not even the background, and the Paint event is
         ' not raised.
         If (Not AutoRedraw) Then Return
-        ' i is both the centre x and y and the radius, which relies on the square size kept by
+        ' half is both the centre x and y and the radius, which relies on the square size kept by
         ' Pot_SizeChanged.
-        Dim i As Single = Me.Width \ 2, i0 As Int32 = 0, i1 As Int32 = 0
+        Dim half As Single = Me.Width \ 2, inset As Int32 = 0, sweep As Int32 = 0
         ' Arc length in degrees. With Minimum 0, Maximum 100 and Value 80 this gives 280 * 80 /
         ' 100 = 224. It is skipped at the minimum or when Minimum equals Maximum, so the arc is
         ' then 0.
-        If (currentValue <> minValue AndAlso maxValue <> minValue) Then i1 = MaxAngle * (currentValue - minValue) / (maxValue - minValue)
+        If (currentValue <> minValue AndAlso maxValue <> minValue) Then sweep = MaxAngle * (currentValue - minValue) / (maxValue - minValue)
         With e.Graphics
             .SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             .Clear(Me.BackColor)
@@ -285,8 +285,8 @@ Public Class PotControl
                 Case PotMode.Standard
                     ' The scale starts at 130 and a full value reaches 130 + 280 = 410. One line
                     ' is drawn from the centre for each whole step of x.
-                    For x As Int32 = 130 To 130 + i1
-                        .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(App.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(App.Globals.SinDeg(x)))
+                    For x As Int32 = 130 To 130 + sweep
+                        .DrawLine(New Pen(Me.ForeColor, sectorWidth), half + 1, half + 1, half - 1 + (half - 2) * CSng(App.Globals.CosDeg(x)), half - 1 + (half - 2) * CSng(App.Globals.SinDeg(x)))
                     Next x
                 Case Else
                     Select Case CInt(currentValue)
@@ -296,37 +296,37 @@ Public Class PotControl
                         Case Is < resetValue
                             ' 270 is 130 + 280 / 2, the middle of the sweep. The arc runs from the
                             ' pointer back to it, on whichever side the value sits.
-                            For x As Int32 = 130 + i1 To 270
-                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(App.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(App.Globals.SinDeg(x)))
+                            For x As Int32 = 130 + sweep To 270
+                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), half + 1, half + 1, half - 1 + (half - 2) * CSng(App.Globals.CosDeg(x)), half - 1 + (half - 2) * CSng(App.Globals.SinDeg(x)))
                             Next x
                         Case Is > resetValue
-                            For x As Int32 = 270 To 130 + i1
-                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), i + 1, i + 1, i - 1 + (i - 2) * CSng(App.Globals.CosDeg(x)), i - 1 + (i - 2) * CSng(App.Globals.SinDeg(x)))
+                            For x As Int32 = 270 To 130 + sweep
+                                .DrawLine(New Pen(Me.ForeColor, sectorWidth), half + 1, half + 1, half - 1 + (half - 2) * CSng(App.Globals.CosDeg(x)), half - 1 + (half - 2) * CSng(App.Globals.SinDeg(x)))
                             Next x
                     End Select
             End Select
             ' Each disc is inset by a fraction of Width. At Width 56 the insets are 6, then 6 + 7
             ' = 13, then 13 + 4 = 17 pixels.
-            i0 += CInt(Me.Width * sectorWidth)
-            Dim i2 As Rectangle = New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2)
-            Dim p0 As Point = New Point(i2.Left, i2.Top)
-            Dim p1 As Point = New Point(i2.Left + i2.Width, i2.Bottom)
+            inset += CInt(Me.Width * sectorWidth)
+            Dim discRect As Rectangle = New Rectangle(inset, inset, Me.Width - (2 * inset) - 2, Me.Height - (2 * inset) - 2)
+            Dim p0 As Point = New Point(discRect.Left, discRect.Top)
+            Dim p1 As Point = New Point(discRect.Left + discRect.Width, discRect.Bottom)
             Using l0 As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(p0, p1, Color.LightGray, Color.FromArgb(255, 62, 64, 72))  'Create start and ending point and create the object
-                .FillEllipse(l0, i2)
+                .FillEllipse(l0, discRect)
             End Using
-            i0 += CInt(Me.Width * ringSize)
+            inset += CInt(Me.Width * ringSize)
             Using b0 As New SolidBrush(Color.FromArgb(255, 62, 64, 72))
-                .FillEllipse(b0, New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2))
+                .FillEllipse(b0, New Rectangle(inset, inset, Me.Width - (2 * inset) - 2, Me.Height - (2 * inset) - 2))
             End Using
-            i0 += CInt(Me.Width * capSize)
-            .FillEllipse(Brushes.LightGray, New Rectangle(i0, i0, Me.Width - (2 * i0) - 2, Me.Height - (2 * i0) - 2))
+            inset += CInt(Me.Width * capSize)
+            .FillEllipse(Brushes.LightGray, New Rectangle(inset, inset, Me.Width - (2 * inset) - 2, Me.Height - (2 * inset) - 2))
             If (lineThickness > 0) Then
-                Dim i3 As Int32 = 130 + i1
-                For x As Int32 = i3 - lineThickness \ 2 To i3 + lineThickness \ 2
+                Dim pointerAngle As Int32 = 130 + sweep
+                For x As Int32 = pointerAngle - lineThickness \ 2 To pointerAngle + lineThickness \ 2
                     ' The pointer spans lineStart to lineEnd of the radius. At Width 56 that is
                     ' 4.2 to 11.2 pixels from the centre.
-                    .DrawLine(New Pen(lineColor, 2), CSng(i + (i * lineStart) * App.Globals.CosDeg(x)), CSng(i + (i * lineStart) * App.Globals.SinDeg(x)),
-                             CSng(i + (i * lineEnd) * App.Globals.CosDeg(x)), CSng(i + (i * lineEnd) * App.Globals.SinDeg(x)))
+                    .DrawLine(New Pen(lineColor, 2), CSng(half + (half * lineStart) * App.Globals.CosDeg(x)), CSng(half + (half * lineStart) * App.Globals.SinDeg(x)),
+                             CSng(half + (half * lineEnd) * App.Globals.CosDeg(x)), CSng(half + (half * lineEnd) * App.Globals.SinDeg(x)))
                 Next x
             End If
         End With
@@ -337,10 +337,10 @@ Public Class PotControl
     ''' </summary>
     Private Sub UpdateResetValue()
         If (modeValue = PotMode.Balance) Then
-            Dim i As Int32 = CInt(maxValue - minValue)
+            Dim span As Int32 = CInt(maxValue - minValue)
             ' Midpoint, rounded up on odd spans. Min 0 and Max 100 give 50, and Min 0 and Max 99
             ' also give 50.
-            resetValue = CInt((If(App.Globals.IsEven(i), i \ 2, (i + 1) \ 2)) + minValue)
+            resetValue = CInt((If(App.Globals.IsEven(span), span \ 2, (span + 1) \ 2)) + minValue)
         Else
             resetValue = CInt(dblClickValue)
         End If
@@ -368,8 +368,8 @@ Public Class PotControl
     Private Sub Pot_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseWheel
         If (wheelAllowed) Then
             ' Only the sign of Delta is used, so each wheel event moves by exactly one WheelStep.
-            Dim i0 As Single = If(e.Delta > 0, Math.Min(currentValue + wheelIncrement, maxValue), Math.Max(currentValue - wheelIncrement, minValue))
-            If (i0 <> currentValue) Then Me.Value = i0
+            Dim newValue As Single = If(e.Delta > 0, Math.Min(currentValue + wheelIncrement, maxValue), Math.Max(currentValue - wheelIncrement, minValue))
+            If (newValue <> currentValue) Then Me.Value = newValue
         End If
     End Sub
     Private Sub Pot_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseMove
@@ -377,13 +377,13 @@ Public Class PotControl
         ' control.
         If (hovered AndAlso New Point(e.X, e.Y) <> lastMousePos AndAlso pressed) Then
             ' Moving up raises the value. Ten pixels up with MoveStep 1 adds 10.
-            Dim i0 As Single = currentValue - ((e.Y - lastMousePos.Y) * moveIncrement)
-            If (i0 > maxValue) Then i0 = maxValue
-            If (i0 < minValue) Then i0 = minValue
+            Dim newValue As Single = currentValue - ((e.Y - lastMousePos.Y) * moveIncrement)
+            If (newValue > maxValue) Then newValue = maxValue
+            If (newValue < minValue) Then newValue = minValue
             ' The reference point moves after every applied step, so each event uses only the new
             ' movement.
             lastMousePos = New Point(e.X, e.Y)
-            If (i0 <> currentValue) Then Me.Value = i0
+            If (newValue <> currentValue) Then Me.Value = newValue
         End If
     End Sub
     Private Sub Pot_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.MouseEnter
