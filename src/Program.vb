@@ -21,9 +21,8 @@ Public NotInheritable Class Program
     End Sub
 
     ''' <summary>
-    ''' Start-up in the order the code implies: globals, preferences and theme, command line,
-    ''' first-run record, the solo and mute badges of the track strips, then the splash around the
-    ''' update check when one is due.
+    ''' Start-up: globals, preferences and theme, command line, first-run record, the solo and mute
+    ''' badges of the track strips, then the splash around the update check when one is due.
     ''' </summary>
     Public Shared Sub Start()
         Application.EnableVisualStyles()
