@@ -339,21 +339,21 @@ Public Class Track
         setInstrument = Sub(text As String)
                             Me.LblInstV.Text = text
                         End Sub
-        setMeter = Sub(level As Integer)
+        setMeter = Sub(value As Integer)
                        ' The incoming level is scaled by the fader position. With the fader at 64
                        ' of 127 the ratio is about 0.504, so an input of 100 draws 50 on the
                        ' meter. _levelRatio is only refreshed in Fader_ValueChanged.
-                       Me.VuMeter.Level = CInt(level * _levelRatio)
+                       Me.VuMeter.Level = CInt(value * _levelRatio)
                    End Sub
         clearMeter = Sub()
                          Me.VuMeter.Level = 0
                      End Sub
-        setFader = Sub(level As Integer)
+        setFader = Sub(value As Integer)
                        ' The flag is lowered around the assignment so that the value received from
                        ' outside is not raised back as FaderChanged. This only holds if the fader
                        ' raises ValueChanged during the assignment.
                        _raiseEvents = False
-                       Me.Fader.CurrentValue = level
+                       Me.Fader.CurrentValue = value
                        _raiseEvents = True
                    End Sub
 
@@ -411,14 +411,14 @@ Public Class Track
     ''' <summary>
     ''' Draw Value Vu meter 
     ''' </summary>
-    ''' <param name="level">Value</param>
+    ''' <param name="value">Value</param>
     ''' <remarks></remarks>
-    Public Sub json_Vol(ByVal level As Integer)
+    Public Sub json_Vol(ByVal value As Integer)
 
         If Me.InvokeRequired Then
-            Me.BeginInvoke(setMeter, New Object() {level})
+            Me.BeginInvoke(setMeter, New Object() {value})
         Else
-            setMeter.Invoke(level)
+            setMeter.Invoke(value)
         End If
 
     End Sub
@@ -442,13 +442,13 @@ Public Class Track
     ''' Load Fader with value readed
     ''' Latch Flag for avoid Event when receipt Value
     ''' </summary>
-    ''' <param name="level"></param>
+    ''' <param name="value"></param>
     ''' <remarks>.</remarks>
-    Public Sub json_Level(ByVal level As Integer)
+    Public Sub json_Level(ByVal value As Integer)
         If Me.InvokeRequired Then
-            Me.BeginInvoke(setFader, New Object() {level})
+            Me.BeginInvoke(setFader, New Object() {value})
         Else
-            setFader.Invoke(level)
+            setFader.Invoke(value)
         End If
     End Sub
 
